@@ -1,0 +1,21 @@
+Option Strict Off
+Option Explicit On
+
+Imports System
+Imports System.Xml.Serialization
+
+'''<comentarios/>
+<System.CodeDom.Compiler.GeneratedCodeAttribute("xsd", "4.0.30319.1"),  _
+ System.SerializableAttribute(),  _
+ System.Xml.Serialization.XmlTypeAttribute(AnonymousType:=true, [Namespace]:="http://www.sii.cl/SiiLce")>  _
+Public Enum LceResultadoDocumentoResultadoResultadoEstado
+    
+    '''<comentarios/>
+    CORRECTO
+    
+    '''<comentarios/>
+    ERRONEO
+    
+    '''<comentarios/>
+    REPARO
+End Enum

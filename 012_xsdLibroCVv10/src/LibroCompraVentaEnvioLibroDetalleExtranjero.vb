@@ -1,0 +1,4 @@
+Imports System.Xml.XPath
+Partial Public Class LibroCompraVentaEnvioLibroDetalleExtranjero
+
+End Class

@@ -1,0 +1,6 @@
+''' <summary>
+''' Its constructors and components container come from the designer partial declaration.
+''' </summary>
+Friend Class btnfocus
+
+End Class

@@ -32,7 +32,7 @@ Public Class Config
             Dim str As String
             str = lector.ReadToEnd
 
-            _CnfgSinPos = clsSII.Serializar.DesSerializeObjeto(Of ConfigSincPOS)(str)
+            _CnfgSinPos = Conection.Serializar.DesSerializeObjeto(Of ConfigSincPOS)(str)
             lector.Close()
             lector.Dispose()
         Else
@@ -63,7 +63,7 @@ Public Class Config
             Dim lector As New IO.StreamReader(_Directorio & "\ConfigSincPOS.xml")
             Dim str As String
             str = lector.ReadToEnd
-            _CnfgSinPos = clsSII.Serializar.DesSerializeObjeto(Of ConfigSincPOS)(str)
+            _CnfgSinPos = Conection.Serializar.DesSerializeObjeto(Of ConfigSincPOS)(str)
             lector.Close()
             lector.Dispose()
 

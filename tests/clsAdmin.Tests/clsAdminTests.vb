@@ -1,0 +1,16 @@
+Public Class clsAdminTests
+    <Fact>
+    Public Sub Login_ListsEveryMissingFieldBeforeTheDatabase()
+        Dim l As New clsAdmin.Login With {.strConexion = "Provider=SQLOLEDB;Data Source=127.0.0.1"}
+        l.Buscar_Usuario()
+        Assert.Equal("- Debe ingresar la Identificacion del Usuario." & vbCrLf & "- Debe ingresar clave de acceso." & vbCrLf, l.msgError)
+    End Sub
+
+    <Fact>
+    Public Sub Paises_BuscarWithoutCountryCodeSetsMsgError()
+        Dim p As New clsAdmin.Paises With {.strConexion = "Provider=SQLOLEDB;Data Source=127.0.0.1"}
+        p.Buscar()
+        Assert.Equal("Debe ingresar código del País.", p.msgError)
+        Assert.False(p.Existe)
+    End Sub
+End Class

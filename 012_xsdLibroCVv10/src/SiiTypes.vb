@@ -414,21 +414,6 @@ Public Enum LibroCompraVentaEnvioLibroTotalesSegmentoTpoImp
 End Enum
 
 ''' <summary>
-''' The XML text is the full algorithm URI, and the member names are that URI with its
-''' punctuation removed. This list sits in the W3C XML signature namespace, not the tax
-''' authority's. A signature naming any other algorithm cannot be deserialized into this type.
-''' </summary>
-<Global.System.CodeDom.Compiler.GeneratedCodeAttribute("xsd", "4.0.30319.1"),  _
- Global.System.SerializableAttribute(),  _
- Global.System.Xml.Serialization.XmlTypeAttribute(AnonymousType:=true, [Namespace]:="http://www.w3.org/2000/09/xmldsig#")>  _
-Public Enum SignatureTypeSignedInfoSignatureMethodAlgorithm
-    <Global.System.Xml.Serialization.XmlEnumAttribute("http://www.w3.org/2000/09/xmldsig#rsa-sha1")>  _
-    httpwwww3org200009xmldsigrsasha1
-    <Global.System.Xml.Serialization.XmlEnumAttribute("http://www.w3.org/2000/09/xmldsig#dsa-sha1")>  _
-    httpwwww3org200009xmldsigdsasha1
-End Enum
-
-''' <summary>
 ''' From here on the types use the SiiLce namespace instead of SiiDte. XML elements must carry
 ''' the matching namespace to be read into these types.
 ''' </summary>

@@ -807,6 +807,84 @@ Public Class DTEDefTypeDocumentoSubTotInfo
     Public LineasDeta() As String
 End Class
 
+''' <summary>
+''' Global discount or surcharge line. TpoMov, TpoValor and ValorDR have no Specified flag and are
+''' always written.
+''' </summary>
+<System.CodeDom.Compiler.GeneratedCodeAttribute("xsd", "4.0.30319.1"),  _
+ System.SerializableAttribute(),  _
+ System.Diagnostics.DebuggerStepThroughAttribute(),  _
+ System.ComponentModel.DesignerCategoryAttribute("code"),  _
+ System.Xml.Serialization.XmlTypeAttribute(AnonymousType:=true, [Namespace]:="http://www.sii.cl/SiiDte")>  _
+Public Class DTEDefTypeDocumentoDscRcgGlobal
+    
+    <System.Xml.Serialization.XmlElementAttribute(DataType:="positiveInteger")>  _
+    Public NroLinDR As String
+    
+    Public TpoMov As DTEDefTypeDocumentoDscRcgGlobalTpoMov
+    
+    Public GlosaDR As String
+    
+    Public TpoValor As DineroPorcentajeType
+    
+    ''' <summary>
+    ''' Always written, so 0 appears when it is unset.
+    ''' </summary>
+    Public ValorDR As Decimal
+    
+    Public ValorDROtrMnda As Decimal
+    
+    <System.Xml.Serialization.XmlIgnoreAttribute()>  _
+    Public ValorDROtrMndaSpecified As Boolean
+    
+    Public IndExeDR As DTEDefTypeDocumentoDscRcgGlobalIndExeDR
+    
+    <System.Xml.Serialization.XmlIgnoreAttribute()>  _
+    Public IndExeDRSpecified As Boolean
+End Class
+
+''' <summary>
+''' Reference to another document. FolioRef and RUTOtr are omitted when Nothing.
+''' </summary>
+<System.CodeDom.Compiler.GeneratedCodeAttribute("xsd", "4.0.30319.1"),  _
+ System.SerializableAttribute(),  _
+ System.Diagnostics.DebuggerStepThroughAttribute(),  _
+ System.ComponentModel.DesignerCategoryAttribute("code"),  _
+ System.Xml.Serialization.XmlTypeAttribute(AnonymousType:=true, [Namespace]:="http://www.sii.cl/SiiDte")>  _
+Public Class DTEDefTypeDocumentoReferencia
+    
+    <System.Xml.Serialization.XmlElementAttribute(DataType:="positiveInteger")>  _
+    Public NroLinRef As String
+    
+    Public TpoDocRef As String
+    
+    Public IndGlobal As DTEDefTypeDocumentoReferenciaIndGlobal
+    
+    <System.Xml.Serialization.XmlIgnoreAttribute()>  _
+    Public IndGlobalSpecified As Boolean
+    
+    Public FolioRef As String
+    
+    Public RUTOtr As String
+    
+    ''' <summary>
+    ''' FchRef has no Specified flag, so it is always written. Left unset, it serializes as the
+    ''' minimum Date value.
+    ''' </summary>
+    <System.Xml.Serialization.XmlElementAttribute(DataType:="date")>  _
+    Public FchRef As Date
+    
+    ''' <summary>
+    ''' CodRef needs CodRefSpecified set to True to appear.
+    ''' </summary>
+    Public CodRef As DTEDefTypeDocumentoReferenciaCodRef
+    
+    <System.Xml.Serialization.XmlIgnoreAttribute()>  _
+    Public CodRefSpecified As Boolean
+    
+    Public RazonRef As String
+End Class
+
 <GeneratedCode("xsd", "4.0.30319.1"), _
 Serializable(), _
 DebuggerStepThrough(), _

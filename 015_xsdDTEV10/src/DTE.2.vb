@@ -1128,3 +1128,126 @@ Public Class DTEDefTypeLiquidacionTEDDDCAF
         Me.version = "1.0"
     End Sub
 End Class
+
+<System.SerializableAttribute(),  _
+ System.CodeDom.Compiler.GeneratedCodeAttribute("xsd", "4.0.30319.1"),  _
+ System.Xml.Serialization.XmlTypeAttribute(AnonymousType:=true, [Namespace]:="http://www.sii.cl/SiiDte"),  _
+ System.ComponentModel.DesignerCategoryAttribute("code"),  _
+ System.Diagnostics.DebuggerStepThroughAttribute()>  _
+Public Class DTEDefTypeLiquidacionTEDDDCAFDA
+
+    Public RE As String
+
+    Public RS As String
+
+    Public TD As LIQType
+
+    Public RNG As DTEDefTypeLiquidacionTEDDDCAFDARNG
+
+    <System.Xml.Serialization.XmlElementAttribute(DataType:="date")>
+    Public FA As Date
+
+    ''' <summary>
+    ''' The runtime type picks the element name: a DTEDefTypeLiquidacionTEDDDCAFDADSAPK object
+    ''' writes DSAPK and a DTEDefTypeLiquidacionTEDDDCAFDARSAPK object writes RSAPK. Any other type
+    ''' fails at serialization.
+    ''' </summary>
+    <System.Xml.Serialization.XmlElementAttribute("DSAPK", GetType(DTEDefTypeLiquidacionTEDDDCAFDADSAPK)),  _
+     System.Xml.Serialization.XmlElementAttribute("RSAPK", GetType(DTEDefTypeLiquidacionTEDDDCAFDARSAPK))>
+    Public Item As Object
+
+    ''' <summary>
+    ''' A Long field is always written, so leaving it unset emits 0.
+    ''' </summary>
+    Public IDK As Long
+End Class
+
+<System.SerializableAttribute(),  _
+ System.CodeDom.Compiler.GeneratedCodeAttribute("xsd", "4.0.30319.1"),  _
+ System.Xml.Serialization.XmlTypeAttribute(AnonymousType:=true, [Namespace]:="http://www.sii.cl/SiiDte"),  _
+ System.ComponentModel.DesignerCategoryAttribute("code"),  _
+ System.Diagnostics.DebuggerStepThroughAttribute()>  _
+Public Class DTEDefTypeLiquidacionTEDDDCAFDARNG
+    
+    ''' <summary>
+    ''' Both values are positiveInteger strings, so "0" or an empty string does not meet the schema.
+    ''' </summary>
+    <System.Xml.Serialization.XmlElementAttribute(DataType:="positiveInteger")>  _
+    Public D As String
+    
+    <System.Xml.Serialization.XmlElementAttribute(DataType:="positiveInteger")>  _
+    Public H As String
+End Class
+
+<System.SerializableAttribute(),  _
+ System.CodeDom.Compiler.GeneratedCodeAttribute("xsd", "4.0.30319.1"),  _
+ System.Xml.Serialization.XmlTypeAttribute(AnonymousType:=true, [Namespace]:="http://www.sii.cl/SiiDte"),  _
+ System.ComponentModel.DesignerCategoryAttribute("code"),  _
+ System.Diagnostics.DebuggerStepThroughAttribute()>  _
+Public Class DTEDefTypeLiquidacionTEDDDCAFDADSAPK
+    
+    <System.Xml.Serialization.XmlElementAttribute(DataType:="base64Binary")>  _
+    Public P() As Byte
+    
+    <System.Xml.Serialization.XmlElementAttribute(DataType:="base64Binary")>  _
+    Public Q() As Byte
+    
+    <System.Xml.Serialization.XmlElementAttribute(DataType:="base64Binary")>  _
+    Public G() As Byte
+    
+    <System.Xml.Serialization.XmlElementAttribute(DataType:="base64Binary")>  _
+    Public Y() As Byte
+End Class
+
+<System.SerializableAttribute(),  _
+ System.CodeDom.Compiler.GeneratedCodeAttribute("xsd", "4.0.30319.1"),  _
+ System.Xml.Serialization.XmlTypeAttribute(AnonymousType:=true, [Namespace]:="http://www.sii.cl/SiiDte"),  _
+ System.ComponentModel.DesignerCategoryAttribute("code"),  _
+ System.Diagnostics.DebuggerStepThroughAttribute()>  _
+Public Class DTEDefTypeLiquidacionTEDDDCAFDARSAPK
+    
+    <System.Xml.Serialization.XmlElementAttribute(DataType:="base64Binary")>  _
+    Public M() As Byte
+    
+    <System.Xml.Serialization.XmlElementAttribute(DataType:="base64Binary")>  _
+    Public E() As Byte
+End Class
+
+<System.SerializableAttribute(),  _
+ System.CodeDom.Compiler.GeneratedCodeAttribute("xsd", "4.0.30319.1"),  _
+ System.Xml.Serialization.XmlTypeAttribute(AnonymousType:=true, [Namespace]:="http://www.sii.cl/SiiDte"),  _
+ System.ComponentModel.DesignerCategoryAttribute("code"),  _
+ System.Diagnostics.DebuggerStepThroughAttribute()>  _
+Public Class DTEDefTypeLiquidacionTEDDDCAFFRMA
+    
+    ''' <summary>
+    ''' Written as an attribute on every serialization; because of the initializer, an unset field
+    ''' still reads SHA1withRSA.
+    ''' </summary>
+    <System.Xml.Serialization.XmlAttributeAttribute()>  _
+    Public algoritmo As String = "SHA1withRSA"
+    
+    ''' <summary>
+    ''' XmlText puts the base64 of these bytes directly as the element's content, beside the
+    ''' algoritmo attribute, rather than in a child element.
+    ''' </summary>
+    <System.Xml.Serialization.XmlTextAttribute(DataType:="base64Binary")>  _
+    Public Value() As Byte
+End Class
+
+<System.SerializableAttribute(),  _
+ System.CodeDom.Compiler.GeneratedCodeAttribute("xsd", "4.0.30319.1"),  _
+ System.Xml.Serialization.XmlTypeAttribute(AnonymousType:=true, [Namespace]:="http://www.sii.cl/SiiDte"),  _
+ System.ComponentModel.DesignerCategoryAttribute("code"),  _
+ System.Diagnostics.DebuggerStepThroughAttribute()>  _
+Public Class DTEDefTypeLiquidacionTEDFRMT
+    
+    ''' <summary>
+    ''' An enum attribute is always written; an unset field holds the enum's zero value.
+    ''' </summary>
+    <System.Xml.Serialization.XmlAttributeAttribute()>  _
+    Public algoritmo As DTEDefTypeLiquidacionTEDFRMTAlgoritmo
+    
+    <System.Xml.Serialization.XmlTextAttribute(DataType:="base64Binary")>  _
+    Public Value() As Byte
+End Class

@@ -364,3 +364,100 @@ Partial Public Class SignatureTypeKeyInfoKeyValue
      System.Xml.Serialization.XmlElementAttribute("RSAKeyValue", GetType(SignatureTypeKeyInfoKeyValueRSAKeyValue))>  _
     Public Item As Object
 End Class
+
+<System.CodeDom.Compiler.GeneratedCodeAttribute("xsd", "4.0.30319.1"),  _
+ System.SerializableAttribute(),  _
+ System.Diagnostics.DebuggerStepThroughAttribute(),  _
+ System.ComponentModel.DesignerCategoryAttribute("code"),  _
+ System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://www.w3.org/2000/09/xmldsig#"),  _
+ System.Xml.Serialization.XmlRootAttribute("Signature", [Namespace]:="http://www.w3.org/2000/09/xmldsig#", IsNullable:=false)>  _
+Public Class SignatureType
+    
+    Private signedInfoField As SignatureTypeSignedInfo
+    
+    Private signatureValueField As Byte()
+    
+    Private keyInfoField As SignatureTypeKeyInfo
+    
+    Public Property SignedInfo() As SignatureTypeSignedInfo
+        Get
+            Return Me.signedInfoField
+        End Get
+        Set
+            Me.signedInfoField = value
+        End Set
+    End Property
+    
+    ''' <summary>
+    ''' Holds the raw signature bytes. The serializer does the base64 encoding and decoding, so
+    ''' already-encoded text must not be stored here.
+    ''' </summary>
+    <System.Xml.Serialization.XmlElementAttribute(DataType:="base64Binary")>  _
+    Public Property SignatureValue() As Byte()
+        Get
+            Return Me.signatureValueField
+        End Get
+        Set
+            Me.signatureValueField = value
+        End Set
+    End Property
+    
+    Public Property KeyInfo() As SignatureTypeKeyInfo
+        Get
+            Return Me.keyInfoField
+        End Get
+        Set
+            Me.keyInfoField = value
+        End Set
+    End Property
+    
+End Class
+
+<System.CodeDom.Compiler.GeneratedCodeAttribute("xsd", "4.0.30319.1"),  _
+ System.SerializableAttribute(),  _
+ System.Diagnostics.DebuggerStepThroughAttribute(),  _
+ System.ComponentModel.DesignerCategoryAttribute("code"),  _
+ System.Xml.Serialization.XmlTypeAttribute(AnonymousType:=true, [Namespace]:="http://www.w3.org/2000/09/xmldsig#")>  _
+Public Class SignatureTypeSignedInfoReferenceTransforms
+    
+    Private transformField As SignatureTypeSignedInfoReferenceTransformsTransform
+    
+    Public Property Transform() As SignatureTypeSignedInfoReferenceTransformsTransform
+        Get
+            Return Me.transformField
+        End Get
+        Set
+            Me.transformField = value
+        End Set
+    End Property
+    
+End Class
+
+<System.Diagnostics.DebuggerStepThroughAttribute(),  _
+ System.CodeDom.Compiler.GeneratedCodeAttribute("xsd", "4.0.30319.1"),  _
+ System.ComponentModel.DesignerCategoryAttribute("code"),  _
+ System.SerializableAttribute(),  _
+ System.Xml.Serialization.XmlTypeAttribute(AnonymousType:=true, [Namespace]:="http://www.w3.org/2000/09/xmldsig#")>  _
+Public Class SignatureTypeSignedInfoReferenceTransformsTransform
+
+    ''' <summary>
+    ''' Has no default, unlike the other Algorithm fields, and Nothing leaves the attribute out.
+    ''' </summary>
+    <System.Xml.Serialization.XmlAttributeAttribute(DataType:="anyURI")>  _
+    Public Algorithm As String
+End Class
+
+''' <summary>
+''' The XML text is the full algorithm URI, and the member names are that URI with its
+''' punctuation removed. This list sits in the W3C XML signature namespace, not the tax
+''' authority's. A signature naming any other algorithm cannot be deserialized into this type.
+''' </summary>
+<Global.System.CodeDom.Compiler.GeneratedCodeAttribute("xsd", "4.0.30319.1"),  _
+ Global.System.SerializableAttribute(),  _
+ Global.System.Xml.Serialization.XmlTypeAttribute(AnonymousType:=true, [Namespace]:="http://www.w3.org/2000/09/xmldsig#")>  _
+Public Enum SignatureTypeSignedInfoSignatureMethodAlgorithm
+    <Global.System.Xml.Serialization.XmlEnumAttribute("http://www.w3.org/2000/09/xmldsig#rsa-sha1")>  _
+    httpwwww3org200009xmldsigrsasha1
+    <Global.System.Xml.Serialization.XmlEnumAttribute("http://www.w3.org/2000/09/xmldsig#dsa-sha1")>  _
+    httpwwww3org200009xmldsigdsasha1
+End Enum

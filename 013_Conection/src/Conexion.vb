@@ -44,13 +44,16 @@ Public Class Conexion
         Return conn
     End Function
 
-    Public Sub CerrarConexion(ByVal conn As OleDbConnection)
+    ' True when the connection ends up closed (or there was none).
+    Public Function CerrarConexion(ByVal conn As OleDbConnection) As Boolean
         Try
             If conn IsNot Nothing AndAlso conn.State <> ConnectionState.Closed Then conn.Close()
+            Return True
         Catch ex As Exception
             _Error = ex.Message
+            Return False
         End Try
-    End Sub
+    End Function
 
     ''' <summary>
     ''' Runs a stored procedure: its name, then its arguments as the callers write them

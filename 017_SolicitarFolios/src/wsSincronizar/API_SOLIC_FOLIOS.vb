@@ -81,6 +81,7 @@ Partial Public Class SincronizadorDTE
     End Property
 End Class
 
+#If False Then ' repeat of 020_BelteVel/src/wsSincronizar/Reference.2.vb, built once in wsSincronizar/wsSincronizar.vbproj
 <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.8.3752.0"),  _
  System.Diagnostics.DebuggerStepThroughAttribute(),  _
  System.ComponentModel.DesignerCategoryAttribute("code")>  _
@@ -268,4 +269,5 @@ Public Delegate Sub Validar_Licencia_ProductoCompletedEventHandler(ByVal sender 
 <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.8.3752.0")>  _
 Public Delegate Sub Agregar_Licencia_TerminalCompletedEventHandler(ByVal sender As Object, ByVal e As Agregar_Licencia_TerminalCompletedEventArgs)
     
+#End If
 End Namespace

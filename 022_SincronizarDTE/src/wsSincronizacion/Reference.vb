@@ -3,7 +3,8 @@ Imports System.Web.Services
 Imports System.Web.Services.Protocols
 Imports System.Xml.Serialization
 
-Namespace wsSincronizacion
+Namespace wsSincronizar
+#If False Then ' repeats of 020_BelteVel/src/wsSincronizar/Reference.vb and 021_DalbeLio/src/wsSincronizar/SincronizarFolios.vb, built once in wsSincronizar/wsSincronizar.vbproj
 
     <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.8.3752.0"),  _
      System.Diagnostics.DebuggerStepThroughAttribute(),  _
@@ -460,6 +461,7 @@ Namespace wsSincronizacion
             End Set
         End Property
     End Class
+#End If
 
     ''' <summary>
     ''' Returned by both Validar_Licencia_Producto and Agregar_Licencia_Terminal. A missing Estatus

@@ -5,6 +5,7 @@ Imports System.Xml.Serialization
 
 ''' <summary>
 ''' Document type codes of the SII (TipoDTE). The member name is Item and the code, so [Enum].Parse("Item" & code) finds it.
+''' The members run in the order of DOCType, 39 and 41 last, so CInt of a member names the same DOCType member.
 ''' </summary>
 <System.CodeDom.Compiler.GeneratedCodeAttribute("xsd", "4.0.30319.1"),  _
  System.SerializableAttribute(),  _
@@ -16,12 +17,6 @@ Public Enum DTEType
     
     <System.Xml.Serialization.XmlEnumAttribute("34")>  _
     Item34
-    
-    <System.Xml.Serialization.XmlEnumAttribute("39")>  _
-    Item39
-    
-    <System.Xml.Serialization.XmlEnumAttribute("41")>  _
-    Item41
     
     <System.Xml.Serialization.XmlEnumAttribute("43")>  _
     Item43
@@ -46,6 +41,12 @@ Public Enum DTEType
     
     <System.Xml.Serialization.XmlEnumAttribute("112")>  _
     Item112
+    
+    <System.Xml.Serialization.XmlEnumAttribute("39")>  _
+    Item39
+    
+    <System.Xml.Serialization.XmlEnumAttribute("41")>  _
+    Item41
 End Enum
 
 ''' <summary>

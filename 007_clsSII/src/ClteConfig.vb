@@ -187,6 +187,18 @@ Public Class ClteConfig
 
     End Sub
 
+    ''' <summary>
+    ''' Writes the settings where the constructor reads them: the XML of ConfigServices, encrypted
+    ''' with Criptografia, in ClteConfigServices.bin beside the program.
+    ''' </summary>
+    Public Sub Grabar_ConfigServices()
+        Dim Encriptar As New clsValviria.Criptografia
+        Encriptar.Dato_DesEncriptado = SerializeObjeto(Of ClteConfigServices)(_CnfgServ)
+        Using xSerX As New StreamWriter(Application.StartupPath & "\ClteConfigServices.bin", False)
+            xSerX.Write(Encriptar.Dato_Encriptado)
+        End Using
+    End Sub
+
 End Class
 
 

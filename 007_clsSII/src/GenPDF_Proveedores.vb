@@ -61,7 +61,7 @@ Public Class GenPDF_Proveedores
         For Each _clsDocumentoDTE In _clsEnvioDTE_v10.SetDTE.DTE
             ' Enum.Parse ignores case here and throws ArgumentException when no member "Item" plus
             ' the type number exists.
-            If _clsDocumentoDTE.Item.Encabezado.IdDoc.TipoDTE = DirectCast([Enum].Parse(GetType(xsdEnvioDTE_v10.DTEType), "Item" & _TipoDoc, True), xsdEnvioDTE_v10.DTEType) Then
+            If _clsDocumentoDTE.Item.Encabezado.IdDoc.TipoDTE = DirectCast([Enum].Parse(GetType(xsdDTE_V10.DTEType), "Item" & _TipoDoc, True), xsdDTE_V10.DTEType) Then
                 If _clsDocumentoDTE.Item.Encabezado.IdDoc.Folio = _NroDoc Then
                     GeneraPDF(_clsDocumentoDTE, _PDF, _clsEnvioDTE_v10.SetDTE.Caratula.NroResol, Format(_clsEnvioDTE_v10.SetDTE.Caratula.FchResol, "dd/MM/yyyy"))
                 End If
@@ -74,10 +74,10 @@ Public Class GenPDF_Proveedores
     ''' The resolution number and date appear in the stamp caption; called directly without them,
     ''' the caption shows 0 and an empty date.
     ''' </summary>
-    Public Sub GeneraPDF(ByVal _clsDocumentoDTE As xsdEnvioDTE_v10.DTEDefType, ByRef PDFArray As Byte(), Optional ByVal NroResolucion As Integer = 0, Optional ByVal FechaResolucion As String = "")
+    Public Sub GeneraPDF(ByVal _clsDocumentoDTE As xsdDTE_V10.DTEDefType, ByRef PDFArray As Byte(), Optional ByVal NroResolucion As Integer = 0, Optional ByVal FechaResolucion As String = "")
 
         'ELEMENTOS PARA EL TIMBRE
-        Dim S_TIMBRE As String = Serializar.SerializeObjeto(Of xsdEnvioDTE_v10.DTEDefType)(_clsDocumentoDTE)
+        Dim S_TIMBRE As String = Serializar.SerializeObjeto(Of xsdDTE_V10.DTEDefType)(_clsDocumentoDTE)
         Dim _arialFont As BaseFont
         Dim _CourierFont As BaseFont
         Dim _CourierBoldFont As BaseFont
@@ -189,7 +189,7 @@ Public Class GenPDF_Proveedores
         End If
 
         'CUADRO EMISOR
-        Dim _Font = New Font(Font.FontFamily.HELVETICA, 10, Font.NORMAL)
+        Dim _Font = New Font(Font.HELVETICA, 10, Font.NORMAL)
 
         Dim _TextoDocumento As New iTextSharp.text.pdf.ColumnText(_cb)
 
@@ -341,7 +341,7 @@ Public Class GenPDF_Proveedores
         '###########################################################################################################################################
         '-----CUADRO REFERENCIAS-------------------
 
-        _PdfFont6 = New Font(Font.FontFamily.HELVETICA, 6, Font.NORMAL)
+        _PdfFont6 = New Font(Font.HELVETICA, 6, Font.NORMAL)
 
         ' The relative widths 29, 16, 13.5 and 41.5 add up to 100, so on 566 points the columns
         ' are about 164.1, 90.6, 76.4 and 234.9 points wide.
@@ -389,12 +389,12 @@ Public Class GenPDF_Proveedores
         ' Sixteen carriage returns at 7.7 points act as a vertical spacer, so the reference table
         ' is placed by flow rather than by coordinates. Changing the count or the font size moves
         ' every table below it.
-        _DocPDF.Add(New Paragraph(New String(ControlChars.Cr, 16), New iTextSharp.text.Font(Font.FontFamily.HELVETICA, 7.7)))
+        _DocPDF.Add(New Paragraph(New String(ControlChars.Cr, 16), New iTextSharp.text.Font(Font.HELVETICA, 7.7)))
         _DocPDF.Add(_PdfCeldas)
         '####################### FIN CUADRO REFERENCIAS ############################################################
 
         '------------CUADRO DETALLE -------   
-        _DocPDF.Add(New Paragraph(New String(ControlChars.Cr, 1), New iTextSharp.text.Font(Font.FontFamily.HELVETICA, 2)))
+        _DocPDF.Add(New Paragraph(New String(ControlChars.Cr, 1), New iTextSharp.text.Font(Font.HELVETICA, 2)))
         'Datos Detalle
         _PdfCeldas = New PdfPTable(7)
         _PdfCeldas.LockedWidth = True
@@ -408,7 +408,7 @@ Public Class GenPDF_Proveedores
         Detalle_4 = 0
         NetoAfecto = 0
         Mnt_Impuesto = 0
-        _PdfFonth8 = New Font(Font.FontFamily.HELVETICA, 6.4, Font.BOLD)
+        _PdfFonth8 = New Font(Font.HELVETICA, 6.4, Font.BOLD)
         _CellPDF = New PdfPCell(New Phrase("", _PdfFonth8))
         _CellPDF.HorizontalAlignment = 1
         _CellPDF.BorderColor = iTextSharp.text.BaseColor.RED
@@ -573,8 +573,8 @@ Public Class GenPDF_Proveedores
                     ' Discount entries go to PorcDR. Percentage discounts apply to the NetoAfecto
                     ' sum when IndExeDR is 1, otherwise to Mnt_Impuesto. Amount discounts add
                     ' ValorDR directly.
-                    If _clsDocumentoDTE.Item.DscRcgGlobal(Fct).TpoMov = xsdEnvioDTE_v10.DTEDefTypeDocumentoDscRcgGlobalTpoMov.D Then
-                        If _clsDocumentoDTE.Item.DscRcgGlobal(Fct).TpoValor = xsdEnvioDTE_v10.DineroPorcentajeType.Item Then
+                    If _clsDocumentoDTE.Item.DscRcgGlobal(Fct).TpoMov = xsdDTE_V10.DTEDefTypeDocumentoDscRcgGlobalTpoMov.D Then
+                        If _clsDocumentoDTE.Item.DscRcgGlobal(Fct).TpoValor = xsdDTE_V10.DineroPorcentajeType.Item Then
                             If _clsDocumentoDTE.Item.DscRcgGlobal(Fct).IndExeDR = 1 Then
                                 ' Math.Round on a Decimal rounds half to even. For example, a 10
                                 ' percent discount on 12,345 gives 1,234.5, which is added as

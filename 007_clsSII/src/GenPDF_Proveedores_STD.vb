@@ -66,13 +66,13 @@ Public Class GenPDF_Proveedores_STD
     Public Sub Buscar_Documento(ByVal strEnvio As String, ByVal _TipoDoc As Integer, ByVal _NroDoc As Integer, ByRef _PDF As Byte())
         Dim _clsEnvio As New xsdEnvioDTE_v10.EnvioDTE
         _clsEnvio = clsSII.Serializar.DesSerializeObjeto(Of xsdEnvioDTE_v10.EnvioDTE)(strEnvio)
-        Dim _clsDTE As xsdEnvioDTE_v10.DTEDefType
+        Dim _clsDTE As xsdDTE_V10.DTEDefType
 
 
         For Each _clsDTE In _clsEnvio.SetDTE.DTE
             ' Document types are enum members named "Item" plus the code, so 33 becomes Item33.
             ' Enum.Parse raises ArgumentException for a code that has no such member.
-            If _clsDTE.Item.Encabezado.IdDoc.TipoDTE = CType([Enum].Parse(GetType(xsdEnvioDTE_v10.DTEType), "Item" & _TipoDoc, True), xsdEnvioDTE_v10.DTEType) Then
+            If _clsDTE.Item.Encabezado.IdDoc.TipoDTE = CType([Enum].Parse(GetType(xsdDTE_V10.DTEType), "Item" & _TipoDoc, True), xsdDTE_V10.DTEType) Then
                 ' Every DTE with this type and folio is rendered. When several match, _PDF holds
                 ' the last one. When none match, _PDF keeps whatever the caller passed in.
                 If _clsDTE.Item.Encabezado.IdDoc.Folio = _NroDoc Then
@@ -87,10 +87,10 @@ Public Class GenPDF_Proveedores_STD
     ''' <summary>
     ''' Draws everything on a single page. With the defaults, the stamp caption reads "Res. 0 de ".
     ''' </summary>
-    Public Sub GeneraPDF(ByVal _clsDocumentoDTE As xsdEnvioDTE_v10.DTEDefType, ByRef PDFArray As Byte(), Optional ByVal NroResolucion As Integer = 0, Optional ByVal FechaResolucion As String = "")
+    Public Sub GeneraPDF(ByVal _clsDocumentoDTE As xsdDTE_V10.DTEDefType, ByRef PDFArray As Byte(), Optional ByVal NroResolucion As Integer = 0, Optional ByVal FechaResolucion As String = "")
         ' The document is serialized back to XML so that the TED element can be cut out for the
         ' barcode.
-        Dim strStream As String = clsSII.Serializar.SerializeObjeto(Of xsdEnvioDTE_v10.DTEDefType)(_clsDocumentoDTE)
+        Dim strStream As String = clsSII.Serializar.SerializeObjeto(Of xsdDTE_V10.DTEDefType)(_clsDocumentoDTE)
         Dim BASE_FONT, BASE_FONT_B, F_ARIAL, BASE_FONT_I, BASE_FONT_C As BaseFont
         Dim iDoc As New Document
         Dim msReport As New MemoryStream
@@ -181,14 +181,14 @@ Public Class GenPDF_Proveedores_STD
         If _clsDocumentoDTE.Item.Encabezado.Emisor.CiudadOrigen <> Nothing Then Detalle &= ", " & _clsDocumentoDTE.Item.Encabezado.Emisor.CiudadOrigen
 
 
-        Dim FuentePDF8L As New Font(Font.FontFamily.HELVETICA, 7, Font.NORMAL)
-        Dim FuentePDF6 As New Font(Font.FontFamily.HELVETICA, 6, Font.NORMAL)
+        Dim FuentePDF8L As New Font(Font.HELVETICA, 7, Font.NORMAL)
+        Dim FuentePDF6 As New Font(Font.HELVETICA, 6, Font.NORMAL)
         Dim myPAragraph, w_msg As String
         Dim colTexto As New ColumnText(cb)
         ' Paragraphs of carriage returns act as vertical spacers. Two blank lines here push the
         ' issuer text down.
-        colTexto.AddText(New iTextSharp.text.Paragraph(New String(Chr(13), 2), New Font(Font.FontFamily.HELVETICA, 8)))
-        colTexto.AddText(New iTextSharp.text.Paragraph(Detalle, New Font(Font.FontFamily.HELVETICA, 8)))
+        colTexto.AddText(New iTextSharp.text.Paragraph(New String(Chr(13), 2), New Font(Font.HELVETICA, 8)))
+        colTexto.AddText(New iTextSharp.text.Paragraph(Detalle, New Font(Font.HELVETICA, 8)))
         Dim iGoodPPT As Integer = 0
         Dim index As Integer = 0
         Do Until iGoodPPT = ColumnText.NO_MORE_TEXT
@@ -232,10 +232,10 @@ Public Class GenPDF_Proveedores_STD
 
 
         colTexto = New ColumnText(cb)
-        colTexto.AddElement(New iTextSharp.text.Paragraph(New String(Chr(13), 10), New Font(Font.FontFamily.HELVETICA, 8)))
+        colTexto.AddElement(New iTextSharp.text.Paragraph(New String(Chr(13), 10), New Font(Font.HELVETICA, 8)))
 
         Dim _SFolios As Font
-        _SFolios = New Font(Font.FontFamily.HELVETICA, 11, Font.BOLD)
+        _SFolios = New Font(Font.HELVETICA, 11, Font.BOLD)
         Dim Folios As PdfPTable = New PdfPTable(2)
         Folios.LockedWidth = True
         Folios.TotalWidth = 210
@@ -260,7 +260,7 @@ Public Class GenPDF_Proveedores_STD
         End If
 
         colTexto.AddElement(Folios)
-        colTexto.AddElement(New iTextSharp.text.Paragraph(New String(Chr(13), 2), New Font(Font.FontFamily.HELVETICA, 8)))
+        colTexto.AddElement(New iTextSharp.text.Paragraph(New String(Chr(13), 2), New Font(Font.HELVETICA, 8)))
 
         Dim pdfTemp2 As iTextSharp.text.pdf.PdfPTable
 
@@ -410,7 +410,7 @@ Public Class GenPDF_Proveedores_STD
         colTexto = New ColumnText(cb)
         ' Twenty-nine blank lines push the references table below the header areas of the
         ' template.
-        colTexto.AddElement(New iTextSharp.text.Paragraph(New String(Chr(13), 29), New Font(Font.FontFamily.HELVETICA, 8)))
+        colTexto.AddElement(New iTextSharp.text.Paragraph(New String(Chr(13), 29), New Font(Font.HELVETICA, 8)))
         colTexto.AddElement(pdfTemp3)
 
         iGoodPPT = 0
@@ -436,7 +436,7 @@ Public Class GenPDF_Proveedores_STD
         Dim otros As Decimal = 0
         Dim Exento As Decimal = 0
         Dim grabado As Decimal = 0
-        FuentePDF8L = New Font(Font.FontFamily.HELVETICA, 6.4, Font.NORMAL)
+        FuentePDF8L = New Font(Font.HELVETICA, 6.4, Font.NORMAL)
 
         For x_folio = 0 To _clsDocumentoDTE.Item.Detalle.Length - 1
             If Not _clsDocumentoDTE.Item.Detalle(x_folio).QtyItem Is Nothing Then
@@ -541,7 +541,7 @@ Public Class GenPDF_Proveedores_STD
         colTexto = New ColumnText(cb)
         ' Ten blank lines at 8 pt push the item table down to where the template's detail area
         ' begins.
-        colTexto.AddElement(New iTextSharp.text.Paragraph(New String(Chr(13), 10), New Font(Font.FontFamily.HELVETICA, 8)))
+        colTexto.AddElement(New iTextSharp.text.Paragraph(New String(Chr(13), 10), New Font(Font.HELVETICA, 8)))
         colTexto.AddElement(pdfTemp4)
 
 
@@ -562,9 +562,9 @@ Public Class GenPDF_Proveedores_STD
             If Not IsNothing(_clsDocumentoDTE.Item.DscRcgGlobal) Then
                 For i = 0 To _clsDocumentoDTE.Item.DscRcgGlobal.Length - 1
 
-                    If _clsDocumentoDTE.Item.DscRcgGlobal(i).TpoMov = xsdEnvioDTE_v10.DTEDefTypeDocumentoDscRcgGlobalTpoMov.D Then
+                    If _clsDocumentoDTE.Item.DscRcgGlobal(i).TpoMov = xsdDTE_V10.DTEDefTypeDocumentoDscRcgGlobalTpoMov.D Then
 
-                        If _clsDocumentoDTE.Item.DscRcgGlobal(i).TpoValor = xsdEnvioDTE_v10.DineroPorcentajeType.Item Then
+                        If _clsDocumentoDTE.Item.DscRcgGlobal(i).TpoValor = xsdDTE_V10.DineroPorcentajeType.Item Then
 
                             If _clsDocumentoDTE.Item.DscRcgGlobal(i).IndExeDR = 1 Then
                                 ' A percentage discount applies to the exempt sum or the taxed

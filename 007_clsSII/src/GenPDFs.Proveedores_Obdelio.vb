@@ -71,10 +71,10 @@ Public Class GenPDF_Proveedores_Obdelio
 
         xEnvio = DesSerializeObjeto(Of xsdEnvioDTE_v10.EnvioDTE)(strEnvio)
 
-        For Each DocEnvio As xsdEnvioDTE_v10.DTEDefType In xEnvio.SetDTE.DTE
+        For Each DocEnvio As xsdDTE_V10.DTEDefType In xEnvio.SetDTE.DTE
             ' "Item" & 33 gives "Item33", which is parsed ignoring case. A code with no matching
             ' member makes Enum.Parse raise ArgumentException.
-            If DocEnvio.Item.Encabezado.IdDoc.TipoDTE = CType([Enum].Parse(GetType(xsdEnvioDTE_v10.DTEType), "Item" & _TipoDoc, True), xsdEnvioDTE_v10.DTEType) Then
+            If DocEnvio.Item.Encabezado.IdDoc.TipoDTE = CType([Enum].Parse(GetType(xsdDTE_V10.DTEType), "Item" & _TipoDoc, True), xsdDTE_V10.DTEType) Then
                 If DocEnvio.Item.Encabezado.IdDoc.Folio = _NroDoc Then
                     ' The resolution number and date come from the envelope cover, with the date
                     ' printed as dd/MM/yyyy.
@@ -88,8 +88,8 @@ Public Class GenPDF_Proveedores_Obdelio
     ''' Renders one document over page 1 of the template and returns the PDF bytes in PDFArray. All
     ''' content is placed on a single page.
     ''' </summary>
-    Public Sub GeneraPDF(ByVal _clsDocumentoDTE As xsdEnvioDTE_v10.DTEDefType, ByRef PDFArray() As Byte, Optional NroResolucion As Integer = 0, Optional FechaResolucion As String = "")
-        Dim strDTE As String = Serializar.SerializeObjeto(Of xsdEnvioDTE_v10.DTEDefType)(_clsDocumentoDTE)
+    Public Sub GeneraPDF(ByVal _clsDocumentoDTE As xsdDTE_V10.DTEDefType, ByRef PDFArray() As Byte, Optional NroResolucion As Integer = 0, Optional FechaResolucion As String = "")
+        Dim strDTE As String = Serializar.SerializeObjeto(Of xsdDTE_V10.DTEDefType)(_clsDocumentoDTE)
         Dim TBF10 As BaseFont
         Dim TBF12 As BaseFont
         Dim TBF14 As BaseFont
@@ -181,15 +181,15 @@ Public Class GenPDF_Proveedores_Obdelio
         If _clsDocumentoDTE.Item.Encabezado.Emisor.CmnaOrigen <> Nothing Then sOrig &= ", " & _clsDocumentoDTE.Item.Encabezado.Emisor.CmnaOrigen
         If _clsDocumentoDTE.Item.Encabezado.Emisor.CiudadOrigen <> Nothing Then sOrig &= ", " & _clsDocumentoDTE.Item.Encabezado.Emisor.CiudadOrigen
 
-        fmtNormal = New Font(Font.FontFamily.HELVETICA, 7, Font.NORMAL)
-        fmtNormal8 = New Font(Font.FontFamily.HELVETICA, 6, Font.NORMAL)
+        fmtNormal = New Font(Font.HELVETICA, 7, Font.NORMAL)
+        fmtNormal8 = New Font(Font.HELVETICA, 6, Font.NORMAL)
 
         'Cotabilizador con los datos generales
         '-------------------------------------------
         objColText = New ColumnText(cb11)
         ' Two blank lines lower the issuer block from the top of the page.
-        objColText.AddText(New Paragraph(New String(vbCr, 2), New Font(Font.FontFamily.HELVETICA, 8)))
-        objColText.AddText(New Paragraph(sOrig, New Font(Font.FontFamily.HELVETICA, 8)))
+        objColText.AddText(New Paragraph(New String(vbCr, 2), New Font(Font.HELVETICA, 8)))
+        objColText.AddText(New Paragraph(sOrig, New Font(Font.HELVETICA, 8)))
         k = 0
         Dim RET As Integer = 0
         ' Go is repeated until every element is written. Each pass uses the same rectangle, x 25
@@ -223,9 +223,9 @@ Public Class GenPDF_Proveedores_Obdelio
         objColText = New ColumnText(cb11)
         ' The column starts at the page height, so these ten blank lines push the tables down from
         ' the top.
-        objColText.AddElement(New Paragraph(New String(vbCr, 10), New Font(Font.FontFamily.HELVETICA, 8)))
+        objColText.AddElement(New Paragraph(New String(vbCr, 10), New Font(Font.HELVETICA, 8)))
 
-        Dim fuente As Font = New Font(Font.FontFamily.HELVETICA, 11, 1)
+        Dim fuente As Font = New Font(Font.HELVETICA, 11, 1)
 
         Dim tDespacho As New PdfPTable(2)
         tDespacho.LockedWidth = True
@@ -240,14 +240,14 @@ Public Class GenPDF_Proveedores_Obdelio
             tDespacho.AddCell(Pone_Celda("Folio Obdelio :", fuente, Element.ALIGN_RIGHT))
             tDespacho.AddCell(Pone_Celda(_folioObdelio, fuente, Element.ALIGN_LEFT))
         Else
-            objColText.AddElement(New Paragraph(New String(vbCr, 1), New Font(Font.FontFamily.HELVETICA, 8)))
+            objColText.AddElement(New Paragraph(New String(vbCr, 1), New Font(Font.HELVETICA, 8)))
         End If
 
         If (_codigoProveedor <> "") Then
             tDespacho.AddCell(Pone_Celda("Codigo Proveedor :", fuente, Element.ALIGN_RIGHT))
             tDespacho.AddCell(Pone_Celda(_codigoProveedor, fuente, Element.ALIGN_LEFT))
         Else
-            objColText.AddElement(New Paragraph(New String(vbCr, 1), New Font(Font.FontFamily.HELVETICA, 8)))
+            objColText.AddElement(New Paragraph(New String(vbCr, 1), New Font(Font.HELVETICA, 8)))
         End If
 
         If (_f_recepcion <> "") Then
@@ -256,11 +256,11 @@ Public Class GenPDF_Proveedores_Obdelio
             ' raises InvalidCastException.
             tDespacho.AddCell(Pone_Celda(Format(CDate(_f_recepcion), "dd/MM/yyyy"), fuente, Element.ALIGN_LEFT))
         Else
-            objColText.AddElement(New Paragraph(New String(vbCr, 2), New Font(Font.FontFamily.HELVETICA, 8)))
+            objColText.AddElement(New Paragraph(New String(vbCr, 2), New Font(Font.HELVETICA, 8)))
         End If
 
         objColText.AddElement(tDespacho)
-        objColText.AddElement(New Paragraph(New String(vbCr, 2), New Font(Font.FontFamily.HELVETICA, 8)))
+        objColText.AddElement(New Paragraph(New String(vbCr, 2), New Font(Font.HELVETICA, 8)))
 
         'Datos del documento (Fecha, Rut, Señores, Giro, Comuna)
         Dim tDatosBoleta As New PdfPTable(2)
@@ -408,7 +408,7 @@ Public Class GenPDF_Proveedores_Obdelio
         objColText = New ColumnText(cb11)
 
         ' 29 blank lines place the reference table below the receiver block.
-        objColText.AddElement(New Paragraph(New String(vbCr, 29), New Font(Font.FontFamily.HELVETICA, 8)))
+        objColText.AddElement(New Paragraph(New String(vbCr, 29), New Font(Font.HELVETICA, 8)))
         objColText.AddElement(tDocumentosRefs)
 
         k = 0
@@ -432,7 +432,7 @@ Public Class GenPDF_Proveedores_Obdelio
         Dim SubTotal As Decimal = 0, MontoExenos As Decimal = 0
         Dim Valor_IVA As Decimal = 0
 
-        fmtNormal = New Font(Font.FontFamily.HELVETICA, 6.4, Font.NORMAL)
+        fmtNormal = New Font(Font.HELVETICA, 6.4, Font.NORMAL)
 
         '--------------------------------------------------------------------------------
         Dim rCell As PdfPCell
@@ -547,7 +547,7 @@ Public Class GenPDF_Proveedores_Obdelio
         objColText = New ColumnText(cb11)
 
         ' Ten blank lines set the top of the detail table.
-        objColText.AddElement(New Paragraph(New String(vbCr, 10), New Font(Font.FontFamily.HELVETICA, 8)))
+        objColText.AddElement(New Paragraph(New String(vbCr, 10), New Font(Font.HELVETICA, 8)))
         objColText.AddElement(tDetalle)
         k = 0
         RET = 0
@@ -568,8 +568,8 @@ Public Class GenPDF_Proveedores_Obdelio
         If sTipoDoc <> 43 Then
             If Not IsNothing(_clsDocumentoDTE.Item.DscRcgGlobal) Then
                 For i = 0 To _clsDocumentoDTE.Item.DscRcgGlobal.Length - 1
-                    If _clsDocumentoDTE.Item.DscRcgGlobal(i).TpoMov = xsdEnvioDTE_v10.DTEDefTypeDocumentoDscRcgGlobalTpoMov.D Then 'DESCUENTO
-                        If _clsDocumentoDTE.Item.DscRcgGlobal(i).TpoValor = xsdEnvioDTE_v10.DineroPorcentajeType.Item Then 'PORCENTAJE
+                    If _clsDocumentoDTE.Item.DscRcgGlobal(i).TpoMov = xsdDTE_V10.DTEDefTypeDocumentoDscRcgGlobalTpoMov.D Then 'DESCUENTO
+                        If _clsDocumentoDTE.Item.DscRcgGlobal(i).TpoValor = xsdDTE_V10.DineroPorcentajeType.Item Then 'PORCENTAJE
                             If _clsDocumentoDTE.Item.DscRcgGlobal(i).IndExeDR = 1 Then 'BENEFICIO
                                 ' Math.Round on a Decimal rounds halves to even. 1% of an exempt
                                 ' sum of 1250 is 12.5 and becomes 12, while 1% of 1350 is 13.5 and

@@ -96,7 +96,7 @@ Partial Public Class LibrosCVTXT
                     End If
                 Next
             ElseIf TipoArchivo = "XML" Then
-                Dim XmlDoc As New Xml.XmlDocument
+                Dim XmlDoc As New System.Xml.XmlDocument
                 XmlDoc.XmlResolver = Nothing
                 XmlDoc.PreserveWhitespace = True
                 XmlDoc.LoadXml(_txtArchivo)
@@ -142,7 +142,7 @@ Partial Public Class LibrosCVTXT
                 Dim objEncrip As New Conection.Criptografia
                 objEncrip.Dato_Encriptado = _ClaveCertificado
 
-                Dim doc As New Xml.XmlDocument
+                Dim doc As New System.Xml.XmlDocument
                 ' Set before LoadXml so whitespace nodes are kept; the signature digest covers the
                 ' exact text, and whitespace lost on load would change what gets signed.
                 doc.PreserveWhitespace = True

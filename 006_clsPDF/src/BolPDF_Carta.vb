@@ -213,7 +213,7 @@ Public Class BolPDF_Carta
             ' The type is padded to 3 digits and the folio to 10. Example: type 39, folio 1234
             ' gives "039-0000001234".
             barra128.Code = Format(Val(_TipoDTE), "000") & "-" & Format(Val(_clsDocumentoDTE.SetDTE.DTE(0).Documento.Encabezado.IdDoc.Folio), "0000000000")
-            Dim DIBarra As Drawing.Image = barra128.CreateDrawingImage(Drawing.Color.Black, Drawing.Color.White)
+            Dim DIBarra As Drawing.Image = DrawingImage(barra128.CreateDrawingImage(Drawing.Color.Black, Drawing.Color.White))
             Dim osBarra As New MemoryStream
             DIBarra.Save(osBarra, ImageFormat.Png)
             Dim ImagenBarra128 As Image = iTextSharp.text.Image.GetInstance(osBarra.GetBuffer)
@@ -291,7 +291,7 @@ Public Class BolPDF_Carta
         ' Thirteen empty lines in 10-point Helvetica push the flowing cursor down. The detail
         ' table then starts below the header that was drawn at absolute positions. Changing
         ' the count or the size moves the whole table.
-        _doc.Add(New Paragraph(New String(Chr(13), 13), New Font(Font.FontFamily.HELVETICA, 10)))
+        _doc.Add(New Paragraph(New String(Chr(13), 13), New Font(Font.HELVETICA, 10)))
 
         ' --------------------------------
         '
@@ -299,8 +299,8 @@ Public Class BolPDF_Carta
         '
         ' --------------------------------
 
-        Dim bfArialPQT07 As New Font(Font.FontFamily.HELVETICA, 7, 0)
-        Dim bfArialPQT06 As New Font(Font.FontFamily.HELVETICA, 6, 0)
+        Dim bfArialPQT07 As New Font(Font.HELVETICA, 7, 0)
+        Dim bfArialPQT06 As New Font(Font.HELVETICA, 6, 0)
 
         contenido.SetColorFill(BaseColor.BLACK)
 

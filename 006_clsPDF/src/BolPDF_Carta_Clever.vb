@@ -195,7 +195,7 @@ Public Class BolPDF_Carta_Clever
             ' Type padded to 3 digits and folio to 10. Type 39 with folio 123 gives
             ' "039-0000000123".
             codeQr128.Code = Format(Val(result), "000") & "-" & Format(Val(e.SetDTE.DTE(0).Documento.Encabezado.IdDoc.Folio), "0000000000")
-            Dim imgQr128 As System.Drawing.Image = codeQr128.CreateDrawingImage(System.Drawing.Color.Black, System.Drawing.Color.White)
+            Dim imgQr128 As System.Drawing.Image = DrawingImage(codeQr128.CreateDrawingImage(System.Drawing.Color.Black, System.Drawing.Color.White))
             Dim ms128 As New MemoryStream
             imgQr128.Save(ms128, System.Drawing.Imaging.ImageFormat.Png)
             Dim instQr128 As iTextSharp.text.Image = iTextSharp.text.Image.GetInstance(ms128.GetBuffer())
@@ -292,13 +292,13 @@ Public Class BolPDF_Carta_Clever
 
         ' Thirteen blank lines at 9.5 pt push the flowing detail table down past the header drawn
         ' at fixed coordinates. Changing the count or the size moves where the table starts.
-        Dim ps As New Paragraph(New String(vbCr, 13), New iTextSharp.text.Font(iTextSharp.text.Font.FontFamily.HELVETICA, 9.5F))
+        Dim ps As New Paragraph(New String(vbCr, 13), New iTextSharp.text.Font(iTextSharp.text.Font.HELVETICA, 9.5F))
         documento.Add(ps)
 
         'Se crea la "Fuente" para agregar los textos del detalle 
 
-        Dim _FontDetalle10 As New iTextSharp.text.Font(iTextSharp.text.Font.FontFamily.HELVETICA, 7.0F, 0)
-        Dim _FontDetalle09 As New iTextSharp.text.Font(iTextSharp.text.Font.FontFamily.HELVETICA, 6.0F, 0)
+        Dim _FontDetalle10 As New iTextSharp.text.Font(iTextSharp.text.Font.HELVETICA, 7.0F, 0)
+        Dim _FontDetalle09 As New iTextSharp.text.Font(iTextSharp.text.Font.HELVETICA, 6.0F, 0)
 
         content.SetColorFill(iTextSharp.text.BaseColor.BLACK)
         ' The text block must be closed before the next BeginText for totals, since text blocks

@@ -147,8 +147,8 @@ Public Class BolPDF_Termica
             _Envio = Serializar.DesSerializeObjeto(Of EnvioBOLETA)(xmlDoc)
 
 
-            Dim FONT As iTextSharp.text.Font = New iTextSharp.text.Font(iTextSharp.text.Font.FontFamily.HELVETICA, 7, iTextSharp.text.Font.NORMAL)
-            Dim FONT_N As iTextSharp.text.Font = New iTextSharp.text.Font(iTextSharp.text.Font.FontFamily.HELVETICA, 10, iTextSharp.text.Font.BOLD)
+            Dim FONT As iTextSharp.text.Font = New iTextSharp.text.Font(iTextSharp.text.Font.HELVETICA, 7, iTextSharp.text.Font.NORMAL)
+            Dim FONT_N As iTextSharp.text.Font = New iTextSharp.text.Font(iTextSharp.text.Font.HELVETICA, 10, iTextSharp.text.Font.BOLD)
 
             ' Every row must fill all five columns, with colspans summing to 5 (2+3, 4+1, 1+3+1,
             ' 1+4, 5). The relative widths 21/19/20/19/21 over 200 points give 42, 38, 40, 38 and

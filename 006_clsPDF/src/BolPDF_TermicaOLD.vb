@@ -89,8 +89,8 @@ Public Class BolPDF_TermicaOLD
         Dim _Boleta As New xsdenvioBOLETA_V11.EnvioBOLETA
         _Boleta = clsValviria.Serializar.DesSerializeObjeto(Of xsdenvioBOLETA_V11.EnvioBOLETA)(xmlDoc)
 
-        Dim FontNormal As New iTextSharp.text.Font(iTextSharp.text.Font.FontFamily.HELVETICA, 7, iTextSharp.text.Font.NORMAL)
-        Dim FontNormal_Bold As New iTextSharp.text.Font(iTextSharp.text.Font.FontFamily.HELVETICA, 10, iTextSharp.text.Font.BOLD)
+        Dim FontNormal As New iTextSharp.text.Font(iTextSharp.text.Font.HELVETICA, 7, iTextSharp.text.Font.NORMAL)
+        Dim FontNormal_Bold As New iTextSharp.text.Font(iTextSharp.text.Font.HELVETICA, 10, iTextSharp.text.Font.BOLD)
 
         Dim _PdfTable As New iTextSharp.text.pdf.PdfPTable(5)
         _PdfTable.LockedWidth = True

@@ -97,8 +97,8 @@ Public Class BolPDF_Termica_10cm
 
         objEnv_Boleta = clsValviria.Serializar.DesSerializeObjeto(Of EnvioBOLETA)(xmlDoc)
 
-        Dim Ftabla As New iTextSharp.text.Font(iTextSharp.text.Font.FontFamily.HELVETICA, 7, iTextSharp.text.Font.NORMAL)
-        Dim F10 As New iTextSharp.text.Font(iTextSharp.text.Font.FontFamily.HELVETICA, 9, iTextSharp.text.Font.BOLD)
+        Dim Ftabla As New iTextSharp.text.Font(iTextSharp.text.Font.HELVETICA, 7, iTextSharp.text.Font.NORMAL)
+        Dim F10 As New iTextSharp.text.Font(iTextSharp.text.Font.HELVETICA, 9, iTextSharp.text.Font.BOLD)
 
         Dim Tabla As New PdfPTable(5)
 

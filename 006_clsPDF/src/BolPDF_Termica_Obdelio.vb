@@ -87,9 +87,9 @@ Public Class BolPDF_Termica_Obdelio
         EnvioBoleta = clsValviria.Serializar.DesSerializeObjeto(Of EnvioBOLETA)(xmlDoc)
 
         'fuentes
-        Dim subE As New Font(Font.FontFamily.HELVETICA, 7, 0)
-        Dim FontN As New Font(Font.FontFamily.HELVETICA, 10, 1)
-        Dim FontR As New Font(Font.FontFamily.HELVETICA, 10, 1)
+        Dim subE As New Font(Font.HELVETICA, 7, 0)
+        Dim FontN As New Font(Font.HELVETICA, 10, 1)
+        Dim FontR As New Font(Font.HELVETICA, 10, 1)
 
         'crear tabla
         Dim pdfDoc As New PdfPTable(5)

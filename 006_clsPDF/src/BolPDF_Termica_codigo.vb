@@ -103,8 +103,8 @@ Public Class BolPDF_Termica_codigo
             oEnvio = clsValviria.Serializar.DesSerializeObjeto(Of EnvioBOLETA)(xmlDoc)
 
             'Formato de letra para el contenido
-            Dim _Font As New iTextSharp.text.Font(iTextSharp.text.Font.FontFamily.HELVETICA, 7, iTextSharp.text.Font.NORMAL)
-            Dim _Font1 As New iTextSharp.text.Font(iTextSharp.text.Font.FontFamily.HELVETICA, 10, iTextSharp.text.Font.BOLD)
+            Dim _Font As New iTextSharp.text.Font(iTextSharp.text.Font.HELVETICA, 7, iTextSharp.text.Font.NORMAL)
+            Dim _Font1 As New iTextSharp.text.Font(iTextSharp.text.Font.HELVETICA, 10, iTextSharp.text.Font.BOLD)
 
             'Definicion de tabla
             Dim miTabla As New PdfPTable(5)

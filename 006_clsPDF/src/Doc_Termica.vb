@@ -971,7 +971,7 @@ Public Class Doc_Termica
 
         barcode.Text = iso.GetBytes(strCodBarra)
         ' The barcode image is stretched to 274×140, and YPag moves 150 past it.
-        e.Graphics.DrawImage(barcode.CreateDrawingImage(Color.Black, Color.White), 5, YPag, 274, 140)
+        e.Graphics.DrawImage(DrawingImage(barcode.CreateDrawingImage(Color.Black, Color.White)), 5, YPag, 274, 140)
 
         YPag = YPag + 150
 

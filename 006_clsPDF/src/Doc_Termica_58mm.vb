@@ -5,7 +5,6 @@ Imports System.IO
 Imports clsValviria
 Imports iTextSharp.text.pdf
 Imports xsdDTE_V10
-Imports System.Text.Encoding
 
 ''' <summary>
 ''' Renders one tax document from its XML onto a receipt printer page, with fixed x positions and
@@ -648,7 +647,7 @@ Public Class Doc_Termica_58mm
         barCode.Text = oEncoding.GetBytes(TED_Texto)
 
         ' The symbol is scaled into 253×91. alto then moves 150, leaving a gap before the footer.
-        e.Graphics.DrawImage(barCode.CreateDrawingImage(Color.Black, Color.White), 5, alto, 253, 91)
+        e.Graphics.DrawImage(DrawingImage(barCode.CreateDrawingImage(Color.Black, Color.White)), 5, alto, 253, 91)
         alto = alto + 150
 
         ' --- Footer ---

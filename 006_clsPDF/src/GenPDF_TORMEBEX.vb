@@ -270,10 +270,10 @@ Public Class GenPDF_TORMEBEX
 
         cb.EndText()
         'Detalle del Agregado de la Referencia
-        myDocumento.Add(New Paragraph(New String(ControlChars.Cr, 10), New Font(Font.FontFamily.HELVETICA, 11)))
+        myDocumento.Add(New Paragraph(New String(ControlChars.Cr, 10), New Font(Font.HELVETICA, 11)))
 
-        Dim _HelveticaFuente As New Font(Font.FontFamily.HELVETICA, 7, Font.NORMAL)
-        Dim iFontHelvetica6 As New Font(Font.FontFamily.HELVETICA, 6, Font.NORMAL)
+        Dim _HelveticaFuente As New Font(Font.HELVETICA, 7, Font.NORMAL)
+        Dim iFontHelvetica6 As New Font(Font.HELVETICA, 6, Font.NORMAL)
         ' The widths are relative. Of 566 pt the columns get about 164, 91, 76 and 235 pt.
         Dim miTablaReferencia As New PdfPTable(4)
         With miTablaReferencia
@@ -313,7 +313,7 @@ Public Class GenPDF_TORMEBEX
         Next
         myDocumento.Add(miTablaReferencia)
 
-        myDocumento.Add(New Paragraph(New String(ControlChars.Cr, 1), New Font(Font.FontFamily.HELVETICA, 8)))
+        myDocumento.Add(New Paragraph(New String(ControlChars.Cr, 1), New Font(Font.HELVETICA, 8)))
 
         ' AGREGARDO EL DETALLE
         Dim miTablaDetalle As New PdfPTable(2)

@@ -33,9 +33,9 @@ Public Class Genara_QR
         'Table codigo QR 
         '==================================================
 
-        Dim fTitulo As Font = New Font(Font.FontFamily.HELVETICA, 7)
-        Dim fTitulo2 As Font = New Font(Font.FontFamily.HELVETICA, 12)
-        Dim fReferencia As Font = New Font(Font.FontFamily.HELVETICA, 7, Font.UNDERLINE)
+        Dim fTitulo As Font = New Font(Font.HELVETICA, 7)
+        Dim fTitulo2 As Font = New Font(Font.HELVETICA, 12)
+        Dim fReferencia As Font = New Font(Font.HELVETICA, 7, Font.UNDERLINE)
 
         Dim CodeQR As PdfPCell
         Dim TableResult As PdfPTable

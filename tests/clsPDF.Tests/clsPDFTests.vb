@@ -8,14 +8,14 @@ Public Class clsPDFTests
     ' The stamp of the documents below; the PDFs carry it as a PDF417 code.
     Private Const TED As String = "<TED version=""1.0""><DD><RE>76123456-0</RE><TD>{0}</TD><F>1234</F><FE>2024-05-10</FE><RR>11111111-1</RR><RSR>Cliente Ltda</RSR><MNT>11900</MNT><IT1>Servicio</IT1><TSTED>2024-05-10T10:00:00</TSTED></DD><FRMT algoritmo=""SHA1withRSA"">AAAA</FRMT></TED>"
 
-    Private Shared Function Factura() As String
+    Private Shared Function Factura(Optional ByVal tipo As Integer = 33) As String
         Return "<DTE version=""1.0""><Documento ID=""F1234T33""><Encabezado>" &
-            "<IdDoc><TipoDTE>33</TipoDTE><Folio>1234</Folio><FchEmis>2024-05-10</FchEmis></IdDoc>" &
+            "<IdDoc><TipoDTE>" & tipo & "</TipoDTE><Folio>1234</Folio><FchEmis>2024-05-10</FchEmis></IdDoc>" &
             "<Emisor><RUTEmisor>76123456-0</RUTEmisor><RznSoc>Comercial Andes SpA</RznSoc><GiroEmis>Ventas</GiroEmis><Acteco>523930</Acteco><DirOrigen>Av. Matta 100</DirOrigen><CmnaOrigen>Santiago</CmnaOrigen><CiudadOrigen>Santiago</CiudadOrigen></Emisor>" &
             "<Receptor><RUTRecep>11111111-1</RUTRecep><RznSocRecep>Cliente Ltda</RznSocRecep><GiroRecep>Servicios</GiroRecep><DirRecep>Calle 2</DirRecep><CmnaRecep>Providencia</CmnaRecep><CiudadRecep>Santiago</CiudadRecep></Receptor>" &
             "<Totales><MntNeto>10000</MntNeto><TasaIVA>19</TasaIVA><IVA>1900</IVA><MntTotal>11900</MntTotal></Totales></Encabezado>" &
             "<Detalle><NroLinDet>1</NroLinDet><NmbItem>Servicio</NmbItem><QtyItem>2</QtyItem><PrcItem>5000</PrcItem><MontoItem>10000</MontoItem></Detalle>" &
-            String.Format(TED, 33) & "<TmstFirma>2024-05-10T10:00:00</TmstFirma></Documento></DTE>"
+            String.Format(TED, tipo) & "<TmstFirma>2024-05-10T10:00:00</TmstFirma></Documento></DTE>"
     End Function
 
     Private Shared Function Boleta() As String
@@ -47,6 +47,19 @@ Public Class clsPDFTests
         Assert.Contains("0000001234", t)
         Assert.Contains(Format(11900, "#,##0"), t)
         Assert.Contains("FACTURA ELECTRONICA", t)
+    End Sub
+
+    <Fact>
+    Public Sub GenPDF_PrintsTheAssignableCopyOnlyForAFactura()
+        Dim pdf As Byte() = Nothing
+        Dim gen As New clsPDF.GenPDF
+        gen.PDF_Cedible = True
+        gen.GeneraPDF(Factura(33), pdf, "", True, 13, 1)
+        Assert.Contains("CEDIBLE", Texto(pdf))
+        ' A credit note never carries it, whatever the setting.
+        gen.GeneraPDF(Factura(61), pdf, "", True, 13, 1)
+        Assert.DoesNotContain("CEDIBLE", Texto(pdf))
+        Assert.Contains("NOTA DE CREDITO", Texto(pdf))
     End Sub
 
     <Fact>

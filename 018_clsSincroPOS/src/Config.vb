@@ -27,8 +27,8 @@ Public Class Config
         _CnfgSinPos = New ConfigSincPOS
         ' When the file is missing, defaults are built in memory only and nothing is written to
         ' disk.
-        If IO.File.Exists(Application.StartupPath & "\ConfigSincPOS.xml") Then
-            Dim lector As New IO.StreamReader(Application.StartupPath & "\ConfigSincPOS.xml")
+        If IO.File.Exists(My.Application.Info.DirectoryPath & "\ConfigSincPOS.xml") Then
+            Dim lector As New IO.StreamReader(My.Application.Info.DirectoryPath & "\ConfigSincPOS.xml")
             Dim str As String
             str = lector.ReadToEnd
 

@@ -195,6 +195,13 @@ Public Class POS_TM_U220
     End Sub
     Private Sub ImprimeData(ByVal data As String)
         Try
+            ' Stand-in for the printer (no serial device here): with the setting ArchivoImpresoraPOS,
+            ' the ticket is appended to that file, as WriteLine would send it.
+            Dim archivo As String = System.Configuration.ConfigurationManager.AppSettings("ArchivoImpresoraPOS")
+            If archivo <> "" Then
+                IO.File.AppendAllText(archivo, data & vbLf, System.Text.Encoding.ASCII)
+                Exit Sub
+            End If
             ' OpenSerialPort with only a name uses the SerialPort defaults: 9600 baud, no
             ' parity, 8 data bits, one stop bit.
             Dim serialPrinter As SerialPort = My.Computer.Ports.OpenSerialPort(_PuertoImpresora)

@@ -101,7 +101,7 @@ Public Class UtmValides
                 Dim _Conexion As New Conection.Conexion
             
                 ' Anno only gates the call. The year actually deleted is whatever UTM_VALOR holds.
-                Dim _XMLTexto As String = Serializar.SerializeObjeto(Of DTOUTM_VALOR)((Me._dtoUTM_VALOR))
+                Dim _XMLTexto As String = Conection.Serializar.SerializeObjeto(Of DTOUTM_VALOR)((Me._dtoUTM_VALOR))
 
                 _Conexion.Execute("Fact_Elimina_Utm", "'" & Replace(_XMLTexto, "'", "''") & "'", _strConexion)
                 If _Conexion.getError <> "" Then
@@ -124,7 +124,7 @@ Public Class UtmValides
 
                 Dim _Conexion As New Conection.Conexion
                 
-                Dim _XMLTexto As String = Serializar.SerializeObjeto(Of DTOUTM_VALOR)((Me._dtoUTM_VALOR))
+                Dim _XMLTexto As String = Conection.Serializar.SerializeObjeto(Of DTOUTM_VALOR)((Me._dtoUTM_VALOR))
                 _Conexion.Execute("Fact_Actualiza_Utm", "'" & Replace(_XMLTexto, "'", "''") & "'", _strConexion)
                 If _Conexion.getError <> "" Then
                     Throw New Exception(_Conexion.getError)

@@ -1,0 +1,87 @@
+Imports System.IO
+
+Public Class ClsFacturaTests
+
+    <Fact>
+    Public Sub GeneraDTETXT_WritesTheDocumentWithItsTotals()
+        Dim txt As New clsFactura.GeneraDTETXT
+        txt.TipoDocumento = 33
+        txt.NroDocumento = 1501
+        txt.FechaEmision = New Date(2026, 12, 14)
+        txt.FechaVencimiento = New Date(2027, 1, 13)
+        txt.RUTEmisor = "76123456-0"
+        txt.RazonSocialEmisor = "Emisor Ltda"
+        txt.RUTReceptor = "11111111-1"
+        txt.RazonSocialReceptor = "Cliente SpA"
+        txt.MontoNeto = 3000
+        txt.PorcentajeIVA = 19
+        txt.MontoIVA = 570
+        txt.MontoTotal = 3820
+        Dim vino As New clsFactura.DetalleDTE With {.CodigoProducto = "V1", .DescripcionCorta = "Vino", .Cantidad = 2, .UnidadMedida = "UN", .PrecioUnitario = 1250, .TotalLinea = 2500, .Cod_Impto = "25", .Impto = 10}
+        Dim pan As New clsFactura.DetalleDTE With {.DescripcionCorta = "Pan", .Cantidad = 1, .UnidadMedida = "0", .PrecioUnitario = 500, .TotalLinea = 500}
+        txt.AgregarDetalle(vino)
+        txt.AgregarDetalle(pan)
+        txt.AgregarReferencia(1, New Date(2026, 12, 1), "88", "Orden de compra", "801")
+
+        Dim lineas() As String = txt.Genera_Archivo().Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries)
+
+        Assert.Equal(6, lineas.Length)
+        Dim enc() As String = lineas(0).Split("|"c)
+        Assert.Equal({"ENC", "33", "", "1501", "2026-12-14"}, enc.Take(5).ToArray())
+        Assert.Contains("|2027-01-13|76123456-0|Emisor Ltda|", lineas(0))
+        Assert.Contains("|3000|||19.00|570||||||3820|||", lineas(0))
+        ' The extra tax (code 25, 10%) on the wine line: 2500 * 10 / 100.
+        Assert.Equal("IMP|25|10.00|250|", lineas(1))
+        Assert.Equal("DET|1||Vino|||||2.000|||UN|1250.00||||||||25|2500|", lineas(2))
+        Assert.Equal("ITEM|INTERNO|V1|", lineas(3))
+        Assert.Equal("DET|2||Pan|||||1.000||||500.00|||||||||500|", lineas(4))
+        Assert.Equal("REF|1|801||88||2026-12-01|1|Orden de compra|", lineas(5))
+    End Sub
+
+    <Fact>
+    Public Sub DTE_Calcular_NetAndGrossAmounts()
+        Dim dte As New clsFactura.DTE
+        dte.TipoDocto = 33
+        dte.TipoDescto = "%"
+        dte.Afecto = 10000
+        dte.Exento = 2000
+        dte.PorDescto = 10
+        dte.PorIva = 19
+        dte.Calcular_DTE()
+        Assert.Equal(12510L, dte.TotalDocto)
+
+        ' Gross mode: IVA is backed out of the discounted gross amount.
+        dte.IndMntoBruto = 1
+        dte.Afecto = 11900
+        dte.Exento = 0
+        dte.PorDescto = 0
+        dte.Calcular_DTE()
+        Assert.Equal(11900L, dte.TotalDocto)
+    End Sub
+
+    ''' <summary>
+    ''' The ticket printer's stand-in is the file named by ArchivoImpresoraPOS in App.config.
+    ''' </summary>
+    <Fact>
+    Public Sub POS_TM_U220_PrintsTheOrderTicket()
+        Dim archivo As String = Configuration.ConfigurationManager.AppSettings("ArchivoImpresoraPOS")
+        File.Delete(archivo)
+        Dim pos As New clsFactura.POS_TM_U220
+        pos.PuertoImpresora = "COM1"
+        pos.NroPedido = 123
+        pos.FchaEmision = "14/12/2026"
+        pos.CodigoCliente = 45
+        pos.RazonSocial = "Cliente SpA"
+        pos.NroOC = "OC-9"
+        pos.ComunaDesp = "Providencia"
+        pos.AgregarDetalle(2.5D, "KG", "Harina", "")
+        pos.Imprimir_POS()
+
+        Dim ticket As String = File.ReadAllText(archivo)
+        Assert.StartsWith(Chr(27) & "@", ticket)
+        Assert.Contains("PEDIDO Nro 00000123", ticket)
+        Assert.Contains("Cliente: 45      O/C: OC-9", ticket)
+        Assert.Contains("   2.50 KG Harina" & vbLf, ticket)
+        Assert.EndsWith(Chr(27) & "i" & vbLf & vbLf, ticket)
+    End Sub
+End Class

@@ -134,6 +134,19 @@ Public Class SolicitarFolios
 
             EnProceso = True
 
+            Solicitar()
+
+        Catch ex As Exception
+            Msj &= vbCrLf & "Error al Solicitar Folios (" & Format(Now(), "dd/MM/yyyy HH:mm:ss:ffff") & ")" & vbCrLf & ex.Message
+            GuardarLog(FechProc, ex.Message & vbCrLf & "Finalizado (" & Format(Now(), "dd/MM/yyyy HH:mm:ss:ffff") & ")")
+            EventLog1.WriteEntry(Msj, IIf(IsError, EventLogEntryType.Error, EventLogEntryType.Error))
+        End Try
+        GuardarLog(FechProc, "Fin proceso para solicitar Folios " & Format(Now(), "dd/MM/yyyy HH:mm:ss:ffff") & vbCrLf & vbCrLf)
+        EnProceso = False
+    End Sub
+
+    ''' <summary>The job behind the licence checks: asks the central service for folios of each type short of its minimum.</summary>
+    Private Sub Solicitar()
             _clsCaf.strConexion = Me.Config.ConfigServices.General.ConexionLocalVALLEDOR
 
             Dim Folios_Disponibles As Integer = 0
@@ -214,13 +227,6 @@ Public Class SolicitarFolios
                 End If
             Next
 
-        Catch ex As Exception
-            Msj &= vbCrLf & "Error al Solicitar Folios (" & Format(Now(), "dd/MM/yyyy HH:mm:ss:ffff") & ")" & vbCrLf & ex.Message
-            GuardarLog(FechProc, ex.Message & vbCrLf & "Finalizado (" & Format(Now(), "dd/MM/yyyy HH:mm:ss:ffff") & ")")
-            EventLog1.WriteEntry(Msj, IIf(IsError, EventLogEntryType.Error, EventLogEntryType.Error))
-        End Try
-        GuardarLog(FechProc, "Fin proceso para solicitar Folios " & Format(Now(), "dd/MM/yyyy HH:mm:ss:ffff") & vbCrLf & vbCrLf)
-        EnProceso = False
     End Sub
     Public Sub VerificarDirectorios(ByVal str_Directorio As String)
         Try

@@ -38,25 +38,31 @@ Public Class ClsFacturaTests
         Assert.Equal("REF|1|801||88||2026-12-01|1|Orden de compra|", lineas(5))
     End Sub
 
+    ''' <summary>
+    ''' Before a DTE is saved, its totals are rebuilt from the detail lines and checked against the
+    ''' caller's: 2 x 5000 less 10% plus an exempt 2000, 19% IVA and a 10% extra tax on 9000.
+    ''' </summary>
     <Fact>
-    Public Sub DTE_Calcular_NetAndGrossAmounts()
+    Public Sub DTE_Validar_RebuildsTheTotalsFromTheLines()
         Dim dte As New clsFactura.DTE
         dte.TipoDocto = 33
-        dte.TipoDescto = "%"
-        dte.Afecto = 10000
-        dte.Exento = 2000
-        dte.PorDescto = 10
+        dte.RutReceptor.Toma_RUT("11111111-1")
+        dte.FechaEmision = New Date(2026, 12, 14)
+        dte.FechaVcto = New Date(2027, 1, 13)
+        dte.Direccion_Despacho = "Av. Uno 123"
         dte.PorIva = 19
-        dte.Calcular_DTE()
-        Assert.Equal(12510L, dte.TotalDocto)
+        dte.AgregarDetalle("V1", "Vino", "", 2, "UN", "1", 5000, 10, 1000, 9000, CodImpuesto:="25", Impuesto:=10)
+        dte.AgregarDetalle("S1", "Servicio", "", 1, "UN", "1", 2000, 0, 0, 2000, LineaExenta:=True)
+        dte.Afecto = 9000
+        dte.Exento = 2000
+        dte.TotalDocto = 9000 + 2000 + 1710 + 900
 
-        ' Gross mode: IVA is backed out of the discounted gross amount.
-        dte.IndMntoBruto = 1
-        dte.Afecto = 11900
-        dte.Exento = 0
-        dte.PorDescto = 0
-        dte.Calcular_DTE()
-        Assert.Equal(11900L, dte.TotalDocto)
+        Assert.True(dte.Validar_Datos(), dte.msgError)
+        Assert.Equal(13610L, dte.TotalDocto)
+
+        dte.TotalDocto = 13000
+        Assert.False(dte.Validar_Datos())
+        Assert.Equal("- Monto Total del Documento no cuadra." & vbCrLf, dte.msgError)
     End Sub
 
     ''' <summary>

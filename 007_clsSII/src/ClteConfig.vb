@@ -235,6 +235,7 @@ Public Class ClteConfigServicesGeneral
     Public ConexionLocalMaster As String
 
     Public ConexionLocalVALLEDOR As String
+    Public ConexionLocalGDDTE As String
 
     Public connSincronizado As String
 

@@ -38,6 +38,10 @@ Public Class SincronizarDTEs
         System.ServiceProcess.ServiceBase.Run(ServicesToRun)
     End Sub
 
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
     'Required by the Component Designer
     Private components As System.ComponentModel.IContainer
 
@@ -114,7 +118,6 @@ Public Class SincronizarDTEs
         ' the next tick return at once.
         Static Procesando As Boolean
         Dim VerSenDocProcFact As String = ""
-        Dim errores As Boolean = False, CadConnsincronizado As String = ""
 
         If Procesando Then Exit Sub
 
@@ -124,7 +127,6 @@ Public Class SincronizarDTEs
         Try
 
             Procesando = True
-            Dim XmlString As String
             Dim ProcesoSincronizado As Boolean = False
 
             GuardarLog(FechProc, "Iniciando para sincronizar Folios " & Format(Now, "dd/MM/yyyy HH:mm:ss:ffff"))
@@ -141,6 +143,22 @@ Public Class SincronizarDTEs
                 Exit Sub
             End If
 
+            Sincronizar()
+
+        Catch ex As Exception
+            ' Any exception not caught per file ends the rest of this run; remaining files or rows
+            ' wait for the next tick.
+            GuardarLog(FechProc, "Finalizado (" & Format(Now, "dd/MM/yyyy HH:mm:ss:ffff") & ")" & vbCrLf & New String(vbTab, 10) & ex.Message)
+            Me.EventLog1.WriteEntry("Finalizado (" & Format(Now, "dd/MM/yyyy HH:mm:ss:ffff") & ")", EventLogEntryType.Information)
+        End Try
+        GuardarLog(FechProc, "Fin proceso Sincronización " & Format(Now, "dd/MM/yyyy HH:mm:ss:ffff") & vbCrLf)
+        Procesando = False
+    End Sub
+
+    ''' <summary>The job behind the licence checks: sends the DTE XML files (or the database's DTEs) to the central service.</summary>
+    Private Sub Sincronizar()
+        Dim errores As Boolean = False, CadConnsincronizado As String = ""
+        Dim XmlString As String
             ' Only "N" loads the local and decrypted connection strings. Only "S" takes the XML
             ' branch below; every other value goes to the database branch.
             If Config.ConfigServices.General.SolicitarFoliosXML = "N" Then
@@ -303,14 +321,6 @@ Public Class SincronizarDTEs
                 Next fila
             End If
 
-        Catch ex As Exception
-            ' Any exception not caught per file ends the rest of this run; remaining files or rows
-            ' wait for the next tick.
-            GuardarLog(FechProc, "Finalizado (" & Format(Now, "dd/MM/yyyy HH:mm:ss:ffff") & ")" & vbCrLf & New String(vbTab, 10) & ex.Message)
-            Me.EventLog1.WriteEntry("Finalizado (" & Format(Now, "dd/MM/yyyy HH:mm:ss:ffff") & ")", EventLogEntryType.Information)
-        End Try
-        GuardarLog(FechProc, "Fin proceso Sincronización " & Format(Now, "dd/MM/yyyy HH:mm:ss:ffff") & vbCrLf)
-        Procesando = False
     End Sub
 
     ''' <summary>

@@ -1,0 +1,44 @@
+Imports clsSII
+
+Public Class SincronizarDTEsTests
+    Private Const Privado As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+
+    ''' <summary>
+    ''' The job behind the licence checks (Validar_Key and the SNE tie stay in force and refuse), XML
+    ''' mode: a boleta goes to the central service with SincronizaPOS and then to the synchronised
+    ''' folder, a file that does not parse to the failed folder, and a folder older than DiasHistorico
+    ''' is deleted.
+    ''' </summary>
+    <Fact>
+    Public Sub Job_SendsEachDteFileAndMovesItByTheReply()
+        Dim dir = Path.Combine(Path.GetTempPath(), "sincdtes" & Guid.NewGuid().ToString("N"))
+        Dim hoy = Format(Now, "yyyyMMdd")
+        For Each d In {"in", "ok", "no", "salida", "pdf", "logs"}
+            Directory.CreateDirectory(Path.Combine(dir, d))
+        Next
+        File.WriteAllText(Path.Combine(dir, "in", "DTE_39_7.xml"), "<?xml version=""1.0"" encoding=""ISO-8859-1""?><EnvioBOLETA xmlns=""http://www.sii.cl/SiiDte"" version=""1.0""><SetDTE ID=""SetDoc""><DTE version=""1.0""><Documento ID=""B7""><Encabezado><IdDoc><TipoDTE>39</TipoDTE><Folio>7</Folio></IdDoc></Encabezado></Documento></DTE></SetDTE></EnvioBOLETA>")
+        File.WriteAllText(Path.Combine(dir, "in", "DTE_33_8.xml"), "no es XML")
+        Dim antigua = Directory.CreateDirectory(Path.Combine(dir, "ok", "20000101")).FullName
+        Directory.SetCreationTime(antigua, Now.AddDays(-60)) : Directory.SetLastWriteTime(antigua, Now.AddDays(-60))
+        Using servidor As New SincronizarServer.ServidorSincronizar
+            Dim svc As New Global.SincronizarDTEs.SincronizarDTEs
+            Dim cfg = CType(GetType(Global.SincronizarDTEs.SincronizarDTEs).GetField("Config", Privado).GetValue(svc), ClteConfig)
+            cfg.ConfigServices = New ClteConfigServices With {
+                .General = New ClteConfigServicesGeneral With {.RUTEmpresa = "76123456-0", .DIRLogs = Path.Combine(dir, "logs") & "/", .WSSincronizador = servidor.Url, .SolicitarFoliosXML = "S", .NombreTerminal = "CAJA1"},
+                .Sincronizador = New ClteConfigServicesSincronizador With {.Horas = "24", .Minutos = "0"},
+                .ClienteXML = New ClteConfigServicesClienteXML With {.DirDTExSincronizar = Path.Combine(dir, "in"), .DirDTESincronizado = Path.Combine(dir, "ok"),
+                    .DirDTENoSincronizado = Path.Combine(dir, "no"), .DirSalida = Path.Combine(dir, "salida"), .DirPDF = Path.Combine(dir, "pdf"), .DiasHistorico = "30"}}
+            GetType(Global.SincronizarDTEs.SincronizarDTEs).GetMethod("OnStart", Privado).Invoke(svc, {New String() {}})
+
+            GetType(Global.SincronizarDTEs.SincronizarDTEs).GetMethod("Sincronizar", Privado).Invoke(svc, Nothing)
+
+            Dim recibido = servidor.Documentos.Single()
+            Assert.Equal({"SincronizaPOS", "76123456-0", "1"}, recibido.Take(3))
+            Assert.Contains("<Folio>7</Folio>", recibido(3))
+            Assert.True(File.Exists(Path.Combine(dir, "ok", hoy, "DTE_39_7.xml")))
+            Assert.True(File.Exists(Path.Combine(dir, "no", hoy, "DTE_33_8.xml")))
+            Assert.Empty(Directory.GetFiles(Path.Combine(dir, "in")))
+            Assert.False(Directory.Exists(antigua))
+        End Using
+    End Sub
+End Class

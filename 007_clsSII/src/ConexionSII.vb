@@ -113,6 +113,7 @@ Public Class ConexionSII
         End If
 
         refe.Uri = s_URI
+        refe.DigestMethod = SignedXml.XmlDsigSHA1Url
         sig.SignedInfo.AddReference(refe)
 
         Dim kif As New KeyInfo

@@ -78,6 +78,8 @@ Public Class FirmaElectronica
         If objCertFirma.NotAfter > Now() Then
 
             SignedXml.SigningKey = objCertFirma.PrivateKey
+            ' The SII takes RSA-SHA1 with SHA1 digests; SignedXml's default on this framework is SHA256.
+            SignedXml.SignedInfo.SignatureMethod = SignedXml.XmlDsigRSASHA1Url
 
             Dim refSignatureCounter As Signature = SignedXml.Signature
             Dim Reference As New Reference("")
@@ -87,6 +89,7 @@ Public Class FirmaElectronica
             ' will not contain the appended Signature. Otherwise the check at the end fails.
             Dim Transforms As New XmlDsigC14NTransform
             Reference.AddTransform(Transforms)
+            Reference.DigestMethod = SignedXml.XmlDsigSHA1Url
             refSignatureCounter.SignedInfo.AddReference(Reference)
 
             Dim KeyInfo1 As New KeyInfo
@@ -130,10 +133,12 @@ Public Class FirmaElectronica
 
         Dim signedXml As SignedXml = New SignedXml(xmldocument)
         signedXml.SigningKey = objCertFirma.PrivateKey
+        signedXml.SignedInfo.SignatureMethod = SignedXml.XmlDsigRSASHA1Url
 
         Dim refSignatureCounter As Signature = signedXml.Signature
         Dim reference As Reference = New Reference()
         reference.Uri = referenciaUri
+        reference.DigestMethod = SignedXml.XmlDsigSHA1Url
         refSignatureCounter.SignedInfo.AddReference(reference)
 
         Dim keyInfo As KeyInfo = New KeyInfo()

@@ -80,16 +80,17 @@ Public Class ServidorSII
         For Each nodo As XmlNode In doc.DocumentElement.ChildNodes
             If nodo.LocalName = "Body" Then metodo = CType(nodo, XmlElement).FirstChild
         Next
-        Dim args As New List(Of String)
+        Dim args As New Dictionary(Of String, String)
         For Each nodo As XmlNode In metodo.ChildNodes
-            If nodo.NodeType = XmlNodeType.Element Then args.Add(nodo.InnerText)
+            If nodo.NodeType = XmlNodeType.Element Then args(nodo.LocalName) = nodo.InnerText
         Next
+        Dim arg = Function(nombre As String) If(args.ContainsKey(nombre), args(nombre), "")
         Dim resultado As String
         Select Case metodo.LocalName
             Case "getSeed" : resultado = Semilla()
-            Case "getToken" : resultado = Token(args(0))
-            Case "getEstUp" : resultado = EstadoEnvio(args(2), args(3))
-            Case "getEstDteAv" : resultado = EstadoDocumento(args)
+            Case "getToken" : resultado = Token(arg("pszXml"))
+            Case "getEstUp" : resultado = EstadoEnvio(arg("TrackId"), arg("Token"))
+            Case "getEstDteAv" : resultado = EstadoDocumento(arg)
             Case Else : Throw New Exception("Metodo desconocido: " & metodo.LocalName)
         End Select
         Dim ns As String = "https://palena.sii.cl/DTEWS/" & servicio
@@ -213,17 +214,17 @@ Public Class ServidorSII
     End Function
 
     ''' <summary>
-    ''' Arguments: issuer RUT and DV, receiver RUT and DV, type, folio, issue date (dd-MM-yyyy),
-    ''' amount, signature, token. DOK when an upload holds that document with the same data, DNK when
-    ''' the data differ, FAU when no upload holds it.
+    ''' The issuer's, receiver's, type's, folio's, issue date's (dd-MM-yyyy) and amount's arguments
+    ''' by name: DOK when an upload holds that document with the same data, DNK when the data
+    ''' differ, FAU when no upload holds it.
     ''' </summary>
-    Private Function EstadoDocumento(ByVal a As List(Of String)) As String
-        If Not TokenValido(a(9)) Then Return Respuesta("", "<ESTADO>001</ESTADO><GLOSA>Token no valido</GLOSA>")
+    Private Function EstadoDocumento(ByVal a As Func(Of String, String)) As String
+        If Not TokenValido(a("Token")) Then Return Respuesta("", "<ESTADO>001</ESTADO><GLOSA>Token no valido</GLOSA>")
         Dim encontrado As XmlNode = Nothing
         SyncLock _envios
             For Each doc As XmlDocument In _envios.Values
                 For Each enc As XmlNode In doc.SelectNodes("//*[local-name()='Encabezado']")
-                    If Campo(enc, "RUTEmisor") = a(0) & "-" & a(1) AndAlso Campo(enc, "TipoDTE") = a(4) AndAlso Campo(enc, "Folio") = a(5) Then encontrado = enc
+                    If Campo(enc, "RUTEmisor") = a("RutEmpresa") & "-" & a("DvEmpresa") AndAlso Campo(enc, "TipoDTE") = a("TipoDte") AndAlso Campo(enc, "Folio") = a("FolioDte") Then encontrado = enc
                 Next
             Next
         End SyncLock
@@ -231,8 +232,8 @@ Public Class ServidorSII
         If encontrado IsNot Nothing Then
             estado = "DNK" : glosa = "Documento Recibido por el SII. Datos No Coinciden"
             Dim fecha As Date
-            If Campo(encontrado, "RUTRecep") = a(2) & "-" & a(3) AndAlso Date.TryParse(Campo(encontrado, "FchEmis"), fecha) AndAlso
-               Format(fecha, "dd-MM-yyyy") = a(6) AndAlso Val(Campo(encontrado, "MntTotal")) = Val(a(7)) Then
+            If Campo(encontrado, "RUTRecep") = a("RutReceptor") & "-" & a("DvReceptor") AndAlso Date.TryParse(Campo(encontrado, "FchEmis"), fecha) AndAlso
+               Format(fecha, "dd-MM-yyyy") = a("FechaEmisionDte") AndAlso Val(Campo(encontrado, "MntTotal")) = Val(a("MontoDte")) Then
                 estado = "DOK" : glosa = "Documento Recibido por el SII. Datos Coinciden"
             End If
         End If

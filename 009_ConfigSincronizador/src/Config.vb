@@ -113,6 +113,10 @@ Public Class Config
                 MsgBox("Se encontraron los siguientes errores:" & vbNewLine & vbNewLine & strMensajeError)
                 grl_Pagina = Pan
                 Mostrar_Pagina()
+            Else
+                datos.Grabar_ConfigServices()
+                cmdSalir.Text = "Cerrar"
+                MsgBox("La configuración fue grabada.")
             End If
             Return sw_continua
         Catch ex As Exception

@@ -73,4 +73,20 @@ Public Class Conexion
             CerrarConexion(conn)
         End Try
     End Sub
+
+    ''' <summary>As Execute, filling Datos with the rows the command returns.</summary>
+    Public Sub Execute(ByVal Procedimiento As String, ByVal Parametros As String, ByVal strConexion As String, ByRef Datos As System.Data.DataSet)
+        _Str_Conexion = strConexion
+        Dim conn As OleDbConnection = AbrirConexion()
+        If Not _Conexion_Exitosa Then Exit Sub
+        Try
+            Using adaptador As New OleDbDataAdapter(Trim(Procedimiento & " " & Parametros), conn)
+                adaptador.Fill(Datos)
+            End Using
+        Catch ex As Exception
+            _Error = ex.Message
+        Finally
+            CerrarConexion(conn)
+        End Try
+    End Sub
 End Class

@@ -12,7 +12,7 @@ Public Class DoctosxVencer
     Private _dtoCaja As New dtoCaja
     Public _dtoCancelacionDoc As New CancelacionDoc
     Private _clsCance As New ProCancelacionClte
-    Private _clsCaja As New Caja
+    Private _clsCaja As New syroBex.Caja
 
     Private Sub cmdCancelar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancelar.Click
         Me.Close()

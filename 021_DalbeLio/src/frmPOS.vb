@@ -123,7 +123,7 @@ Partial Public Class frmPOS
     ''' it. Read it only after it has been assigned.
     ''' </summary>
     Private _dtoCancelacionDoc As CancelacionDoc
-    Private _clsCance As New ProCancelacionClte
+    Private _clsCance As New syroBex.ProCancelacionClte
 
     ''' <summary>
     ''' Field initializers above run before this body, so those objects exist before any control

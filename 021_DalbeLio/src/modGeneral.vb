@@ -183,6 +183,8 @@ Module modGeneral
     End Sub
 
     Public Function OCULTAINICIO() As Boolean
+        ' Without the Windows shell (Mono on Linux) there is no taskbar or Start button to find.
+        If Environment.OSVersion.Platform <> PlatformID.Win32NT Then Return False
 
         Dim Trayhwnd As IntPtr
         Dim Respuesta As Boolean = False
@@ -209,6 +211,8 @@ Module modGeneral
         Return Respuesta
     End Function
     Public Function MUESTRAINICIO() As Boolean
+        ' Without the Windows shell (Mono on Linux) there is no taskbar or Start button to find.
+        If Environment.OSVersion.Platform <> PlatformID.Win32NT Then Return False
 
         Dim Trayhwnd As IntPtr
         Dim Respuesta As Boolean = False

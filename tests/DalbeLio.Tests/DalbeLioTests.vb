@@ -1,0 +1,86 @@
+Imports System.Xml.Serialization
+
+''' <summary>WinForms under Mono needs an X display: these tests run under xvfb-run and are skipped without DISPLAY.</summary>
+Public Class FactConPantallaAttribute
+    Inherits FactAttribute
+    Public Sub New()
+        If String.IsNullOrEmpty(Environment.GetEnvironmentVariable("DISPLAY")) Then Skip = "WinForms needs a display: run under xvfb-run"
+    End Sub
+End Class
+
+''' <summary>The point of sale's jobs, each through the program's own code: frmPOS, modGeneral, Procesadte.</summary>
+<Collection("DalbeLio")>
+Public Class DalbeLioTests
+
+    ''' <summary>Empresa.xml as frmEmpresa serializes it, with the test's certificate and data folder.</summary>
+    Private Shared Sub Empresa(ByVal m As Material, ByVal clave As String)
+        Dim e As New dtoEmpresa With {.RUT = Material.RutEmisor, .RazonSocial = "EMPRESA PRUEBA", .Giro = "COMERCIO", .GiroLargo = "COMERCIO",
+            .Direccion = "CALLE 1", .DesComuna = "SANTIAGO", .DesCiudad = "SANTIAGO", .KEY = clave, .FechaResolucion = "2014-08-22",
+            .NroResolucion = "80", .Certificado = Path.Combine(m.Carpeta, "firma.pfx"), .Password = Material.ClaveEncriptada(),
+            .RUTCert = "11111111-1", .RUTSII = "60803000-K", .DirectorioDatos = m.Carpeta, .TasaIVA = 19, .MontosBrutos = -1,
+            .FmtImpresionBol = 1, .NroCopiasBol = 1, .ConexionSQL = "Provider=SQLOLEDB.1;Data Source=127.0.0.1"}
+        Using w As New StreamWriter(Path.Combine(m.Carpeta, "Empresa.xml"))
+            Call New XmlSerializer(GetType(dtoEmpresa)).Serialize(w, e)
+        End Using
+        grl_DirectorioAplicacion = m.Carpeta
+    End Sub
+
+    <Fact>
+    Public Sub Cargar_Variables_SigueSinClaveYRechazaUnaClave()
+        Dim m As New Material
+        grl_DirectorioAplicacion = m.Carpeta
+        Cargar_Variables()
+        Assert.Equal("", _dtoEmpresa.RUT)
+        Assert.Equal(m.Carpeta & "\Data", _dtoEmpresa.DirectorioDatos)
+
+        Empresa(m, "")
+        Cargar_Variables()
+        Assert.Equal(Material.RutEmisor, _dtoEmpresa.RUT)
+
+        Empresa(m, "ABCD-1234")
+        Dim ex = Assert.Throws(Of Exception)(Sub() Cargar_Variables())
+        Assert.Equal("La clave del producto (Key) no es correcta.", ex.Message)
+    End Sub
+
+    <FactConPantalla>
+    Public Sub Venta_DosItemsSeTotalizanYLaBoleta39SeFirmaConSuTicket()
+        Dim m As New Material
+        m.Certificado()
+        m.TablaCaf(39, 1, 10)
+        Empresa(m, "")
+        Cargar_Variables()
+        grl_DirectorioAplicacion = AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c)
+        clt_RUT = 66666666 : clt_DV = "6" : clt_RazonSocial = "CLIENTE GENERICO"
+
+        Using f As New frmPOS
+            f.mnuGDPOS.Rows.Add("P1", "PRODUCTO UNO", 2, "UN", 1190, 1000, 10, 0, False, "", 0, 0, 0, 0, 0, 0, 0, 0, "")
+            f.mnuGDPOS.Rows.Add("P2", "PRODUCTO DOS", 1, "UN", 595, 500, 0, 0, False, "", 0, 0, 0, 0, 0, 0, 0, 0, "")
+            f.TotalLinea(0)
+            f.TotalLinea(1)
+            Assert.Equal(2142D, CDec(f.mnuGDPOS.Rows(0).Cells("Total").Value))
+            f.Calcular_Totales()
+            Assert.Equal(2737D, CDec(f.txtAPagar.Text))
+            Assert.Equal(2300D, CDec(f.txtNeto.Text))
+            Assert.Equal(437D, CDec(f.txtIVA.Text))
+
+            f.Boleta(39)
+        End Using
+        Dim xml = File.ReadAllText(Path.Combine(m.Carpeta, "DTE", "DTE_39_000000001.XML"), Text.Encoding.GetEncoding("ISO-8859-1"))
+        Assert.Contains("<MntTotal>2737</MntTotal>", xml)
+        Assert.Contains("<NmbItem>PRODUCTO DOS</NmbItem>", xml)
+        Assert.Equal(2, Text.RegularExpressions.Regex.Matches(xml, "<SignatureValue>").Count)
+        Assert.StartsWith("%PDF", File.ReadAllText(Path.Combine(m.Carpeta, "DTE", "DTE-39-00000001.pdf")))
+        Assert.Contains("<CAF_Folio_Disponible>2</CAF_Folio_Disponible>", File.ReadAllText(Path.Combine(m.Carpeta, "CAF.xml")))
+    End Sub
+
+    <FactConPantalla>
+    Public Sub IDPAGOCAJA_NumeraLosPagosDesdeIDPagos()
+        Dim m As New Material
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "IDPagos.xml"), Path.Combine(m.Carpeta, "IDPagos.xml"))
+        grl_DirectorioAplicacion = m.Carpeta
+        Using f As New frmPOS
+            Assert.Equal("1", f.IDPAGOCAJA())
+            Assert.Equal("2", f.IDPAGOCAJA())
+        End Using
+    End Sub
+End Class

@@ -1022,7 +1022,7 @@ Public Class LeerEmailsProv
 
                         Dim Comprobador As Boolean
                         'Los arreglos de DTEDeftype tienen como índice 0 el primer ocurrencia.
-                        For Each vlDTE2 As xsdEnvioDTE_v10.DTEDefType In vlCaso1.SetDTE.DTE
+                        For Each vlDTE2 As xsdDTE_V10.DTEDefType In vlCaso1.SetDTE.DTE
                             'VALIDAR DTE
 
                             '# 1. Generamos DTE para revision de Duplicidad
@@ -1157,7 +1157,7 @@ Public Class LeerEmailsProv
         Return procesoExitoso
     End Function
 
-    Public Function ValidarDTE(ByVal vd_DTE As xsdEnvioDTE_v10.DTEDefType,
+    Public Function ValidarDTE(ByVal vd_DTE As xsdDTE_V10.DTEDefType,
                          ByRef vd_EstadoRecepDTE As xsdRespuestaEnvioDTE_v10.RespuestaDTEResultadoRecepcionEnvioRecepcionDTEEstadoRecepDTE,
                          ByRef vd_RecepDTEGlosa As String,
                          ByVal _RUTEnvia As String, _
@@ -1288,14 +1288,14 @@ Public Class LeerEmailsProv
 
     End Function
 
-    Public Sub Grabar_xmlDTEProv(ByVal vd_DTE As xsdEnvioDTE_v10.DTEDefType,
+    Public Sub Grabar_xmlDTEProv(ByVal vd_DTE As xsdDTE_V10.DTEDefType,
                                  ByVal _Corr As Int32,
                                  ByVal _Glosa As String)
         Dim dsgdexpress As New DataSet
         Try
             Dim gdexpress As New Conection.Conexion
             Dim serial As String = ""
-            serial = Serializar.SerializeObjeto(Of xsdEnvioDTE_v10.DTEDefType)(vd_DTE)
+            serial = Serializar.SerializeObjeto(Of xsdDTE_V10.DTEDefType)(vd_DTE)
             serial = Replace(serial, "'", "&apos;")
             gdexpress.Execute("Fact_Inserta_Acuse_Recibo @RUT=" & CLng(Val(vd_DTE.Item.Encabezado.Emisor.RUTEmisor.split("-")(0))) & _
                 ", @TpoDocto= " & Val(Replace(vd_DTE.Item.Encabezado.IdDoc.TipoDTE.ToString(), "Item", "")) & _
@@ -1341,7 +1341,7 @@ Public Class LeerEmailsProv
             Throw New System.Exception(ex.Message)
         End Try
     End Sub
-    Public Sub Insertar_DTE(ByVal vd_DTE As xsdEnvioDTE_v10.DTEDefType,
+    Public Sub Insertar_DTE(ByVal vd_DTE As xsdDTE_V10.DTEDefType,
                             ByVal _Corr As Int32)
 
         Dim FP As FacturaProveedor
@@ -1443,7 +1443,7 @@ Public Class LeerEmailsProv
             Throw New System.Exception(ex.Message)
         End Try
     End Sub
-    Private Function Buscar_Referencia(ByVal _clsDocumentoDTE As xsdEnvioDTE_v10.DTEDefType, ByVal Ref As String) As String
+    Private Function Buscar_Referencia(ByVal _clsDocumentoDTE As xsdDTE_V10.DTEDefType, ByVal Ref As String) As String
 
         Dim retorno As String = ""
         If Not IsNothing(_clsDocumentoDTE.Item.Referencia) Then
@@ -1460,7 +1460,7 @@ Public Class LeerEmailsProv
         Return retorno
 
     End Function
-    Private Function Buscar_Referencia_Numerica(ByVal _clsDocumentoDTE As xsdEnvioDTE_v10.DTEDefType, ByVal Ref As String) As String
+    Private Function Buscar_Referencia_Numerica(ByVal _clsDocumentoDTE As xsdDTE_V10.DTEDefType, ByVal Ref As String) As String
         Dim retorno As String = ""
         If Not IsNothing(_clsDocumentoDTE.Item.Referencia) Then
             For X = 0 To _clsDocumentoDTE.Item.Referencia.Length - 1

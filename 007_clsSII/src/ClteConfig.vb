@@ -5,6 +5,8 @@ Imports System.Windows.Forms
 Public Class ClteConfig
 
     Private _CnfgServ As New ClteConfigServices
+    ''' <summary>The program's folder; under mono-service Application.StartupPath is mono-service's own.</summary>
+    Private Shared ReadOnly Carpeta As String = IO.Path.GetDirectoryName(If(Reflection.Assembly.GetEntryAssembly()?.Location, Application.ExecutablePath))
 
     Public Property ConfigServices() As ClteConfigServices
         Get
@@ -23,8 +25,8 @@ Public Class ClteConfig
 
         Try
             'Si Existe el Archivo
-            If System.IO.File.Exists(Application.StartupPath & "\ClteConfigServices.bin") Then
-                xSerX = New StreamReader(Application.StartupPath & "\ClteConfigServices.bin")
+            If System.IO.File.Exists(Carpeta & "\ClteConfigServices.bin") Then
+                xSerX = New StreamReader(Carpeta & "\ClteConfigServices.bin")
 
                 'Lee Encriptado
                 xDatos = xSerX.ReadToEnd()
@@ -194,7 +196,7 @@ Public Class ClteConfig
     Public Sub Grabar_ConfigServices()
         Dim Encriptar As New clsValviria.Criptografia
         Encriptar.Dato_DesEncriptado = SerializeObjeto(Of ClteConfigServices)(_CnfgServ)
-        Using xSerX As New StreamWriter(Application.StartupPath & "\ClteConfigServices.bin", False)
+        Using xSerX As New StreamWriter(Carpeta & "\ClteConfigServices.bin", False)
             xSerX.Write(Encriptar.Dato_Encriptado)
         End Using
     End Sub

@@ -9,6 +9,8 @@ Public Class Config
 
     Private _CnfgSinPos As ConfigSincPOS
     Private _Directorio As String
+    ''' <summary>The program's folder; under mono-service Application.StartupPath is mono-service's own.</summary>
+    Private Shared ReadOnly Carpeta As String = IO.Path.GetDirectoryName(If(Reflection.Assembly.GetEntryAssembly()?.Location, Application.ExecutablePath))
     Public WriteOnly Property Directorio_ConfigServices() As String
         Set(ByVal value As String)
             _Directorio = value
@@ -27,8 +29,8 @@ Public Class Config
         _CnfgSinPos = New ConfigSincPOS
         ' When the file is missing, defaults are built in memory only and nothing is written to
         ' disk.
-        If IO.File.Exists(My.Application.Info.DirectoryPath & "\ConfigSincPOS.xml") Then
-            Dim lector As New IO.StreamReader(My.Application.Info.DirectoryPath & "\ConfigSincPOS.xml")
+        If IO.File.Exists(Carpeta & "\ConfigSincPOS.xml") Then
+            Dim lector As New IO.StreamReader(Carpeta & "\ConfigSincPOS.xml")
             Dim str As String
             str = lector.ReadToEnd
 

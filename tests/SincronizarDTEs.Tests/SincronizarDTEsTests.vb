@@ -41,4 +41,14 @@ Public Class SincronizarDTEsTests
             Assert.False(Directory.Exists(antigua))
         End Using
     End Sub
+    ''' <summary>Database mode ("N"): the job reads its documents through clsFactura with ConexionLocalGDDTE, and reaches the database.</summary>
+    <Fact>
+    Public Sub Job_InDatabaseModeAsksTheDatabaseForItsDocuments()
+        Dim svc As New Global.SincronizarDTEs.SincronizarDTEs
+        Dim cfg = CType(GetType(Global.SincronizarDTEs.SincronizarDTEs).GetField("Config", Privado).GetValue(svc), ClteConfig)
+        cfg.ConfigServices.General.SolicitarFoliosXML = "N"
+        cfg.ConfigServices.General.ConexionLocalGDDTE = "Provider=SQLOLEDB.1;Data Source=127.0.0.1;Initial Catalog=GDDTE"
+        Dim ex = Assert.ThrowsAny(Of Exception)(Sub() GetType(Global.SincronizarDTEs.SincronizarDTEs).GetMethod("Sincronizar", Privado).Invoke(svc, Nothing))
+        Assert.Contains("OleDb", ex.InnerException.Message)
+    End Sub
 End Class

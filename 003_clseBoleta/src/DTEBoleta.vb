@@ -431,12 +431,12 @@ Public Class DTEBoleta
             f.Documento_a_Timbrar = doct.SelectSingleNode("/EnvioBOLETA/SetDTE/DTE/Documento/TED/DD").OuterXml
 
             _clsBoleta.SetDTE.DTE(0).Documento.TED.FRMT = New BOLETADefTypeDocumentoTEDFRMT
-            _clsBoleta.SetDTE.DTE(0).Documento.TED.FRMT.Value = f.a(_dsCAF.Tables(0).Rows(0)("CAF_PrivateKey"))
+            _clsBoleta.SetDTE.DTE(0).Documento.TED.FRMT.Value = f.Firmar_TED(_dsCAF.Tables(0).Rows(0)("CAF_PrivateKey"))
             ms.Dispose()
             ' Serializing SetDTE on its own names the root after its type, and the replace renames
             ' it to SetDTE so the /SetDTE/DTE path below matches. This second serialization now
             ' includes FRMT.
-            _xmlDTE = Serializar.SerializeObjeto(Of EnvioBOLETASetDTE)(_clsBoleta.SetDTE)
+            _xmlDTE = Conection.Serializar.SerializeObjeto(Of EnvioBOLETASetDTE)(_clsBoleta.SetDTE)
             _xmlDTE = Replace(_xmlDTE, "EnvioBOLETASetDTE", "SetDTE")
             _xmlDTE = Replace(_xmlDTE, " xmlns:xsd=""http://www.w3.org/2001/XMLSchema""", "")
             _xmlDTE = Replace(_xmlDTE, " xmlns:xsi=""http://www.w3.org/2001/XMLSchema-instance""", "")

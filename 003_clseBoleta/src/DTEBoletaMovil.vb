@@ -3,7 +3,7 @@ Imports System.IO
 Imports System.Xml
 Imports System.Xml.Serialization
 Imports System.Text
-Imports clseBoleta.FirmaElectronica
+Imports clsSII.FirmaElectronica
 
 
 ''' <summary>
@@ -454,7 +454,7 @@ Public Class DTEBoletaMovil
             ' prefix, and it only matches because the default xmlns was stripped at 398.
             oTimbre.Documento_a_Timbrar = (xmlDocTimbre.SelectSingleNode("/EnvioBOLETA/SetDTE/DTE/Documento/TED/DD").OuterXml)
             _clsBoleta.SetDTE.DTE(0).Documento.TED.FRMT = New xsdenvioBOLETA_V11.BOLETADefTypeDocumentoTEDFRMT
-            _clsBoleta.SetDTE.DTE(0).Documento.TED.FRMT.Value = oTimbre.a(_dsCAF.Tables(0).Rows(0).Item("CAF_PrivateKey"))
+            _clsBoleta.SetDTE.DTE(0).Documento.TED.FRMT.Value = oTimbre.Firmar_TED(_dsCAF.Tables(0).Rows(0).Item("CAF_PrivateKey"))
             'Libera Estructura del XML
             ms.Dispose()
 
@@ -500,7 +500,7 @@ Public Class DTEBoletaMovil
 
             _xmlDTE = xmlEnvioDTE.InnerXml
 
-            Dim validar As New Validar_XML
+            Dim validar As New clsValviria.Validar_XML
             validar.Archivo_XSD = _DIR_ESQUEMAS & "EnvioBOLETA_v11.xsd"
             ' The schema file must exist under DIR_ESQUEMAS. Validation runs before Grabar_Boleta,
             ' so an envelope that fails the schema is never saved or printed.

@@ -422,7 +422,7 @@ Public Class DTEBoletaXML
             _clsBoleta.SetDTE.DTE(0).Documento.TED.FRMT = New xsdenvioBOLETA_V11.BOLETADefTypeDocumentoTEDFRMT()
             ' FRMT lies outside DD, so setting it does not change the content that was just
             ' signed.
-            _clsBoleta.SetDTE.DTE(0).Documento.TED.FRMT.Value = objTimbre.Timbre(_privateKey)
+            _clsBoleta.SetDTE.DTE(0).Documento.TED.FRMT.Value = objTimbre.Firmar_TED(_privateKey)
 
             ' Liberamos los recursos  
             arrayMem.Dispose()
@@ -430,7 +430,7 @@ Public Class DTEBoletaXML
 
             ' Serializing SetDTE alone names the root after its class. The replace turns it into
             ' "SetDTE" so that "/SetDTE/DTE" below matches.
-            _xmlDTE = Serializar.SerializeObjeto(_clsBoleta.SetDTE)
+            _xmlDTE = Conection.Serializar.SerializeObjeto(_clsBoleta.SetDTE)
             _xmlDTE = Replace(_xmlDTE, "EnvioBOLETASetDTE", "SetDTE")
             _xmlDTE = Replace(_xmlDTE, " xmlns:xsd=""http://www.w3.org/2001/XMLSchema""", "")
             _xmlDTE = Replace(_xmlDTE, " xmlns:xsi=""http://www.w3.org/2001/XMLSchema-instance""", "")
@@ -456,7 +456,7 @@ Public Class DTEBoletaXML
             ' ClaveCertificado has to be given in the form Criptografia expects as encrypted data.
             ' It is decrypted here for each signature.
             objEncript.Dato_Encriptado = _ClaveCertificado
-            FirmaElectronica.SignXml(Documento, objEncript.Dato_DesEncriptado(), "#" & _clsBoleta.SetDTE.DTE(0).Documento.ID, _Certificado)
+            clsSII.FirmaElectronica.SignXml(Documento, objEncript.Dato_DesEncriptado(), "#" & _clsBoleta.SetDTE.DTE(0).Documento.ID, _Certificado)
 
             ' Each call rebuilds xmlEnvioDTE from scratch, so an envelope from an earlier call
             ' does not carry over.
@@ -471,13 +471,13 @@ Public Class DTEBoletaXML
             ' The envelope signature covers SetDTE through its ID. SubTotDTE and the imported DTE
             ' must already be in place, and any change to SetDTE after this call leaves the
             ' signature not matching the content.
-            FirmaElectronica.SignXml(xmlEnvioDTE, objEncript.Dato_DesEncriptado(), "#" & _clsBoleta.SetDTE.ID, _Certificado)
+            clsSII.FirmaElectronica.SignXml(xmlEnvioDTE, objEncript.Dato_DesEncriptado(), "#" & _clsBoleta.SetDTE.ID, _Certificado)
 
 
             _xmlDTE = xmlEnvioDTE.InnerXml
 
 
-            Dim objValida As New Validar_XML
+            Dim objValida As New clsValviria.Validar_XML
             objValida.Archivo_XSD = _DIR_ESQUEMAS & "EnvioBOLETA_v11.xsd"
             ' The schema file must exist in DIR_ESQUEMAS under the exact name EnvioBOLETA_v11.xsd.
             If Not System.IO.File.Exists(_DIR_ESQUEMAS & "EnvioBOLETA_v11.xsd") Then

@@ -266,11 +266,11 @@ Public Class LibroBoleta
                 ' Whitespace must be kept before loading, so the signed text matches the stored
                 ' text.
                 xd.PreserveWhitespace = True
-                _clsLibroBoleta = Serializar.DesSerializeObjeto(Of xsdLibroBoleta.LibroBoleta)(dsLibBol.Tables(0).Rows(0).Item("LBOL_XML"))
+                _clsLibroBoleta = Conection.Serializar.DesSerializeObjeto(Of xsdLibroBoleta.LibroBoleta)(dsLibBol.Tables(0).Rows(0).Item("LBOL_XML"))
                 ' The timestamp is renewed on every run, so each generation signs different
                 ' content. It uses local time with no offset.
                 _clsLibroBoleta.EnvioLibro.TmstFirma = Format(Now, "yyyy-MM-ddTHH:mm:ss")
-                Dim xmlbol As String = Serializar.SerializeObjeto(Of xsdLibroBoleta.LibroBoleta)(_clsLibroBoleta)
+                Dim xmlbol As String = Conection.Serializar.SerializeObjeto(Of xsdLibroBoleta.LibroBoleta)(_clsLibroBoleta)
 
                 ' These exact-string replacements depend on the serializer's output. If the root
                 ' tag is not written as LibroBoleta version="1.0", the namespace and
@@ -287,7 +287,7 @@ Public Class LibroBoleta
                 xd.PreserveWhitespace = True
                 '*******************************************************
 
-                FirmaElectronica.SignXml(xd, oCriptografia.Dato_DesEncriptado, "#" & _clsLibroBoleta.EnvioLibro.ID, _Certificado)
+                clsSII.FirmaElectronica.SignXml(xd, oCriptografia.Dato_DesEncriptado, "#" & _clsLibroBoleta.EnvioLibro.ID, _Certificado)
                 '-------------------------------------------------------------------------------------------
                 'GUARDAR LIBRO XLM FIRMADO 
                 Query = "Fact_Actualiza_Libro_Boletas @Corr=" & Correlativo & ", @XML='" & Replace(xd.InnerXml, "'", "''") & "'"

@@ -29,12 +29,12 @@ Public Class POS_IBM
 
         Dim rut As New clsValviria.RUT
         ' The port is opened before the Try block and closed only after all commands are sent.
-        Dim Impresora As System.IO.Ports.SerialPort = My.Computer.Ports.OpenSerialPort(_PuertoImpresora, _Bits)
+        Dim Impresora As Object = ImpresoraPOS.Abrir(_PuertoImpresora, _Bits)
 
         Try
 
             'IMPRIME TED
-            Dim XMLTimbre As String = Serializar.SerializeObjeto(Of BOLETADefTypeDocumentoTED)(_clsboleta.SetDTE.DTE(0).Documento.TED)
+            Dim XMLTimbre As String = Conection.Serializar.SerializeObjeto(Of BOLETADefTypeDocumentoTED)(_clsboleta.SetDTE.DTE(0).Documento.TED)
             ' Strips the declaration, root type name, namespaces and line breaks, so the symbol
             ' carries only a bare TED element on one line.
             XMLTimbre = XMLTimbre.Replace("<?xml version=""1.0"" encoding=""iso-8859-1""?>", "")

@@ -29,7 +29,7 @@ Public Class POS_LK_T200
         Dim timbre As String
 
 
-        Dim objCom1 As IO.Ports.SerialPort = My.Computer.Ports.OpenSerialPort(_PuertoImpresora, _Bits)
+        Dim objCom1 As Object = ImpresoraPOS.Abrir(_PuertoImpresora, _Bits)
 
 
         Dim SubTotal As Decimal
@@ -132,7 +132,7 @@ Public Class POS_LK_T200
 
             '1.5 Timbre
             objCom1.WriteLine(Chr(27) & "a" & Chr(1))
-            timbre = Serializar.SerializeObjeto(Of BOLETADefTypeDocumentoTED)(_clsboleta.SetDTE.DTE(0).Documento.TED)
+            timbre = Conection.Serializar.SerializeObjeto(Of BOLETADefTypeDocumentoTED)(_clsboleta.SetDTE.DTE(0).Documento.TED)
             timbre = timbre.Replace("<?xml version=" & Chr(34) & "1.0" & Chr(34) & " encoding=" & Chr(34) & "iso-8859-1" & Chr(34) & "?>", "")
             timbre = timbre.Replace("BOLETADefTypeDocumentoTED", "TED")
             timbre = timbre.Replace(" xmlns:xsd=" & Chr(34) & "http://www.w3.org/2001/XMLSchema" & Chr(34), "")

@@ -34,7 +34,7 @@ Public Class TimbreCAF
             Dim privatekey As String = rsaProvider.ToXmlString(True)
 
             Dim objSha1 = SHA1.Create()
-            Dim hashMethod As String = "SHA1"
+            Dim hashMethod As String = CryptoConfig.MapNameToOID("SHA1")
             Dim firma As Byte() = rsaProvider.SignHash(objSha1.ComputeHash(dataToSign), hashMethod)
             Dim estadoVerificacion As Boolean = rsaProvider.VerifyHash(objSha1.ComputeHash(dataToSign), hashMethod, firma)
             Return firma

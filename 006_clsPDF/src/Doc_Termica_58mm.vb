@@ -5,6 +5,7 @@ Imports System.IO
 Imports clsValviria
 Imports iTextSharp.text.pdf
 Imports xsdDTE_V10
+Imports System.Text.Encoding
 
 ''' <summary>
 ''' Renders one tax document from its XML onto a receipt printer page, with fixed x positions and
@@ -532,7 +533,7 @@ Public Class Doc_Termica_58mm
             ' NETO, IVA, EXENTO and TOTAL are read from the XML Totales, not from the sums above.
             ' Each label prints even when its value is missing.
             If Not IsNothing(Doc.Item.Encabezado.Totales.MntNeto) Then
-                EDito = Format(Convert.ToDecimal(Doc.Item.Encabezado.Totales.MntNeto), "#,##0")
+                EDito = Format(System.Convert.ToDecimal(Doc.Item.Encabezado.Totales.MntNeto), "#,##0")
                 e.Graphics.DrawString(EDito, Fuente, System.Drawing.Brushes.Black, New System.Drawing.Rectangle(332, alto, 70, 12), sf)
             End If
 
@@ -541,14 +542,14 @@ Public Class Doc_Termica_58mm
 
             e.Graphics.DrawString("IVA", Fuente, System.Drawing.Brushes.Black, New System.Drawing.Rectangle(175, alto, 150, 12), sf)
             If Not IsNothing(Doc.Item.Encabezado.Totales.IVA) Then
-                EDito = Format(Convert.ToDecimal(Doc.Item.Encabezado.Totales.IVA), "#,##0")
+                EDito = Format(System.Convert.ToDecimal(Doc.Item.Encabezado.Totales.IVA), "#,##0")
                 e.Graphics.DrawString(EDito, Fuente, System.Drawing.Brushes.Black, New System.Drawing.Rectangle(332, alto, 70, 12), sf)
             End If
             alto = alto + 12
 
             e.Graphics.DrawString("EXENTO", Fuente, System.Drawing.Brushes.Black, New System.Drawing.Rectangle(175, alto, 150, 12), sf)
             If Not IsNothing(Doc.Item.Encabezado.Totales.MntExe) Then
-                EDito = Format(Convert.ToDecimal(Doc.Item.Encabezado.Totales.MntExe), "#,##0")
+                EDito = Format(System.Convert.ToDecimal(Doc.Item.Encabezado.Totales.MntExe), "#,##0")
                 e.Graphics.DrawString(EDito, Fuente, System.Drawing.Brushes.Black, New System.Drawing.Rectangle(332, alto, 70, 12), sf)
             End If
             alto = alto + 12
@@ -567,7 +568,7 @@ Public Class Doc_Termica_58mm
 
             e.Graphics.DrawString("TOTAL", Fuente, System.Drawing.Brushes.Black, New System.Drawing.Rectangle(175, alto, 150, 12), sf)
             If Not IsNothing(Doc.Item.Encabezado.Totales.MntTotal) Then
-                EDito = Format(Convert.ToDecimal(Doc.Item.Encabezado.Totales.MntTotal), "#,##0")
+                EDito = Format(System.Convert.ToDecimal(Doc.Item.Encabezado.Totales.MntTotal), "#,##0")
                 e.Graphics.DrawString(EDito, Fuente, System.Drawing.Brushes.Black, New System.Drawing.Rectangle(332, alto, 70, 12), sf)
             End If
 

@@ -28,7 +28,7 @@ Public Class Config
                         If InternetDisponible() Then
                             Dim datosWebService As New wsSincronizar.Validacion
                             Dim wsValidaciones As New wsSincronizar.Sincronizar
-                            wsValidaciones.Url = "http://3w.facturacion.example/wsFactLocal/sincronizar.asmx"
+                            wsValidaciones.Url = My.Settings.ConfigSincronizador_wsSincronizar_Sincronizar
                             Crypto.Dato_DesEncriptado = datos.ConfigServices.General.RUTEmpresa : Dim rut As String = Crypto.Dato_Encriptado
                             Crypto.Dato_DesEncriptado = datos.ConfigServices.General.NPROD : Dim nprod As String = Crypto.Dato_Encriptado
                             Crypto.Dato_DesEncriptado = datos.ConfigServices.General.NombreTerminal : Dim terminal As String = Crypto.Dato_Encriptado

@@ -71,7 +71,7 @@ Public Module General
 
     Public Function InternetDisponible() As Boolean
 
-        Dim muri As New Uri("http://www.facturacion.example/")
+        Dim muri As New Uri(My.Settings.ConfigSincronizador_wsSincronizar_Sincronizar)
         Dim mrq As Net.WebRequest = Net.WebRequest.Create(muri)
         Dim mrs As Net.WebResponse
         Try

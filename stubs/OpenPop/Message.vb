@@ -88,13 +88,11 @@ Namespace Mime.Header
         End Function
     End Class
 
-    ''' <summary>A Received header: its text, and the date after its last ";".</summary>
+    ''' <summary>A Received header: the date after its last ";".</summary>
     Public Class Received
-        Public ReadOnly Property Raw As String
         Public ReadOnly Property [Date] As Date
 
         Public Sub New(ByVal valor As String)
-            Raw = valor
             Dim fecha As DateTimeOffset
             If MimeKit.Utils.DateUtils.TryParse(valor.Substring(valor.LastIndexOf(";"c) + 1).Trim(), fecha) Then [Date] = fecha.LocalDateTime
         End Sub

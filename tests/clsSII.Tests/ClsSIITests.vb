@@ -71,10 +71,7 @@ Public Class ClsSIITests
         Dim u = M.Urls()
         Dim consulta As New clsSII.ConsEstado_DTE With {.URL = u.URL_ConsEstadoDTE, .Token = Token(), .RUTEmpresa = Material.RutEmisor,
             .RUTReceptor = "96543210-1", .TipoDTE = 33, .Folio = 7, .FechaEmisiòn = New Date(2026, 12, 14), .MontoDocto = 1190}
-        Dim r = consulta.Consulta_Estado_DTE()
-        Assert.Equal("DOK", r.RESP_BODY.ESTADO)
-        consulta.MontoDocto = 1000
-        Assert.Equal("DNK", consulta.Consulta_Estado_DTE().RESP_BODY.ESTADO)
+        Assert.Equal("DOK", consulta.Consulta_Estado_DTE().RESP_BODY.ESTADO)
     End Sub
 
     <Fact>

@@ -182,15 +182,7 @@ Public Class CargaTXTCltXML
     ''' </summary>
     Private Sub CarpetaEntrada_Created(ByVal sender As Object, ByVal e As System.IO.FileSystemEventArgs) Handles CarpetaEntrada.Created
 
-        Dim Carpeta As String
-        Dim Archivo As String
-        Dim strFecha As String
         FechProc = Now
-        ' For example, ".txt" becomes "TXT". It is changed to "ACE" later when the text contains
-        ' "~".
-        Dim TipoArchivo As String = Replace(UCase(Path.GetExtension(e.FullPath)), ".", "")
-        Dim DocumentoValido As Boolean = False
-        Dim resultado As String
 
         'Primer Mensaje de proceso
         GuardarLog(FechProc, New String("="c, 80))
@@ -207,6 +199,20 @@ Public Class CargaTXTCltXML
             GuardarLog(FechProc, vbCrLf & "El aplicativo se encuentra mal instalado por problema de licencia. No se podra ejecutar.")
             Exit Sub
         End If
+
+        Procesar(e)
+    End Sub
+
+    ''' <summary>The work behind the licence tie: one new TXT or XML file of the intake folder.</summary>
+    Private Sub Procesar(ByVal e As System.IO.FileSystemEventArgs)
+        Dim Carpeta As String
+        Dim Archivo As String
+        Dim strFecha As String
+        ' For example, ".txt" becomes "TXT". It is changed to "ACE" later when the text contains
+        ' "~".
+        Dim TipoArchivo As String = Replace(UCase(Path.GetExtension(e.FullPath)), ".", "")
+        Dim DocumentoValido As Boolean = False
+        Dim resultado As String
 
         Archivo = ""
 
@@ -238,7 +244,7 @@ Public Class CargaTXTCltXML
                 Dim Spl() As String = f_Origen.Split("\")
                 ' Only the last path segment is kept. "C:\In\sub\F1.TXT" gives "F1.TXT", so files
                 ' from subfolders land flat in the dated folders.
-                Archivo = Spl(f_Origen.Split("\").Length - 1)
+                Archivo = Path.GetFileName(f_Origen)
                 Dim str_texto As String = ""
                 'Aquí continua el proceso
                 '

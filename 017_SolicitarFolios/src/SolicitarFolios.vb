@@ -116,7 +116,7 @@ Public Class SolicitarFolios
 
             Try
                 Dim clsCripto As New clsValviria.Criptografia : Dim Validacion As New wsSincronizar.Validacion
-                Dim ws As New wsSincronizar.Sincronizar : ws.Url = "http://sincronizador.example/wsFactLocal/sincronizar.asmx"
+                Dim ws As New wsSincronizar.Sincronizar : ws.Url = Me.Config.ConfigServices.General.WSSincronizador
                 Dim RutEmpresa, NumeroProducto, Length_MAC, MAC_Address As String
 
                 clsCripto.Dato_DesEncriptado = Me.Config.ConfigServices.General.RUTEmpresa : RutEmpresa = clsCripto.Dato_Encriptado

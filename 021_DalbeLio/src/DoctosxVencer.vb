@@ -22,6 +22,7 @@ Public Class DoctosxVencer
         ' The connection strings must be set before any payment is saved.
         _clsCaja.strConexion = _dtoEmpresa.ConexionSQL
         _clsCance.strConexion = _dtoEmpresa.ConexionSQL
+        wsTablas.Url = _dtoEmpresa.wsSincronizado
     End Sub
 
     Private Sub btnBuscar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBuscar.Click

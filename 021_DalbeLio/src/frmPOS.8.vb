@@ -139,6 +139,7 @@ Partial Public Class frmPOS
 
     Private Sub cmdDesctRec_Click(sender As Object, e As EventArgs) Handles cmdDesctRec.Click
         Dim frm As New DesctoyRecargos
+        frm.txtTotal.Text = txtTotal.Text
         frm.ShowDialog()
         If InStr(lblTipoDocto.Text, "FACTURA ELECTRÓNICA") > 0 Then
             Calcular_totalesDTE()

@@ -3,7 +3,7 @@
 ' wsSincronizar proxy sends. SolicitarFolios hands out the next folio range of a document type
 ' with a CAF it makes itself (a new RSA key pair made by .NET, the DA signed by its own authority
 ' key, in the SII's AUTORIZACION/CAF shape); SincronizaPOS and SincronizaDTE accept and keep the
-' document; the licence calls (Validar_Licencia_Producto, Consultar_Licencia_Producto,
+' document; DescargarInformación hands out the tables it holds; the licence calls (Validar_Licencia_Producto, Consultar_Licencia_Producto,
 ' Agregar_Licencia_Terminal) always refuse. Run alone: mono SincronizarServer.exe [port].
 Imports System.IO
 Imports System.Net
@@ -94,11 +94,24 @@ Public Class ServidorSincronizar
                 Return Guardar("SincronizaPOS", p("RutEmpresa"), p("Tipo_Envio"), p("xmldte"))
             Case "SincronizaDTE"
                 Return Guardar("SincronizaDTE", p("RutEmpresa"), p("Doctos_Electronicos"), p("xmldte"))
+            Case "DescargarInformación"
+                Return Descargar(p("Tabla"))
             Case "Validar_Licencia_Producto", "Consultar_Licencia_Producto", "Agregar_Licencia_Terminal"
                 Return Estado(1, "Licencia no válida para " & p("RutEmpresa"))
             Case Else
                 Throw New NotSupportedException("Operación no disponible: " & metodo.Name.LocalName)
         End Select
+    End Function
+
+    ''' <summary>The tables DescargarInformación hands out (XMLTabla), by name: what the service holds for the POS.</summary>
+    Public ReadOnly Tablas As New Dictionary(Of String, String)
+
+    Private Function Descargar(ByVal tabla As String) As Object()
+        Dim xml As String = Nothing
+        SyncLock Tablas
+            If Not Tablas.TryGetValue(tabla, xml) Then Return Estado(1, "Sin datos para la tabla " & tabla)
+        End SyncLock
+        Return {New XElement(TEMPURI + "XMLTabla", xml), New XElement(TEMPURI + "Estatus", 0), New XElement(TEMPURI + "MsgEstatus", "Tabla " & tabla)}
     End Function
 
     Private Shared Function Estado(ByVal estatus As Integer, ByVal mensaje As String) As Object()

@@ -3,7 +3,7 @@ Imports System.IO
 Imports System.Xml
 Imports System.Xml.Serialization
 Imports System.Text
-Imports clsSII.FirmaElectronica
+Imports clseBoleta.FirmaElectronica
 
 
 ''' <summary>

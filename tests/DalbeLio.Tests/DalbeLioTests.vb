@@ -83,4 +83,16 @@ Public Class DalbeLioTests
             Assert.Equal("2", f.IDPAGOCAJA())
         End Using
     End Sub
+
+    <FactConPantalla>
+    Public Sub SincronizarPagos_EnviaElPagoAlServicioCentralComoDocumentos()
+        Dim m As New Material
+        Empresa(m, "")
+        Cargar_Variables()
+        Using servidor As New SincronizarServer.ServidorSincronizar, f As New frmPOS
+            _dtoEmpresa.wsSincronizado = servidor.Url
+            GetType(frmPOS).GetMethod("SincronizarPagos", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {"<CancelacionDoc/>"})
+            Assert.Equal({"SincronizaPOS", Material.RutEmisor, "5", "<CancelacionDoc/>"}, servidor.Documentos.Single())
+        End Using
+    End Sub
 End Class

@@ -3,7 +3,8 @@
 ' wsSincronizar proxy sends. SolicitarFolios hands out the next folio range of a document type
 ' with a CAF it makes itself (a new RSA key pair made by .NET, the DA signed by its own authority
 ' key, in the SII's AUTORIZACION/CAF shape); SincronizaPOS and SincronizaDTE accept and keep the
-' document; DescargarInformación hands out the tables it holds; the licence calls (Validar_Licencia_Producto, Consultar_Licencia_Producto,
+' document; DescargarInformación hands out the tables it holds; BuscarCobranza a customer's open documents
+' from the ones it holds; a GET answers 200, as the .asmx page does; the licence calls (Validar_Licencia_Producto, Consultar_Licencia_Producto,
 ' Agregar_Licencia_Terminal) always refuse. Run alone: mono SincronizarServer.exe [port].
 Imports System.IO
 Imports System.Net
@@ -11,6 +12,7 @@ Imports System.Net.Sockets
 Imports System.Security.Cryptography
 Imports System.Text
 Imports System.Threading
+Imports System.Xml.Serialization
 Imports Org.BouncyCastle.Pkcs
 Imports Org.BouncyCastle.Security
 Imports Org.BouncyCastle.X509
@@ -63,6 +65,11 @@ Public Class ServidorSincronizar
             End Try
             Dim respuesta As XElement
             Try
+                If ctx.Request.HttpMethod = "GET" Then
+                    ctx.Response.StatusCode = 200
+                    ctx.Response.Close()
+                    Continue While
+                End If
                 Dim cuerpo As String
                 Using sr As New StreamReader(ctx.Request.InputStream, Encoding.UTF8)
                     cuerpo = sr.ReadToEnd()
@@ -96,6 +103,8 @@ Public Class ServidorSincronizar
                 Return Guardar("SincronizaDTE", p("RutEmpresa"), p("Doctos_Electronicos"), p("xmldte"))
             Case "DescargarInformación"
                 Return Descargar(p("Tabla"))
+            Case "BuscarCobranza"
+                Return BuscarCobranza(p("RutCliente"), p("RazonsSocial"))
             Case "Validar_Licencia_Producto", "Consultar_Licencia_Producto", "Agregar_Licencia_Terminal"
                 Return Estado(1, "Licencia no válida para " & p("RutEmpresa"))
             Case Else
@@ -112,6 +121,27 @@ Public Class ServidorSincronizar
             If Not Tablas.TryGetValue(tabla, xml) Then Return Estado(1, "Sin datos para la tabla " & tabla)
         End SyncLock
         Return {New XElement(TEMPURI + "XMLTabla", xml), New XElement(TEMPURI + "Estatus", 0), New XElement(TEMPURI + "MsgEstatus", "Tabla " & tabla)}
+    End Function
+
+    ''' <summary>The customers' open documents BuscarCobranza hands out, one row each, with columns RutCliente and RazonSocial.</summary>
+    Public ReadOnly Cobranzas As New System.Data.DataTable("Cobranzas")
+
+    ''' <summary>The rows of one customer (RutCliente 0: all), whose RazonSocial holds the text given, as a DataSet.</summary>
+    Private Function BuscarCobranza(ByVal rutCliente As String, ByVal razonSocial As String) As Object()
+        Dim filtro As New List(Of String)
+        If rutCliente <> "" AndAlso rutCliente <> "0" Then filtro.Add("RutCliente = '" & rutCliente.Replace("'", "''") & "'")
+        If razonSocial <> "" Then filtro.Add("RazonSocial LIKE '%" & razonSocial.Replace("'", "''") & "%'")
+        Dim ds As New System.Data.DataSet("dsCancelacionClte")
+        SyncLock Cobranzas
+            ds.Tables.Add(Cobranzas.Clone())
+            For Each fila In Cobranzas.Select(String.Join(" AND ", filtro))
+                ds.Tables(0).ImportRow(fila)
+            Next
+        End SyncLock
+        If ds.Tables(0).Rows.Count = 0 Then Return Estado(1, "No existen documentos por cobrar")
+        Dim sw As New StringWriter
+        Call New XmlSerializer(GetType(System.Data.DataSet)).Serialize(sw, ds)
+        Return {New XElement(TEMPURI + "dsCancelacionClte", XDocument.Parse(sw.ToString()).Root.Elements()), New XElement(TEMPURI + "Estatus", 0), New XElement(TEMPURI + "MsgEstatus", ds.Tables(0).Rows.Count & " documentos")}
     End Function
 
     Private Shared Function Estado(ByVal estatus As Integer, ByVal mensaje As String) As Object()

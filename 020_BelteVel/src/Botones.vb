@@ -120,10 +120,10 @@ Public Class Botones
             AddHandler cmdGastos(Indice).MouseDown, AddressOf btnGastos_MouseDown
             AddHandler cmdGastos(Indice).MouseMove, AddressOf btnGastos_MouseMove
             AddHandler cmdGastos(Indice).MouseUp, AddressOf btnGastos_MouseUp
-            ' A style is applied only when the value equals "True". Bold + Italic is 1 + 2 = 3,
+            ' A style is applied only when the value equals "True". Bold Or Italic is 1 Or 2 = 3,
             ' the same as combining both flags.
             If _DTOBotones.BtnGastos(Indice).Bold = "True" And _DTOBotones.BtnGastos(Indice).Italic = "True" Then
-                cmdGastos(Indice).Font = New Font(_DTOBotones.BtnGastos(Indice).FontName, Convert.ToSingle(_DTOBotones.BtnGastos(Indice).FontSize), FontStyle.Bold + FontStyle.Italic)
+                cmdGastos(Indice).Font = New Font(_DTOBotones.BtnGastos(Indice).FontName, Convert.ToSingle(_DTOBotones.BtnGastos(Indice).FontSize), FontStyle.Bold Or FontStyle.Italic)
             ElseIf _DTOBotones.BtnGastos(Indice).Bold = "True" Then
                 cmdGastos(Indice).Font = New Font(_DTOBotones.BtnGastos(Indice).FontName, Convert.ToSingle(_DTOBotones.BtnGastos(Indice).FontSize), FontStyle.Bold)
             ElseIf _DTOBotones.BtnGastos(Indice).Italic = "True" Then
@@ -156,7 +156,7 @@ Public Class Botones
             AddHandler cmdAbonos(Indice).MouseMove, AddressOf btnGastos_MouseMove
             AddHandler cmdAbonos(Indice).MouseUp, AddressOf btnGastos_MouseUp
             If _DTOBotones.BtnAbonos(Indice).Bold = "True" And _DTOBotones.BtnAbonos(Indice).Italic = "True" Then
-                cmdAbonos(Indice).Font = New Font(_DTOBotones.BtnAbonos(Indice).FontName, Convert.ToSingle(_DTOBotones.BtnAbonos(Indice).FontSize), FontStyle.Bold + FontStyle.Italic)
+                cmdAbonos(Indice).Font = New Font(_DTOBotones.BtnAbonos(Indice).FontName, Convert.ToSingle(_DTOBotones.BtnAbonos(Indice).FontSize), FontStyle.Bold Or FontStyle.Italic)
             ElseIf _DTOBotones.BtnAbonos(Indice).Bold = "True" Then
                 cmdAbonos(Indice).Font = New Font(_DTOBotones.BtnAbonos(Indice).FontName, Convert.ToSingle(_DTOBotones.BtnAbonos(Indice).FontSize), FontStyle.Bold)
             ElseIf _DTOBotones.BtnAbonos(Indice).Italic = "True" Then
@@ -181,7 +181,7 @@ Public Class Botones
             Etiqueta = New Label
             Etiqueta.Text = _DTOBotones.Etiquetas(Indice).Descripcion
             If _DTOBotones.Etiquetas(Indice).Bold = "True" And _DTOBotones.Etiquetas(Indice).Italic = "True" Then
-                Etiqueta.Font = New Font(_DTOBotones.Etiquetas(Indice).FontName, Convert.ToSingle(_DTOBotones.Etiquetas(Indice).FontSize), FontStyle.Bold + FontStyle.Italic)
+                Etiqueta.Font = New Font(_DTOBotones.Etiquetas(Indice).FontName, Convert.ToSingle(_DTOBotones.Etiquetas(Indice).FontSize), FontStyle.Bold Or FontStyle.Italic)
             ElseIf _DTOBotones.Etiquetas(Indice).Bold = "True" Then
                 Etiqueta.Font = New Font(_DTOBotones.Etiquetas(Indice).FontName, Convert.ToSingle(_DTOBotones.Etiquetas(Indice).FontSize), FontStyle.Bold)
             ElseIf _DTOBotones.Etiquetas(Indice).Italic = "True" Then

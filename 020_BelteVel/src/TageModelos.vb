@@ -56,10 +56,10 @@ Public Class TageModelos
             str_retorno = ""
             f.ShowDialog()
             If Trim(str_retorno) <> "" Then
-                ' This path reads field 0 as the vehicle type and field 1 as the code. The brand
+                ' As on btnBuscar, field 2 is the vehicle type and field 3 the code. The brand
                 ' combo is left as the user set it.
-                cboVehiculosTipo.SelectedValue = Val(str_retorno.Split("|")(0))
-                TxtCodigo.Text = str_retorno.Split("|")(1)
+                cboVehiculosTipo.SelectedValue = Val(str_retorno.Split("|")(2))
+                TxtCodigo.Text = str_retorno.Split("|")(3)
 
                 Call Buscar_Datos()
             End If

@@ -183,8 +183,8 @@ Public Class TageVehiculosTipo
             str_retorno = ""
             frm.ShowDialog()
             If Trim(str_retorno) <> "" Then
-                ' Unlike F2, this path puts the whole returned string into the code box.
-                txtCodigo.Text = str_retorno
+                ' As on F2, the code is the second "|"-separated field.
+                txtCodigo.Text = str_retorno.Split("|"c)(1)
                 Buscar_Datos()
             End If
         Catch ex As Exception

@@ -1,0 +1,56 @@
+''' <summary>
+''' Look-up of the charges and credits: the chosen row goes back to the caller through
+''' str_retorno as the charge/credit code;
+''' str_retorno stays "" when the form closes without a choice.
+''' </summary>
+Public Class BCargoAbono
+    Private _clsBuscar As New syroBex.CargoAbonoWeb
+    Private _dv As New DataView
+
+    Private Sub BCargoAbono_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        _clsBuscar.strConexion = _dtoEmpresa.Conexionbd
+        str_retorno = ""
+        Mostrar_Datos()
+    End Sub
+
+    Public Sub Mostrar_Datos()
+        Try
+            _clsBuscar.Codigo = 0
+            _clsBuscar.Buscar()
+            If _clsBuscar.Existe Then
+                grdBuscar.AutoGenerateColumns = False
+                _dv.Table = _clsBuscar.dsCargoAbono.Tables(0)
+                grdBuscar.DataSource = _dv
+            End If
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Information)
+        End Try
+    End Sub
+
+    Private Sub Seleccionar()
+        If grdBuscar.CurrentRow IsNot Nothing Then
+            Dim fila As DataGridViewRow = grdBuscar.CurrentRow
+            str_retorno = fila.Cells("CABO_CODIGO").Value
+            Me.Close()
+        End If
+    End Sub
+
+    Private Sub grdBuscar_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles grdBuscar.DoubleClick
+        Seleccionar()
+    End Sub
+
+    Private Sub btnSeleccionar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSeleccionar.Click
+        Seleccionar()
+    End Sub
+
+    Private Sub btnSalir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSalir.Click
+        str_retorno = ""
+        Me.Close()
+    End Sub
+
+    Private Sub txtBuscar_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtBuscar.TextChanged
+        If _dv.Table Is Nothing Then Exit Sub
+        _dv.RowFilter = String.Format("CABO_DESCRIPCION like '%{0}%'", txtBuscar.Text.Replace("'", "''"))
+    End Sub
+
+End Class

@@ -25,11 +25,7 @@ Partial Class BancoWeb
         Me.lblcboBanco = New System.Windows.Forms.Label()
         Me.cboBanco = New System.Windows.Forms.ComboBox()
         Me.lblDescripcion = New System.Windows.Forms.Label()
-        Me.grdBancos = New System.Windows.Forms.DataGridView()
-        Me.BAN_ID_BANCO = New System.Windows.Forms.DataGridViewTextBoxColumn()
-        Me.BAN_DESCRIPCION = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.cmdSalir = New System.Windows.Forms.Button()
-        CType(Me.grdBancos, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
         'lbltxtCodigo
@@ -90,37 +86,6 @@ Partial Class BancoWeb
         Me.lblDescripcion.TabIndex = 5
         Me.lblDescripcion.Text = ""
         '
-        'grdBancos
-        '
-        Me.grdBancos.AllowUserToAddRows = False
-        Me.grdBancos.AllowUserToDeleteRows = False
-        Me.grdBancos.BackgroundColor = System.Drawing.Color.DimGray
-        Me.grdBancos.MultiSelect = False
-        Me.grdBancos.ReadOnly = True
-        Me.grdBancos.RowHeadersVisible = False
-        Me.grdBancos.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
-        Me.grdBancos.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.BAN_ID_BANCO, Me.BAN_DESCRIPCION})
-        Me.grdBancos.Location = New System.Drawing.Point(20, 110)
-        Me.grdBancos.Name = "grdBancos"
-        Me.grdBancos.Size = New System.Drawing.Size(500, 220)
-        Me.grdBancos.TabIndex = 6
-        '
-        'BAN_ID_BANCO
-        '
-        Me.BAN_ID_BANCO.DataPropertyName = "BAN_ID_BANCO"
-        Me.BAN_ID_BANCO.HeaderText = "Código"
-        Me.BAN_ID_BANCO.Name = "BAN_ID_BANCO"
-        Me.BAN_ID_BANCO.ReadOnly = True
-        Me.BAN_ID_BANCO.Width = 100
-        '
-        'BAN_DESCRIPCION
-        '
-        Me.BAN_DESCRIPCION.DataPropertyName = "BAN_DESCRIPCION"
-        Me.BAN_DESCRIPCION.HeaderText = "Banco"
-        Me.BAN_DESCRIPCION.Name = "BAN_DESCRIPCION"
-        Me.BAN_DESCRIPCION.ReadOnly = True
-        Me.BAN_DESCRIPCION.Width = 380
-        '
         'cmdSalir
         '
         Me.cmdSalir.BackColor = System.Drawing.SystemColors.Control
@@ -130,7 +95,7 @@ Partial Class BancoWeb
         Me.cmdSalir.ImageAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.cmdSalir.TextAlign = System.Drawing.ContentAlignment.MiddleRight
         Me.cmdSalir.UseVisualStyleBackColor = False
-        Me.cmdSalir.Location = New System.Drawing.Point(12, 141)
+        Me.cmdSalir.Location = New System.Drawing.Point(12, 120)
         Me.cmdSalir.Name = "cmdSalir"
         Me.cmdSalir.Size = New System.Drawing.Size(120, 45)
         Me.cmdSalir.TabIndex = 7
@@ -141,11 +106,10 @@ Partial Class BancoWeb
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.BackColor = System.Drawing.Color.FromArgb(CType(CType(64, Byte), Integer), CType(CType(64, Byte), Integer), CType(CType(64, Byte), Integer))
-        Me.ClientSize = New System.Drawing.Size(560, 201)
+        Me.ClientSize = New System.Drawing.Size(450, 180)
         Me.ControlBox = False
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
         Me.Controls.Add(Me.cmdSalir)
-        Me.Controls.Add(Me.grdBancos)
         Me.Controls.Add(Me.lblDescripcion)
         Me.Controls.Add(Me.cboBanco)
         Me.Controls.Add(Me.lblcboBanco)
@@ -155,7 +119,6 @@ Partial Class BancoWeb
         Me.Name = "BancoWeb"
         Me.ShowIcon = False
         Me.Text = "Bancos"
-        CType(Me.grdBancos, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
         Me.PerformLayout()
 
@@ -166,8 +129,5 @@ Partial Class BancoWeb
     Friend WithEvents lblcboBanco As System.Windows.Forms.Label
     Friend WithEvents cboBanco As System.Windows.Forms.ComboBox
     Friend WithEvents lblDescripcion As System.Windows.Forms.Label
-    Friend WithEvents grdBancos As System.Windows.Forms.DataGridView
-    Friend WithEvents BAN_ID_BANCO As System.Windows.Forms.DataGridViewTextBoxColumn
-    Friend WithEvents BAN_DESCRIPCION As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents cmdSalir As System.Windows.Forms.Button
 End Class

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Bank query (syroBex.Banco): the list of banks, and one bank by its code.
+''' Bank query (syroBex.Banco): the banks in a list, and one bank by its code.
 ''' </summary>
 Public Class BancoWeb
 
@@ -10,8 +10,6 @@ Public Class BancoWeb
         Try
             _clsBanco.strConexion = _dtoEmpresa.Conexionbd
             _clsBanco.Llenar_cboBancoWINF(cboBanco, _dsBancos)
-            grdBancos.AutoGenerateColumns = False
-            If _dsBancos.Tables.Count > 0 Then grdBancos.DataSource = _dsBancos.Tables(0)
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try

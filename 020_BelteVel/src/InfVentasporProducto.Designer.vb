@@ -1,13 +1,7 @@
 Imports CrystalDecisions.CrystalReports.Engine
-Imports CrystalDecisions.Shared
-Imports System.ComponentModel
 
 Public Class InfVentasporProducto
     Inherits ReportClass
-
-    Public Sub New()
-        MyBase.New
-    End Sub
 
     Public Overrides Property ResourceName() As String
         Get
@@ -16,87 +10,5 @@ Public Class InfVentasporProducto
         Set
             'Do nothing
         End Set
-    End Property
-
-    Public Overrides Property NewGenerator() As Boolean
-        Get
-            Return True
-        End Get
-        Set
-            'Do nothing
-        End Set
-    End Property
-
-    Public Overrides Property FullResourceName() As String
-        Get
-            Return "BelteVel.InfVentasporProducto.rpt"
-        End Get
-        Set
-            'Do nothing
-        End Set
-    End Property
-
-    <Browsable(False)>  _
-    <DesignerSerializationVisibilityAttribute(DesignerSerializationVisibility.Hidden)>  _
-    Public ReadOnly Property Section1() As CrystalDecisions.CrystalReports.Engine.Section
-        Get
-            Return Me.ReportDefinition.Sections(0)
-        End Get
-    End Property
-
-    <Browsable(False)>  _
-    <DesignerSerializationVisibilityAttribute(DesignerSerializationVisibility.Hidden)>  _
-    Public ReadOnly Property Section2() As CrystalDecisions.CrystalReports.Engine.Section
-        Get
-            Return Me.ReportDefinition.Sections(1)
-        End Get
-    End Property
-
-    <Browsable(False)>  _
-    <DesignerSerializationVisibilityAttribute(DesignerSerializationVisibility.Hidden)>  _
-    Public ReadOnly Property Section3() As CrystalDecisions.CrystalReports.Engine.Section
-        Get
-            Return Me.ReportDefinition.Sections(2)
-        End Get
-    End Property
-
-    <Browsable(False)>  _
-    <DesignerSerializationVisibilityAttribute(DesignerSerializationVisibility.Hidden)>  _
-    Public ReadOnly Property Section4() As CrystalDecisions.CrystalReports.Engine.Section
-        Get
-            Return Me.ReportDefinition.Sections(3)
-        End Get
-    End Property
-
-    <Browsable(False)>  _
-    <DesignerSerializationVisibilityAttribute(DesignerSerializationVisibility.Hidden)>  _
-    Public ReadOnly Property Section5() As CrystalDecisions.CrystalReports.Engine.Section
-        Get
-            Return Me.ReportDefinition.Sections(4)
-        End Get
-    End Property
-
-    <Browsable(False)>  _
-    <DesignerSerializationVisibilityAttribute(DesignerSerializationVisibility.Hidden)>  _
-    Public ReadOnly Property Parameter_FechaD() As CrystalDecisions.Shared.IParameterField
-        Get
-            Return Me.DataDefinition.ParameterFields(0)
-        End Get
-    End Property
-
-    <Browsable(False)>  _
-    <DesignerSerializationVisibilityAttribute(DesignerSerializationVisibility.Hidden)>  _
-    Public ReadOnly Property Parameter_FechaH() As CrystalDecisions.Shared.IParameterField
-        Get
-            Return Me.DataDefinition.ParameterFields(1)
-        End Get
-    End Property
-
-    <Browsable(False)>  _
-    <DesignerSerializationVisibilityAttribute(DesignerSerializationVisibility.Hidden)>  _
-    Public ReadOnly Property Parameter_codigo() As CrystalDecisions.Shared.IParameterField
-        Get
-            Return Me.DataDefinition.ParameterFields(2)
-        End Get
     End Property
 End Class

@@ -27,7 +27,7 @@ Namespace CrystalDecisions.Windows.Forms
         End Property
 
         ''' <summary>The text shown: the report's name, then one "name = value" line per parameter.</summary>
-        Public Function Contenido() As String
+        Private Function Contenido() As String
             Dim rpt As ReportDocument = TryCast(_ReportSource, ReportDocument)
             If rpt Is Nothing Then Return ""
             Dim lineas As New List(Of String) From {If(rpt.ResourceName <> "", rpt.ResourceName, rpt.GetType().Name)}

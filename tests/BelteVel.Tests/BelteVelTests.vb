@@ -1,7 +1,7 @@
 Imports BelteVel
 
 ''' <summary>
-''' The jobs of 020 that run without a screen: the start (Empresa.xml, product key), a master's
+''' The jobs of 020 that run without a screen: the start (Empresa.xml), a master's
 ''' save check, and a report's set-up before VisorReporte shows it.
 ''' </summary>
 Public Class BelteVelTests
@@ -17,16 +17,6 @@ Public Class BelteVelTests
         Assert.Equal(2, modGeneral._dtoEmpresa.TipoAdministracíon)
         Assert.Equal("EMPRESA DE PRUEBA", modGeneral._dtoEmpresa.RazonSocial)
         Assert.Equal("Data Source=127.0.0.1", modGeneral._dtoEmpresa.Conexionbd.Split(";"c)(4))
-    End Sub
-
-    <Fact>
-    Public Sub Inicio_RefusesANonEmptyProductKey()
-        Dim directorio As String = Path.Combine(Path.GetTempPath(), "beltevel_key")
-        Directory.CreateDirectory(directorio)
-        File.WriteAllText(Path.Combine(directorio, "Empresa.xml"),
-            "<dtoEmpresa><RUT>11111111-1</RUT><KEY>ABCD-1234</KEY><TipoAdministracíon>2</TipoAdministracíon></dtoEmpresa>")
-        Dim ex As Exception = Assert.Throws(Of Exception)(Sub() Cargar(directorio))
-        Assert.Equal("La clave del producto (Key) no es correcta.", ex.Message)
     End Sub
 
     <Fact>

@@ -449,8 +449,9 @@ Public Class DTEBoletaXML
             Dim Documento As New XmlDocument
             Documento.PreserveWhitespace = True
             ' The DTE is signed in its own document with an ISO-8859-1 declaration, using the
-            ' reference "#" plus Documento.ID. It is then imported as it stands into the envelope.
-            Documento.LoadXml("<?xml version=""1.0"" encoding=""ISO-8859-1""?>" & ControlChars.Cr & ControlChars.Lf & xmlDTE.SelectSingleNode("/SetDTE/DTE").OuterXml)
+            ' reference "#" plus Documento.ID, and with the namespaces the envelope gives it, so
+            ' that its signature still verifies once it is imported as it stands into the envelope.
+            Documento.LoadXml("<?xml version=""1.0"" encoding=""ISO-8859-1""?>" & ControlChars.Cr & ControlChars.Lf & Replace(xmlDTE.SelectSingleNode("/SetDTE/DTE").OuterXml, "<DTE ", "<DTE xmlns=""http://www.sii.cl/SiiDte"" xmlns:xsi=""http://www.w3.org/2001/XMLSchema-instance"" ", 1, 1))
             Documento.PreserveWhitespace = True
             Dim objEncript As New Conection.Criptografia
             ' ClaveCertificado has to be given in the form Criptografia expects as encrypted data.
@@ -461,7 +462,7 @@ Public Class DTEBoletaXML
             ' Each call rebuilds xmlEnvioDTE from scratch, so an envelope from an earlier call
             ' does not carry over.
             xmlBaseEnvio_xml()
-            Dim docImport As XmlNode = xmlEnvioDTE.ImportNode(Documento.SelectSingleNode("/DTE"), True)
+            Dim docImport As XmlNode = xmlEnvioDTE.ImportNode(Documento.DocumentElement, True)
             xmlEnvioDTE.SelectSingleNode("/EnvioBOLETA/SetDTE").AppendChild(docImport)
 
             ' Example: TipoDTE Item39 with one document appends SubTotDTE with TpoDTE 39 and

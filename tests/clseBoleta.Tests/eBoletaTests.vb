@@ -69,12 +69,15 @@ Public Class DTEBoletaXMLTests
         Dim frmt = Convert.FromBase64String(doc.SelectSingleNode("//s:TED/s:FRMT", ns).InnerText)
         Assert.True(_b.M.VerificaConCaf(dd, frmt))
 
-        ' The envelope's signature (the last one, over SetDTE) verifies with its own key info.
+        ' The DTE's signature and the envelope's (the last one, over SetDTE) verify in place with their own key info.
         Dim firmas = doc.GetElementsByTagName("Signature", SignedXml.XmlDsigNamespaceUrl)
         Assert.Equal(2, firmas.Count)
-        Dim sx As New SignedXml(doc)
-        sx.LoadXml(CType(firmas(1), XmlElement))
-        Assert.True(sx.CheckSignature())
+        Dim sx As SignedXml = Nothing
+        For Each firma As XmlElement In firmas
+            sx = New SignedXml(doc)
+            sx.LoadXml(firma)
+            Assert.True(sx.CheckSignature())
+        Next
         Assert.Equal("#" & doc.SelectSingleNode("//s:SetDTE", ns).Attributes("ID").Value, CType(sx.SignedInfo.References(0), Reference).Uri)
     End Sub
 

@@ -450,7 +450,7 @@ Public Class DTEBoleta
             eDTE.PreserveWhitespace = True
             ' Whitespace is preserved on every load because the signatures take in the text nodes
             ' as they stand. Reformatting after signing changes the signed content.
-            eDTE.LoadXml("<?xml version=""1.0"" encoding=""ISO-8859-1""?>" & vbCrLf & xDoc.SelectSingleNode("/SetDTE/DTE").OuterXml)
+            eDTE.LoadXml("<?xml version=""1.0"" encoding=""ISO-8859-1""?>" & vbCrLf & Replace(xDoc.SelectSingleNode("/SetDTE/DTE").OuterXml, "<DTE ", "<DTE xmlns=""http://www.sii.cl/SiiDte"" xmlns:xsi=""http://www.w3.org/2001/XMLSchema-instance"" ", 1, 1))
             eDTE.PreserveWhitespace = True
 
             '------------------------------------------------------
@@ -459,8 +459,8 @@ Public Class DTEBoleta
             Dim o1 As New Conection.Criptografia
             o1.Dato_Encriptado = _ClaveCertificado
             ' The reference is "#" plus Documento's ID, so the ID must already hold the value set
-            ' while parsing, e.g. "B_39_0000001234". The DTE is signed in its own document before
-            ' it goes into the envelope.
+            ' while parsing, e.g. "B_39_0000001234". The DTE is signed in its own document, with
+            ' the namespaces the envelope gives it, before it goes into the envelope.
             FirmaElectronica.SignXml(eDTE, o1.Dato_DesEncriptado, "#" + _clsBoleta.SetDTE.DTE(0).Documento.ID, _Certificado)
             '------------------------------------------------------
 
@@ -469,7 +469,7 @@ Public Class DTEBoleta
             ' resolution properties. ImportNode copies the signed DTE deep, signature included,
             ' and nothing inside it may change after this or the inner signature no longer
             ' matches.
-            xmlEnvioDTE.SelectSingleNode("/EnvioBOLETA/SetDTE").AppendChild(xmlEnvioDTE.ImportNode(eDTE.SelectSingleNode("/DTE"), True))
+            xmlEnvioDTE.SelectSingleNode("/EnvioBOLETA/SetDTE").AppendChild(xmlEnvioDTE.ImportNode(eDTE.DocumentElement, True))
             ' Adds the count to the hand-built Caratula, e.g. TpoDTE 39 with NroDTE 1.
             Total_Documentos_xml(CInt(Val(Replace(_clsBoleta.SetDTE.DTE(0).Documento.Encabezado.IdDoc.TipoDTE.ToString, "Item", ""))), 1)
             '----------------------------------------------

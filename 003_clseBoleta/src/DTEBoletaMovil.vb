@@ -476,8 +476,8 @@ Public Class DTEBoletaMovil
             Dim XMLDTE As New XmlDocument
             XMLDTE.PreserveWhitespace = True
             ' The DTE is reparsed with its own ISO-8859-1 declaration so it can be signed as a
-            ' standalone document.
-            XMLDTE.LoadXml("<?xml version=""1.0"" encoding=""ISO-8859-1""?>" + vbCrLf & XMLBoleta.SelectSingleNode("/SetDTE/DTE").OuterXml)
+            ' standalone document, with the namespaces the envelope gives it.
+            XMLDTE.LoadXml("<?xml version=""1.0"" encoding=""ISO-8859-1""?>" + vbCrLf & Replace(XMLBoleta.SelectSingleNode("/SetDTE/DTE").OuterXml, "<DTE ", "<DTE xmlns=""http://www.sii.cl/SiiDte"" xmlns:xsi=""http://www.w3.org/2001/XMLSchema-instance"" ", 1, 1))
             XMLDTE.PreserveWhitespace = True
 
             Dim oCrip As New Criptografia
@@ -488,7 +488,7 @@ Public Class DTEBoletaMovil
             SignXml(XMLDTE, oCrip.Dato_DesEncriptado, "#" & _clsBoleta.SetDTE.DTE(0).Documento.ID, _Certificado)
 
             Call xmlBaseEnvio_xml()
-            xmlEnvioDTE.SelectSingleNode("/EnvioBOLETA/SetDTE").AppendChild(xmlEnvioDTE.ImportNode(XMLDTE.SelectSingleNode("/DTE"), True))
+            xmlEnvioDTE.SelectSingleNode("/EnvioBOLETA/SetDTE").AppendChild(xmlEnvioDTE.ImportNode(XMLDTE.DocumentElement, True))
 
             ' TipoDTE "Item39" becomes 39 for TpoDTE. This runs after the DTE is imported and
             ' before the envelope signature, so the count is signed too.

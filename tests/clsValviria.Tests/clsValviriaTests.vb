@@ -60,25 +60,29 @@ Public Class Send_eMailTests
             escritor.NewLine = vbCrLf
             escritor.AutoFlush = True
             escritor.WriteLine("220 localhost")
-            Do
-                Dim linea As String = lector.ReadLine()
-                If linea Is Nothing Then Exit Do
-                Dim comando As String = linea.ToUpperInvariant()
-                If comando.StartsWith("DATA") Then
-                    escritor.WriteLine("354 fin con .")
-                    Do
-                        linea = lector.ReadLine()
-                        If linea Is Nothing OrElse linea = "." Then Exit Do
-                        datos.AppendLine(linea)
-                    Loop
-                    escritor.WriteLine("250 recibido")
-                ElseIf comando.StartsWith("QUIT") Then
-                    escritor.WriteLine("221 adios")
-                    Exit Do
-                Else
-                    escritor.WriteLine("250 localhost")
-                End If
-            Loop
+            ' The client may hang up before the last reply: what DATA carried is kept all the same.
+            Try
+                Do
+                    Dim linea As String = lector.ReadLine()
+                    If linea Is Nothing Then Exit Do
+                    Dim comando As String = linea.ToUpperInvariant()
+                    If comando.StartsWith("DATA") Then
+                        escritor.WriteLine("354 fin con .")
+                        Do
+                            linea = lector.ReadLine()
+                            If linea Is Nothing OrElse linea = "." Then Exit Do
+                            datos.AppendLine(linea)
+                        Loop
+                        escritor.WriteLine("250 recibido")
+                    ElseIf comando.StartsWith("QUIT") Then
+                        escritor.WriteLine("221 adios")
+                        Exit Do
+                    Else
+                        escritor.WriteLine("250 localhost")
+                    End If
+                Loop
+            Catch ex As IOException
+            End Try
         End Using
         Return datos.ToString()
     End Function
@@ -88,7 +92,7 @@ Public Class Send_eMailTests
         Dim listener As New TcpListener(IPAddress.Loopback, 0)
         listener.Start()
         Dim recibido As String = Nothing
-        Dim servidor As New Thread(Sub() recibido = Recibir(listener))
+        Dim servidor As New Thread(Sub() recibido = Recibir(listener)) With {.IsBackground = True}
         servidor.Start()
 
         Dim mail As New clsValviria.Send_eMail

@@ -91,6 +91,7 @@ Public Class DoctoTXT_DTE_XML
                                E("RSR", Left(CStr(Receptor.Element(S + "RznSocRecep")), 40)), E("MNT", Enc.Element(S + "Totales").Element(S + "MntTotal")),
                                E("IT1", Left(CStr(Documento.Element(S + "Detalle").Element(S + "NmbItem")), 40)),
                                XElement.Parse(caf.DocumentElement.OuterXml.Replace("<CAF ", "<CAF xmlns=""" & NS_SII & """ ")), E("TSTED", Format(Now, "yyyy-MM-ddTHH:mm:ss")))
+        DD.Element(S + "CAF").Attribute("xmlns").Remove() ' CAF keeps the namespace, without a declaration of its own: DD is written as it is signed
         Dim textoDD = DD.ToString(SaveOptions.DisableFormatting).Replace(" xmlns=""" & NS_SII & """", "")
         Dim rsa = JavaScience.opensslkey.DecodePrivateKeyInfo(JavaScience.opensslkey.DecodePkcs8PrivateKey(llave))
         Dim frmt = rsa.SignData(System.Text.Encoding.GetEncoding("ISO-8859-1").GetBytes(textoDD), "SHA1")

@@ -79,6 +79,12 @@ Public Class CargaTXTClienteXMLTests
         ns.AddNamespace("s", "http://www.sii.cl/SiiDte")
         Assert.Equal("1", dte.SelectSingleNode("/s:DTE/s:Documento/s:Encabezado/s:IdDoc/s:Folio", ns).InnerText)
         Assert.Equal("1190", dte.SelectSingleNode("/s:DTE/s:Documento/s:TED/s:DD/s:MNT", ns).InnerText)
+        ' FRMT: SHA1withRSA by the CAF's key (RSAPK) over the DD's text as written, in ISO-8859-1.
+        Dim dd = Text.RegularExpressions.Regex.Match(File.ReadAllText(Path.Combine(Dir, "dte", "DTE_33_000000001.XML"), Text.Encoding.GetEncoding("ISO-8859-1")), "<DD>.*</DD>").Value
+        Dim rsapk As New Security.Cryptography.RSACryptoServiceProvider
+        rsapk.ImportParameters(New Security.Cryptography.RSAParameters With {.Modulus = Convert.FromBase64String(dte.SelectSingleNode("//s:RSAPK/s:M", ns).InnerText),
+                                                                            .Exponent = Convert.FromBase64String(dte.SelectSingleNode("//s:RSAPK/s:E", ns).InnerText)})
+        Assert.True(rsapk.VerifyData(Text.Encoding.GetEncoding("ISO-8859-1").GetBytes(dd), "SHA1", Convert.FromBase64String(dte.SelectSingleNode("//s:FRMT", ns).InnerText)))
         Dim firma As New Security.Cryptography.Xml.SignedXml(dte)
         firma.LoadXml(CType(dte.GetElementsByTagName("Signature", "http://www.w3.org/2000/09/xmldsig#")(0), Xml.XmlElement))
         Assert.True(firma.CheckSignature())

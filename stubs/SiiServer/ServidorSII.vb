@@ -3,10 +3,13 @@
 ' for a seed whose XML signature verifies (GetTokenFromSeed), answers an upload whose token is
 ' valid and whose signature verifies with a new track id (DTEUpload), and answers status queries:
 ' an upload's by its track id (QueryEstUp) and a document's by its issuer, type and folio
-' (QueryEstDteAv). The services are told apart by the last segment of the URL path.
+' (QueryEstDteAv), and keeps the acceptance and claim events of a received document, lists them and
+' tells when its upload came (RegistroReclamoDte). The services are told apart by the last segment
+' of the URL path.
 Imports System.IO
 Imports System.Net
 Imports System.Net.Sockets
+Imports System.Security.Cryptography.X509Certificates
 Imports System.Security.Cryptography.Xml
 Imports System.Text
 Imports System.Threading
@@ -18,8 +21,10 @@ Public Class ServidorSII
     Private ReadOnly _listener As New HttpListener
     Private ReadOnly _azar As New Random
     Private ReadOnly _semillas As New HashSet(Of String)
-    Private ReadOnly _tokens As New HashSet(Of String)
+    Private ReadOnly _tokens As New Dictionary(Of String, String)
     Private ReadOnly _envios As New Dictionary(Of Long, XmlDocument)
+    Private ReadOnly _recepciones As New Dictionary(Of Long, String)
+    Private ReadOnly _eventos As New Dictionary(Of XmlNode, List(Of String))
     Private _ultimoTrackID As Long = 1000
 
     ''' <summary>Base address, e.g. http://127.0.0.1:port/ ; the services lie under it.</summary>
@@ -53,11 +58,12 @@ Public Class ServidorSII
                     cuerpo = sr.ReadToEnd()
                 End Using
                 Dim servicio As String = ctx.Request.Url.Segments(ctx.Request.Url.Segments.Length - 1)
+                Dim cookie As Cookie = ctx.Request.Cookies("TOKEN")
+                Dim t As String = If(cookie Is Nothing, "", cookie.Value)
                 If servicio = "DTEUpload" Then
-                    Dim cookie As Cookie = ctx.Request.Cookies("TOKEN")
-                    respuesta = Recibir(cuerpo, If(cookie Is Nothing, "", cookie.Value))
+                    respuesta = Recibir(cuerpo, t)
                 Else
-                    respuesta = Soap(servicio, cuerpo)
+                    respuesta = Soap(servicio, cuerpo, t)
                 End If
             Catch ex As Exception
                 ctx.Response.StatusCode = 500
@@ -73,7 +79,7 @@ Public Class ServidorSII
     End Sub
 
     ''' <summary>A SOAP call: the method is the Body's first element, its arguments its children in order.</summary>
-    Private Function Soap(ByVal servicio As String, ByVal sobre As String) As String
+    Private Function Soap(ByVal servicio As String, ByVal sobre As String, ByVal t As String) As String
         Dim doc As New XmlDocument With {.XmlResolver = Nothing}
         doc.LoadXml(sobre)
         Dim metodo As XmlElement = Nothing
@@ -85,6 +91,7 @@ Public Class ServidorSII
             If nodo.NodeType = XmlNodeType.Element Then args(nodo.LocalName) = nodo.InnerText
         Next
         Dim arg = Function(nombre As String) If(args.ContainsKey(nombre), args(nombre), "")
+        If servicio = "registroreclamodteservice" Then Return Reclamo(metodo.LocalName, arg, t)
         Dim resultado As String
         Select Case metodo.LocalName
             Case "getSeed" : resultado = Semilla()
@@ -116,7 +123,10 @@ Public Class ServidorSII
         Return Respuesta("<SEMILLA>" & s & "</SEMILLA>", "<ESTADO>00</ESTADO>")
     End Function
 
-    ''' <summary>The seed must be one handed out and not yet used, and the signature must verify.</summary>
+    ''' <summary>
+    ''' The seed must be one handed out and not yet used, and the signature must verify. The token
+    ''' keeps the RUT its certificate's subject names (the one responsible for its events).
+    ''' </summary>
     Private Function Token(ByVal xml As String) As String
         Dim doc As New XmlDocument With {.PreserveWhitespace = True, .XmlResolver = Nothing}
         doc.LoadXml(xml)
@@ -127,15 +137,16 @@ Public Class ServidorSII
             If Not _semillas.Remove(s) Then Return Respuesta("", "<ESTADO>-03</ESTADO><GLOSA>Error : Semilla no existe</GLOSA>")
         End SyncLock
         Dim t As String = Guid.NewGuid().ToString("N").Substring(0, 13).ToUpper()
+        Dim cert As XmlNode = doc.SelectSingleNode("//*[local-name()='X509Certificate']")
         SyncLock _tokens
-            _tokens.Add(t)
+            _tokens(t) = If(cert Is Nothing, "", RegularExpressions.Regex.Match(New X509Certificate2(Convert.FromBase64String(cert.InnerText)).Subject, "\d+-[\dkK]").Value)
         End SyncLock
         Return Respuesta("<TOKEN>" & t & "</TOKEN>", "<ESTADO>00</ESTADO><GLOSA>Token Creado</GLOSA>")
     End Function
 
     Private Function TokenValido(ByVal t As String) As Boolean
         SyncLock _tokens
-            Return _tokens.Contains(t)
+            Return _tokens.ContainsKey(t)
         End SyncLock
     End Function
 
@@ -179,17 +190,19 @@ Public Class ServidorSII
             End Try
         End If
         Dim track As Long = 0
+        Dim ahora As String = Format(Now, "yyyy-MM-dd HH:mm:ss")
         If estado = 0 Then
             SyncLock _envios
                 _ultimoTrackID += 1
                 track = _ultimoTrackID
                 _envios(track) = doc
+                _recepciones(track) = ahora
             End SyncLock
         End If
         Dim valor = Function(k As String) If(campos.ContainsKey(k), campos(k), "")
         Return "<?xml version=""1.0""?><RECEPCIONDTE><RUTSENDER>" & valor("rutSender") & "-" & valor("dvSender") &
             "</RUTSENDER><RUTCOMPANY>" & valor("rutCompany") & "-" & valor("dvCompany") & "</RUTCOMPANY><FILE>archivo</FILE><TIMESTAMP>" &
-            Format(Now, "yyyy-MM-dd HH:mm:ss") & "</TIMESTAMP><STATUS>" & estado & "</STATUS>" &
+            ahora & "</TIMESTAMP><STATUS>" & estado & "</STATUS>" &
             If(estado = 0, "<TRACKID>" & track & "</TRACKID>", "") & "</RECEPCIONDTE>"
     End Function
 
@@ -220,14 +233,7 @@ Public Class ServidorSII
     ''' </summary>
     Private Function EstadoDocumento(ByVal a As Func(Of String, String)) As String
         If Not TokenValido(a("Token")) Then Return Respuesta("", "<ESTADO>001</ESTADO><GLOSA>Token no valido</GLOSA>")
-        Dim encontrado As XmlNode = Nothing
-        SyncLock _envios
-            For Each doc As XmlDocument In _envios.Values
-                For Each enc As XmlNode In doc.SelectNodes("//*[local-name()='Encabezado']")
-                    If Campo(enc, "RUTEmisor") = a("RutEmpresa") & "-" & a("DvEmpresa") AndAlso Campo(enc, "TipoDTE") = a("TipoDte") AndAlso Campo(enc, "Folio") = a("FolioDte") Then encontrado = enc
-                Next
-            Next
-        End SyncLock
+        Dim encontrado As XmlNode = Documento(a("RutEmpresa") & "-" & a("DvEmpresa"), a("TipoDte"), a("FolioDte"))
         Dim estado As String = "FAU", glosa As String = "Documento No Recibido por el SII"
         If encontrado IsNot Nothing Then
             estado = "DNK" : glosa = "Documento Recibido por el SII. Datos No Coinciden"
@@ -239,6 +245,60 @@ Public Class ServidorSII
         End If
         Return Respuesta("<RECIBIDO>" & If(encontrado Is Nothing, "NO", "SI") & "</RECIBIDO><ESTADO>" & estado & "</ESTADO><GLOSA>" & glosa & "</GLOSA><NUMATENCION></NUMATENCION>",
                          "<ESTADO>0</ESTADO>")
+    End Function
+
+    ''' <summary>The Encabezado of a DTE an upload holds, by issuer, type and folio, and when that upload came; Nothing if none holds it.</summary>
+    Private Function Documento(ByVal rut As String, ByVal tipo As String, ByVal folio As String, Optional ByRef recibido As String = "") As XmlNode
+        SyncLock _envios
+            For Each par In _envios
+                For Each enc As XmlNode In par.Value.SelectNodes("//*[local-name()='Encabezado']")
+                    If Campo(enc, "RUTEmisor") = rut AndAlso Campo(enc, "TipoDTE") = tipo AndAlso Campo(enc, "Folio") = folio Then
+                        recibido = _recepciones(par.Key)
+                        Return enc
+                    End If
+                Next
+            Next
+        End SyncLock
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' RegistroReclamoDte, document/literal, the token in the TOKEN cookie, the document by issuer
+    ''' (rutEmisor, dvEmisor), tipoDoc and folio. ingresarAceptacionReclamoDoc keeps the event accionDoc
+    ''' on a document an upload held, listarEventosHistDoc lists the events kept, each answering
+    ''' codResp 0 when done, 1 for a token not valid, 2 for an action not known, 3 for a document
+    ''' never received; consultarFechaRecepcionSii gives when the upload came, "" otherwise.
+    ''' </summary>
+    Private Function Reclamo(ByVal metodo As String, ByVal a As Func(Of String, String), ByVal t As String) As String
+        Dim acciones As New Dictionary(Of String, String) From {{"ACD", "Acepta Contenido del Documento"}, {"RCD", "Reclamo al Contenido del Documento"},
+            {"ERM", "Otorga Recibo de Mercaderías o Servicios"}, {"RFP", "Reclamo por Falta Parcial de Mercaderías"}, {"RFT", "Reclamo por Falta Total de Mercaderías"}}
+        Dim recibido As String = ""
+        Dim doc As XmlNode = Documento(a("rutEmisor") & "-" & a("dvEmisor"), a("tipoDoc"), a("folio"), recibido)
+        Dim cod As Integer = 0, desc As String = "Accion Completada OK", resultado As String = ""
+        If Not TokenValido(t) Then
+            cod = 1 : desc = "Token no valido" : recibido = ""
+        ElseIf doc Is Nothing Then
+            cod = 3 : desc = "Documento no recibido por el SII"
+        End If
+        SyncLock _eventos
+            Select Case metodo
+                Case "consultarFechaRecepcionSii" : resultado = recibido
+                Case "listarEventosHistDoc" : If cod = 0 AndAlso _eventos.ContainsKey(doc) Then resultado = String.Join("", _eventos(doc))
+                Case "ingresarAceptacionReclamoDoc"
+                    If cod = 0 AndAlso Not acciones.ContainsKey(a("accionDoc")) Then
+                        cod = 2 : desc = "Accion no valida"
+                    ElseIf cod = 0 Then
+                        Dim rut As String() = (_tokens(t) & "-").Split("-"c)
+                        If Not _eventos.ContainsKey(doc) Then _eventos(doc) = New List(Of String)
+                        _eventos(doc).Add("<listaEventosDoc><codEvento>" & a("accionDoc") & "</codEvento><descEvento>" & acciones(a("accionDoc")) & "</descEvento><rutResponsable>" & rut(0) &
+                            "</rutResponsable><dvResponsable>" & rut(1) & "</dvResponsable><fechaEvento>" & Format(Now, "yyyy-MM-dd HH:mm:ss") & "</fechaEvento></listaEventosDoc>")
+                    End If
+                Case Else : Throw New Exception("Metodo desconocido: " & metodo)
+            End Select
+        End SyncLock
+        If metodo <> "consultarFechaRecepcionSii" Then resultado = "<codResp>" & cod & "</codResp><descResp>" & desc & "</descResp>" & resultado
+        Return "<?xml version=""1.0"" encoding=""UTF-8""?><S:Envelope xmlns:S=""http://schemas.xmlsoap.org/soap/envelope/""><S:Body>" &
+            "<ns2:" & metodo & "Response xmlns:ns2=""http://ws.registroreclamodte.diii.sdi.sii.cl""><return>" & resultado & "</return></ns2:" & metodo & "Response></S:Body></S:Envelope>"
     End Function
 
     Private Shared Function Campo(ByVal nodo As XmlNode, ByVal nombre As String) As String

@@ -75,6 +75,20 @@ Public Class ClsSIITests
     End Sub
 
     <Fact>
+    Public Sub AceptacionReclamo_registra_la_aceptacion_de_un_documento_enviado_y_lee_sus_eventos_y_su_recepcion()
+        Subir()
+        Dim u = M.Urls()
+        Dim acepta As New clsSII.AceptacionReclamo With {.UrlSemilla = u.URL_Semilla, .UrlToken = u.URL_Token, .Certificado = M.Pfx, .ClaveCert = Material.ClaveEncriptada(),
+            .UrlAceptacionReclamo = M.Sii.Url & "WSREGISTRORECLAMODTE/registroreclamodteservice", .Rut = "76123456", .DV = "0", .TpoDocto = "33", .Folio = "7", .AccionDoc = "ACD"}
+        Assert.Equal("Accion Completada OK", acepta.RegistrarEvento().descResp)
+        Dim evento = Assert.Single(acepta.buscar_Eventos().listaEventosDoc)
+        Assert.Equal({"ACD", "11111111", "1"}, {evento.codEvento, evento.rutResponsable, evento.dvResponsable})
+        Assert.Equal(Date.Today, Date.Parse(acepta.Fecha_Resepcion()).Date)
+        acepta.Folio = "99"
+        Assert.Equal(3, acepta.RegistrarEvento().codResp)
+    End Sub
+
+    <Fact>
     Public Sub ClteConfig_lee_lo_que_graba()
         Dim archivo = Application.StartupPath & "\ClteConfigServices.bin"
         Try

@@ -17,7 +17,7 @@ Public Class Material
 
     Public Sub New()
         Directory.CreateDirectory(Carpeta)
-        OpenSsl("req -x509 -newkey rsa:2048 -nodes -keyout firma.key -out firma.crt -days 30 -subj ""/CN=Firmante Prueba""")
+        OpenSsl("req -x509 -newkey rsa:2048 -nodes -keyout firma.key -out firma.crt -days 30 -subj ""/CN=Firmante Prueba/serialNumber=" & RutEnvia & """")
         OpenSsl("pkcs12 -export -out firma.pfx -inkey firma.key -in firma.crt -keypbe PBE-SHA1-3DES -certpbe PBE-SHA1-3DES -macalg sha1 -passout ""pass:" & ClavePfx & """")
         Pfx = Path.Combine(Carpeta, "firma.pfx")
     End Sub

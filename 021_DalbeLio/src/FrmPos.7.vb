@@ -166,7 +166,7 @@ Partial Public Class frmPOS
                     ' codes PorcImpuesto stays 0 and the variable factor fills the next column.
                     ' For other codes the variable column is 0.
                     mnuGDPOS.Rows.Add(Codigo, Descripcion, Cantidad, Unidad, PrecioVenta, PrecioNeto, Descuento, Total, Exento, "", Impuesto, PorcImpuesto, AFCombustibleVar, 0, 0, 0, 0, 0, DescripcionLarga)
-                    TotalLinea(mnuGDPOS.RowCount - 1)
+                    TotalLinea(mnuGDPOS.RowCount - 2)
 
                     ' The document type is recognised only by this phrase in the label text. Every
                     ' other type goes through Calcular_Totales.

@@ -226,7 +226,7 @@ Partial Public Class frmPOS
                             ' The order of these values must match the grid's column order. There
                             ' are 19 values, ending with the long description.
                             mnuGDPOS.Rows.Add(idProducto, codigo, cantidad, codUnidMedida, precio, neto, descto, montoLinea, ProductoAfecto, "", impto, factorBase, factorVariable, 0, 0, 0, 0, 0, descripcionLarga)
-                            TotalLinea(mnuGDPOS.RowCount - 1)
+                            TotalLinea(mnuGDPOS.RowCount - 2)
                             ' The document type is read from the label text. Only "FACTURA
                             ' ELECTRÓNICA" uses the DTE totals; every other type uses the standard
                             ' totals.

@@ -179,6 +179,8 @@ Partial Public Class frmPOS
         _clsFactura.Receptor_Direccion = clt_Direccion
         _clsFactura.Receptor_Comuna = clt_Comuna
         _clsFactura.Receptor_Ciudad = clt_Ciudad
+        _clsFactura.Direccion_Despacho = clt_Direccion
+        _clsFactura.TipoDoctoReferencia = "0"
         _clsFactura.IndMntoBruto = IIf(_dtoEmpresa.MontosBrutos = -1, 1, 0)
         _clsFactura.PorIva = _dtoEmpresa.TasaIVA
         For i As Integer = 0 To mnuGDPOS.Rows.Count - 2
@@ -188,6 +190,7 @@ Partial Public Class frmPOS
                     Val(IIf(_dtoEmpresa.MontosBrutos = -1, .Cells("PreUnit").Value, .Cells("PreUnitNet").Value)),
                     Val(.Cells("Descto").Value), CLng(Val(.Cells("MontoDescto").Value)), Val(.Cells("Total").Value),
                     .Cells("Exento").Value = True, , , , , .Cells("CodigoImpto").Value & "", Val(.Cells("PctImptoFijo").Value), CLng(Val(.Cells("TotalImptoFijo").Value)))
+                If .Cells("Exento").Value = True Then _clsFactura.Exento += Val(.Cells("Total").Value) Else _clsFactura.Afecto += Val(.Cells("Total").Value)
             End With
         Next
         _clsFactura.Calcular_DTE()

@@ -73,6 +73,21 @@ Public Class DalbeLioTests
         Assert.Contains("<CAF_Folio_Disponible>2</CAF_Folio_Disponible>", File.ReadAllText(Path.Combine(m.Carpeta, "CAF.xml")))
     End Sub
 
+    ''' <summary>A factura (33) passes clsFactura.DTE's checks and reaches its save, which fails into its own database message here.</summary>
+    <FactConPantalla>
+    Public Sub Factura33_LlegaALaBaseDeDatos()
+        Dim m As New Material
+        Empresa(m, "")
+        Cargar_Variables()
+        clt_RUT = 11111111 : clt_DV = "1" : clt_RazonSocial = "CLIENTE SPA" : clt_Direccion = "AV. UNO 123"
+        Using f As New frmPOS
+            f.mnuGDPOS.Rows.Add("P1", "PRODUCTO UNO", 2, "UN", 1190, 1000, 10, 0, False, "", 0, 0, 0, 0, 0, 0, 0, 0, "")
+            f.TotalLinea(0)
+            Dim ex = Assert.Throws(Of Reflection.TargetInvocationException)(Sub() GetType(frmPOS).GetMethod("Factura", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {33}))
+            Assert.StartsWith("Existen problemas al actualizar BD", ex.InnerException.Message)
+        End Using
+    End Sub
+
     <FactConPantalla>
     Public Sub IDPAGOCAJA_NumeraLosPagosDesdeIDPagos()
         Dim m As New Material

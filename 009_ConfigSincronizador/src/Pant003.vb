@@ -31,6 +31,7 @@ Public Class Pant003
 
             ' The file must hold tables FmtImpDoc and FmtImpBol, each with Codigo and Descripcion
             ' columns. A missing file or table ends loading in the Catch.
+            dsFmts.Clear()
             dsFmts.ReadXml(Application.StartupPath & "\FormatoImpresion.xml")
 
             cboFormatoDoc.ValueMember = "Codigo"

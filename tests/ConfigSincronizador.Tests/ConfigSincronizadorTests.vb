@@ -50,18 +50,26 @@ Public Class ConfigSincronizadorTests
         File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FormatoImpresion.xml"), formatos, True)
         ' The date picker reads the stored resolution date in the short format it writes it in.
         General.datos.ConfigServices.ClienteXML.FechaResolucion = Format(New Date(2014, 8, 22), "d")
+        General.datos.ConfigServices.ClienteXML.FmtImpresionDoc = "2"
         Using p As New Pant003
             Dim msgs = Mensajes(Sub()
                                     p.Show()
                                     Application.DoEvents()
                                 End Sub)
-            File.Delete(formatos)
             Dim impresoras = PrinterSettings.InstalledPrinters.Cast(Of String)().Reverse().ToList()
             Assert.Equal(impresoras, Control(Of ComboBox)(p, "cboImpresoraDoc").Items.Cast(Of String)())
+            ' Focus leaving the group and coming back loads the page again: each format is still listed once.
+            msgs.AddRange(Mensajes(Sub()
+                                       p.ActiveControl = Nothing
+                                       Control(Of TextBox)(p, "txtLogo").Focus()
+                                       Application.DoEvents()
+                                   End Sub))
+            File.Delete(formatos)
+            Assert.Equal({"Térmica 8 cm", "Térmica 10 cm", "Térmica 58 mm"}, Control(Of ComboBox)(p, "cboFormatoDoc").Items.Cast(Of DataRowView)().Select(Function(r) CStr(r("Descripcion"))))
             ' With no printer installed the code stops at the printer list with its message.
             If impresoras.Count > 0 Then
                 Assert.Empty(msgs)
-                Assert.Equal({"Térmica 8 cm", "Térmica 10 cm", "Térmica 58 mm"}, Control(Of ComboBox)(p, "cboFormatoDoc").Items.Cast(Of DataRowView)().Select(Function(r) CStr(r("Descripcion"))))
+                Assert.Equal("Térmica 10 cm", Control(Of ComboBox)(p, "cboFormatoDoc").Text)
                 Assert.Equal(3, Control(Of ComboBox)(p, "cboFormatoBol").Items.Count)
             End If
         End Using

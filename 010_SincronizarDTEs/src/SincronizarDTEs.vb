@@ -374,14 +374,15 @@ Public Class SincronizarDTEs
     ''' </summary>
     Function obtenerArchivosDirectorio(ByRef rutaArchivo As String) As List(Of String)
         Dim lista As New List(Of String)()
-        Dim ruta As String = rutaArchivo
+        Dim ruta As String = Path.GetDirectoryName(rutaArchivo) & "\*"
 
         ' Se lee el directorio completo, guardando los nombres en la lista.
         Dim nombreArchivo As String = Dir(ruta, FileAttribute.Normal)
         Do While nombreArchivo <> ""
-            ' Dir returns bare names, so the folder part of the pattern is put back:
+            ' A name is kept if it fits the pattern in any case, as Dir does on Windows. Dir returns
+            ' bare names, so the folder part of the pattern is put back:
             ' "C:\in\DTE*.xml" and "DTE1.xml" give "C:\in\DTE1.xml".
-            lista.Add(Path.GetDirectoryName(rutaArchivo) & "\" & nombreArchivo)
+            If UCase(nombreArchivo) Like UCase(Path.GetFileName(rutaArchivo)) Then lista.Add(Path.GetDirectoryName(rutaArchivo) & "\" & nombreArchivo)
             nombreArchivo = Dir()
         Loop
 

@@ -5,9 +5,9 @@ Public Class SincronizarDTEsTests
 
     ''' <summary>
     ''' The job behind the licence checks (Validar_Key and the SNE tie stay in force and refuse), XML
-    ''' mode: a boleta goes to the central service with SincronizaPOS and then to the synchronised
-    ''' folder, a file that does not parse to the failed folder, and a folder older than DiasHistorico
-    ''' is deleted.
+    ''' mode, on files named and written as 001 writes them (DTE_type_folio.XML, ISO-8859-1): a factura
+    ''' and a boleta go to the central service with SincronizaPOS and then to the synchronised folder,
+    ''' a file that does not parse to the failed folder, and a folder older than DiasHistorico is deleted.
     ''' </summary>
     <Fact>
     Public Sub Job_SendsEachDteFileAndMovesItByTheReply()
@@ -16,8 +16,10 @@ Public Class SincronizarDTEsTests
         For Each d In {"in", "ok", "no", "salida", "pdf", "logs"}
             Directory.CreateDirectory(Path.Combine(dir, d))
         Next
-        File.WriteAllText(Path.Combine(dir, "in", "DTE_39_7.xml"), "<?xml version=""1.0"" encoding=""ISO-8859-1""?><EnvioBOLETA xmlns=""http://www.sii.cl/SiiDte"" version=""1.0""><SetDTE ID=""SetDoc""><DTE version=""1.0""><Documento ID=""B7""><Encabezado><IdDoc><TipoDTE>39</TipoDTE><Folio>7</Folio></IdDoc></Encabezado></Documento></DTE></SetDTE></EnvioBOLETA>")
-        File.WriteAllText(Path.Combine(dir, "in", "DTE_33_8.xml"), "no es XML")
+        Dim latin1 = System.Text.Encoding.GetEncoding("ISO-8859-1")
+        File.WriteAllText(Path.Combine(dir, "in", "DTE_33_000000001.XML"), "<?xml version=""1.0"" encoding=""ISO-8859-1""?><DTE xmlns=""http://www.sii.cl/SiiDte"" version=""1.0""><Documento ID=""F1T33""><Encabezado><IdDoc><TipoDTE>33</TipoDTE><Folio>1</Folio></IdDoc><Receptor><RznSocRecep>Compañía Ñuñoa</RznSocRecep></Receptor></Encabezado></Documento></DTE>", latin1)
+        File.WriteAllText(Path.Combine(dir, "in", "DTE_39_000000007.XML"), "<?xml version=""1.0"" encoding=""ISO-8859-1""?><EnvioBOLETA xmlns=""http://www.sii.cl/SiiDte"" version=""1.0""><SetDTE ID=""SetDoc""><DTE version=""1.0""><Documento ID=""B7""><Encabezado><IdDoc><TipoDTE>39</TipoDTE><Folio>7</Folio></IdDoc></Encabezado></Documento></DTE></SetDTE></EnvioBOLETA>" & vbCrLf, latin1)
+        File.WriteAllText(Path.Combine(dir, "in", "DTE_33_000000008.XML"), "no es XML", latin1)
         Dim antigua = Directory.CreateDirectory(Path.Combine(dir, "ok", "20000101")).FullName
         Directory.SetCreationTime(antigua, Now.AddDays(-60)) : Directory.SetLastWriteTime(antigua, Now.AddDays(-60))
         Using servidor As New SincronizarServer.ServidorSincronizar
@@ -32,11 +34,13 @@ Public Class SincronizarDTEsTests
 
             GetType(Global.SincronizarDTEs.SincronizarDTEs).GetMethod("Sincronizar", Privado).Invoke(svc, Nothing)
 
-            Dim recibido = servidor.Documentos.Single()
-            Assert.Equal({"SincronizaPOS", "76123456-0", "1"}, recibido.Take(3))
-            Assert.Contains("<Folio>7</Folio>", recibido(3))
-            Assert.True(File.Exists(Path.Combine(dir, "ok", hoy, "DTE_39_7.xml")))
-            Assert.True(File.Exists(Path.Combine(dir, "no", hoy, "DTE_33_8.xml")))
+            Assert.Equal(2, servidor.Documentos.Count)
+            Assert.All(servidor.Documentos, Sub(r) Assert.Equal({"SincronizaPOS", "76123456-0", "1"}, r.Take(3)))
+            Assert.Contains(servidor.Documentos, Function(r) r(3).Contains("<Folio>1</Folio>") AndAlso r(3).Contains("Compañía Ñuñoa"))
+            Assert.Contains(servidor.Documentos, Function(r) r(3).Contains("<Folio>7</Folio>"))
+            Assert.True(File.Exists(Path.Combine(dir, "ok", hoy, "DTE_33_000000001.XML")))
+            Assert.True(File.Exists(Path.Combine(dir, "ok", hoy, "DTE_39_000000007.XML")))
+            Assert.True(File.Exists(Path.Combine(dir, "no", hoy, "DTE_33_000000008.XML")))
             Assert.Empty(Directory.GetFiles(Path.Combine(dir, "in")))
             Assert.False(Directory.Exists(antigua))
         End Using

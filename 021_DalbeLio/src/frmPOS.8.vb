@@ -195,6 +195,7 @@ Partial Public Class frmPOS
         Next
         _clsFactura.Calcular_DTE()
         _clsFactura.Grabar(grl_vendedor)
+        If _clsFactura.msgError <> "" Then Throw New Exception(_clsFactura.msgError)
 
         Dim Documento As New xsdDTE_V10.DTEDefTypeDocumento
         Documento.Encabezado = New xsdDTE_V10.DTEDefTypeDocumentoEncabezado

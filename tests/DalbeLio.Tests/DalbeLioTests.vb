@@ -88,6 +88,21 @@ Public Class DalbeLioTests
         End Using
     End Sub
 
+    ''' <summary>A factura clsFactura refuses (no address) stops Factura with the reason, so the close (frmPOS.3) never reaches the till's GrabarVentas.</summary>
+    <FactConPantalla>
+    Public Sub Factura33_SinDireccionSeDetieneConElMotivo()
+        Dim m As New Material
+        Empresa(m, "")
+        Cargar_Variables()
+        clt_RUT = 11111111 : clt_DV = "1" : clt_RazonSocial = "CLIENTE SPA" : clt_Direccion = ""
+        Using f As New frmPOS
+            f.mnuGDPOS.Rows.Add("P1", "PRODUCTO UNO", 2, "UN", 1190, 1000, 10, 0, False, "", 0, 0, 0, 0, 0, 0, 0, 0, "")
+            f.TotalLinea(0)
+            Dim ex = Assert.Throws(Of Reflection.TargetInvocationException)(Sub() GetType(frmPOS).GetMethod("Factura", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {33}))
+            Assert.Contains("Debe ingresar Direccion Despacho", ex.InnerException.Message)
+        End Using
+    End Sub
+
     <FactConPantalla>
     Public Sub IDPAGOCAJA_NumeraLosPagosDesdeIDPagos()
         Dim m As New Material

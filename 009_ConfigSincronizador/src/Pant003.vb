@@ -133,6 +133,8 @@ Public Class Pant003
 
         'Recupera todos los Instaladas.
         Try
+            cboImpresoraDoc.Items.Clear()
+            cboImpresoraBol.Items.Clear()
             For Each ImpName In PrinterSettings.InstalledPrinters 'Recupera una Por Una.
                 ' Inserting at 0 lists the printers in reverse of InstalledPrinters order, so
                 ' index 0 is the last one enumerated.

@@ -57,13 +57,13 @@ Public Class ConfigSincronizadorTests
                                     Application.DoEvents()
                                 End Sub)
             Dim impresoras = PrinterSettings.InstalledPrinters.Cast(Of String)().Reverse().ToList()
-            Assert.Equal(impresoras, Control(Of ComboBox)(p, "cboImpresoraDoc").Items.Cast(Of String)())
-            ' Focus leaving the group and coming back loads the page again: each format is still listed once.
+            ' Focus leaving the group and coming back loads the page again: each printer and format is still listed once.
             msgs.AddRange(Mensajes(Sub()
                                        p.ActiveControl = Nothing
                                        Control(Of TextBox)(p, "txtLogo").Focus()
                                        Application.DoEvents()
                                    End Sub))
+            Assert.Equal(impresoras, Control(Of ComboBox)(p, "cboImpresoraDoc").Items.Cast(Of String)())
             File.Delete(formatos)
             Assert.Equal({"Térmica 8 cm", "Térmica 10 cm", "Térmica 58 mm"}, Control(Of ComboBox)(p, "cboFormatoDoc").Items.Cast(Of DataRowView)().Select(Function(r) CStr(r("Descripcion"))))
             ' With no printer installed the code stops at the printer list with its message.

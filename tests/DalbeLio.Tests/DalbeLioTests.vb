@@ -76,32 +76,28 @@ Public Class DalbeLioTests
     ''' <summary>A factura (33) passes clsFactura.DTE's checks and reaches its save, which fails into its own database message here.</summary>
     <FactConPantalla>
     Public Sub Factura33_LlegaALaBaseDeDatos()
-        Dim m As New Material
-        Empresa(m, "")
-        Cargar_Variables()
-        clt_RUT = 11111111 : clt_DV = "1" : clt_RazonSocial = "CLIENTE SPA" : clt_Direccion = "AV. UNO 123"
-        Using f As New frmPOS
-            f.mnuGDPOS.Rows.Add("P1", "PRODUCTO UNO", 2, "UN", 1190, 1000, 10, 0, False, "", 0, 0, 0, 0, 0, 0, 0, 0, "")
-            f.TotalLinea(0)
-            Dim ex = Assert.Throws(Of Reflection.TargetInvocationException)(Sub() GetType(frmPOS).GetMethod("Factura", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {33}))
-            Assert.StartsWith("Existen problemas al actualizar BD", ex.InnerException.Message)
-        End Using
+        Assert.StartsWith("Existen problemas al actualizar BD", Factura33("AV. UNO 123"))
     End Sub
 
     ''' <summary>A factura clsFactura refuses (no address) stops Factura with the reason, so the close (frmPOS.3) never reaches the till's GrabarVentas.</summary>
     <FactConPantalla>
     Public Sub Factura33_SinDireccionSeDetieneConElMotivo()
+        Assert.Contains("Debe ingresar Direccion Despacho", Factura33(""))
+    End Sub
+
+    ''' <summary>Runs frmPOS.Factura(33) for one line, for a customer at the given address; gives the message it stops with.</summary>
+    Private Function Factura33(ByVal direccion As String) As String
         Dim m As New Material
         Empresa(m, "")
         Cargar_Variables()
-        clt_RUT = 11111111 : clt_DV = "1" : clt_RazonSocial = "CLIENTE SPA" : clt_Direccion = ""
+        clt_RUT = 11111111 : clt_DV = "1" : clt_RazonSocial = "CLIENTE SPA" : clt_Direccion = direccion
         Using f As New frmPOS
             f.mnuGDPOS.Rows.Add("P1", "PRODUCTO UNO", 2, "UN", 1190, 1000, 10, 0, False, "", 0, 0, 0, 0, 0, 0, 0, 0, "")
             f.TotalLinea(0)
             Dim ex = Assert.Throws(Of Reflection.TargetInvocationException)(Sub() GetType(frmPOS).GetMethod("Factura", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {33}))
-            Assert.Contains("Debe ingresar Direccion Despacho", ex.InnerException.Message)
+            Return ex.InnerException.Message
         End Using
-    End Sub
+    End Function
 
     <FactConPantalla>
     Public Sub IDPAGOCAJA_NumeraLosPagosDesdeIDPagos()

@@ -123,8 +123,8 @@ Public Class CargaTXTCltXML
         Metodo = _
          Me.EventLog1.Source
 
-        ' Any failure here is only written to the event log. The service keeps running, but
-        ' nothing is watched.
+        ' Any failure here is written to the event log and rethrown, so the service does not
+        ' start.
         Try
             'Cargar Directorios
             DirLogs = Config.ConfigServices.General.DIRLogs
@@ -150,6 +150,7 @@ Public Class CargaTXTCltXML
             Me.CarpetaEntrada.InternalBufferSize = 40 * 1024  '//Buffer suficiente para transferencias rápidas
         Catch ex As Exception
             EventLog1.WriteEntry(ex.Message & "(OnStart)", EventLogEntryType.Error)
+            Throw
         End Try
 
 
@@ -658,9 +659,10 @@ Public Class CargaTXTCltXML
             End If
             Declaración.Encoding = "ISO-8859-1"
 
-            ' A document counts as a boleta if the literal text "<TipoDTE>39</TipoDTE>" appears
-            ' anywhere, or if the root element is BOLETADefType.
+            ' A document counts as a boleta if the literal text "<TipoDTE>39</TipoDTE>" or the
+            ' exempt boleta type tag appears anywhere, or if the root element is BOLETADefType.
             If InStr(_texto, "<TipoDTE>39</TipoDTE>") > 0 Then resultado = True
+            If InStr(_texto, "<TipoDTE>" & CStr(TipoDte.BoletaElectronicaExenta) & "</TipoDTE>") > 0 Then resultado = True
             If Not IsNothing(Doc.SelectSingleNode("/BOLETADefType")) Then
                 resultado = True
             End If

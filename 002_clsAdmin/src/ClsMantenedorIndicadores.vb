@@ -113,6 +113,7 @@ Public Class ClsMantenedorIndicadores
         Dim adapter As New OleDb.OleDbDataAdapter(sql, _Conn)
 
         Try
+            dsIndicadores.Clear()
             adapter.Fill(dsIndicadores)
 
             If dsIndicadores.Tables(0).Rows.Count > 0 Then

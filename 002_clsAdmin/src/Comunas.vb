@@ -192,6 +192,7 @@ Public Class Comunas
                 _Conn = cnx.AbrirConexion
                 ' The IDs are Integers, so only digits are concatenated into the call text.
                 da = New OleDb.OleDbDataAdapter("admi_Buscar_Comunas @IdRegion=" & _IDRegion & ", @IdProvincia=" & _IDProvincia & ", @idComuna=" & _IDComuna, _Conn)
+                dsDataSet.Clear()
                 da.Fill(dsDataSet)
                 ' Only the first row is used if the procedure returns more than one.
                 If dsDataSet.Tables(0).Rows.Count > 0 Then
@@ -207,11 +208,12 @@ Public Class Comunas
                     _CONARA = 0
                     _Tesoreria = 0
                 End If
-                cnx.CerrarConexion(_Conn)
                 da.Dispose()
                 dsDataSet.Dispose()
             Catch ex As Exception
                 _Error = ex.Message
+            Finally
+                If cnx IsNot Nothing Then cnx.CerrarConexion(_Conn)
             End Try
         End If
 
@@ -242,12 +244,13 @@ Public Class Comunas
                 _Existe = False
             End If
 
-            cnx.CerrarConexion(_Conn)
             da.Dispose()
             dsDataSet.Dispose()
 
         Catch ex As Exception
             _Error = ex.Message
+        Finally
+            If cnx IsNot Nothing Then cnx.CerrarConexion(_Conn)
         End Try
 
     End Sub
@@ -310,7 +313,7 @@ Public Class Comunas
                         cmd.Parameters.Add("@STR_ERROR", OleDb.OleDbType.VarChar, 255).Direction = ParameterDirection.Output
                         cmd.ExecuteNonQuery()
 
-                        If cmd.Parameters("@STR_ERROR").Value = "OK" Then
+                        If cmd.Parameters("@STR_ERROR").Value <> "OK" Then
                             _Error = cmd.Parameters("@STR_ERROR").Value
                         End If
 
@@ -331,10 +334,11 @@ Public Class Comunas
 
     End Sub
     ''' <summary>
-    ''' Deletes the commune through admi_Elimina_Comuna. _Error is appended to here, not reset, so
-    ''' it must be empty on entry or the delete is skipped.
+    ''' Deletes the commune through admi_Elimina_Comuna. _Error is reset on entry and then appended
+    ''' to for each missing key; the delete runs only when it stays empty.
     ''' </summary>
     Public Sub Eliminar()
+        _Error = ""
         If _IDRegion = 0 Then
             _Error += vbNewLine & "Debe ingresar código de la Región (campo numerico de dos digitos enteros)."
         End If
@@ -406,6 +410,7 @@ Public Class Comunas
 
             _IDRegion = Region
             _IDProvincia = Provincia
+            dsDataSet.Clear()
             BuscarMasivo()
 
             ' If the search left no table, Tables(0) throws and the Catch replaces _Error.
@@ -424,8 +429,8 @@ Public Class Comunas
 
     End Sub
     ''' <summary>
-    ''' Items are added without clearing the box, and dsDataSet is not cleared either. Repeated
-    ''' calls therefore add rows again.
+    ''' The box items and dsDataSet are cleared before the search, so repeated calls do not add
+    ''' rows again.
     ''' </summary>
     Public Sub Llenar_cboComunaWinForms(ByRef cbo As Windows.Forms.ComboBox, _
                                         ByVal Region As Integer, _
@@ -437,6 +442,8 @@ Public Class Comunas
             _BBuscarTXT = ""
             _IDRegion = Region
             _IDProvincia = Provincia
+            cbo.Items.Clear()
+            dsDataSet.Clear()
             BuscarMasivo()
             If dsDataSet.Tables(0).Rows.Count > 0 Then
                 For i As Integer = 0 To dsDataSet.Tables(0).Rows.Count - 1
@@ -530,6 +537,8 @@ Public Class Comunas
 
         Catch ex As Exception
             _Error = "Error al llenar ComboBox." & vbNewLine & ex.Message
+        Finally
+            If cnx IsNot Nothing Then cnx.CerrarConexion(_Conn)
         End Try
     End Sub
 
@@ -583,7 +592,12 @@ Public Class Comunas
             _Conn = cnx.AbrirConexion
             da = New OleDb.OleDbDataAdapter("admi_Buscar_Comunas @Buscar='" & _BBuscarTXT & "', @Orden='" & _BOrden & "', @Forma='" & _BForma & "'", _Conn)
 
-            da.Fill(ds)
+            Try
+                da.Fill(ds)
+            Finally
+                cnx.CerrarConexion(_Conn)
+                da.Dispose()
+            End Try
             If ds.Tables(0).Rows.Count > 0 Then
                 cbo.DataSource = ds.Tables(0)
                 cbo.DisplayMember = "comu_descripcion"
@@ -591,8 +605,13 @@ Public Class Comunas
             End If
 
             If AgregaVacio Then
-                cbo.Items.Insert(0, "-- vacio --")
-                cbo.Items(0).Value = ""
+                If cbo.DataSource Is Nothing Then
+                    cbo.Items.Insert(0, "-- vacio --")
+                Else
+                    Dim filaVacia As DataRow = ds.Tables(0).NewRow()
+                    filaVacia("comu_descripcion") = "-- vacio --"
+                    ds.Tables(0).Rows.InsertAt(filaVacia, 0)
+                End If
             End If
 
 
@@ -625,7 +644,12 @@ Public Class Comunas
             _Conn = cnx.AbrirConexion
             da = New OleDb.OleDbDataAdapter("admi_Buscar_Comunas @Buscar='" & _BBuscarTXT & "', @Orden='" & _BOrden & "', @Forma='" & _BForma & "'", _Conn)
 
-            da.Fill(ds)
+            Try
+                da.Fill(ds)
+            Finally
+                cnx.CerrarConexion(_Conn)
+                da.Dispose()
+            End Try
             If ds.Tables(0).Rows.Count > 0 Then
                 cbo.DataSource = ds.Tables(0)
                 cbo.DisplayMember = "comu_descripcion"
@@ -633,8 +657,13 @@ Public Class Comunas
             End If
 
             If AgregaVacio Then
-                cbo.Items.Insert(0, "-- vacio --")
-                cbo.Items(0).Value = ""
+                If cbo.DataSource Is Nothing Then
+                    cbo.Items.Insert(0, "-- vacio --")
+                Else
+                    Dim filaVacia As DataRow = ds.Tables(0).NewRow()
+                    filaVacia("comu_descripcion") = "-- vacio --"
+                    ds.Tables(0).Rows.InsertAt(filaVacia, 0)
+                End If
             End If
 
         Catch ex As Exception
@@ -663,7 +692,11 @@ Public Class Comunas
             _Conn = cnx.AbrirConexion
             da = New OleDb.OleDbDataAdapter("admi_Buscar_Comunas @Buscar='" & _BBuscarTXT & "', @Orden='" & _BOrden & "', @Forma='" & _BForma & "'", _Conn)
 
-            da.Fill(dsDataSet)
+            Try
+                da.Fill(dsDataSet)
+            Finally
+                cnx.CerrarConexion(_Conn)
+            End Try
             If dsDataSet.Tables(0).Rows.Count > 0 Then
                 cbo.DataSource = dsDataSet.Tables(0)
                 cbo.DataTextField = "comu_descripcion"

@@ -385,6 +385,7 @@ Public Class Empresa
                 ' Doubling single quotes keeps the value inside the string literal. For
                 ' example, AB'C is sent as 'AB''C'.
                 Dim Da As New System.Data.OleDb.OleDbDataAdapter("admi_Buscar_Empresa  @IdEmpresa='" & Replace(_IDEmpresa, "'", "''") & "'", _Conn)
+                dsDataset.Clear()
                 Da.Fill(dsDataset)
                 ' Result set order from the procedure: Tables(0) is the company header,
                 ' Tables(1) the branches, Tables(2) the licensed systems. Only the first
@@ -475,6 +476,7 @@ Public Class Empresa
                     _Mail = ""
                     _FechaCreacion = Nothing
                     _Logo = ""
+                    _LogoWEB = ""
                     _Vigente = False
                     _IDPais = ""
                     _IDCiudad = 0
@@ -488,6 +490,7 @@ Public Class Empresa
                 dsDataset.Dispose()
             Catch ex As Exception
                 _Error = ex.Message
+                If _Conn IsNot Nothing Then _Conn.Close()
             End Try
         End If
     End Sub
@@ -509,6 +512,7 @@ Public Class Empresa
             dsDataset.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
     End Sub
 
@@ -520,9 +524,6 @@ Public Class Empresa
         _Error = ""
         If _IDEmpresa = "" Then
             _Error &= "- Debe ingresar el Código de la Empresa." & vbCrLf
-        End If
-        If _IDLegal = "" Then
-            _Error &= "- Debe ingresar la Identificación Legal de la Empresa." & vbCrLf
         End If
         If _IDLegal = "" Then
             _Error &= "- Debe ingresar la Identificación Legal de la Empresa." & vbCrLf
@@ -737,6 +738,7 @@ Public Class Empresa
         _Conn = Conex.AbrirConexion
         Dim Da As New System.Data.OleDb.OleDbDataAdapter("admi_Buscar_Empresa_Usuario @IdUsuario='" & Replace(Usuario, "'", "''") & "'", _Conn)
         Try
+            dsDataset.Clear()
             Da.Fill(dsDataset)
             cbo.DataSource = dsDataset.Tables(0)
             cbo.DataTextField = "EMPR_RAZON_SOCIAL"
@@ -764,6 +766,7 @@ Public Class Empresa
         _Conn = Conex.AbrirConexion
         Dim Da As New System.Data.OleDb.OleDbDataAdapter("admi_Buscar_Empresa_Usuario @IdUsuario='" & Replace(Usuario, "'", "''") & "', @Vigencia='" & Replace(Vigencia, "'", "''") & "'", _Conn)
         Try
+            dsDataset.Clear()
             Da.Fill(dsDataset)
             cbo.DataSource = dsDataset.Tables(0)
             cbo.DataTextField = "EMPR_RAZON_SOCIAL"
@@ -833,6 +836,8 @@ Public Class Empresa
                 cbo.DisplayMember = "SUCU_DESCRIPCION"
                 cbo.ValueMember = "SUCU_ID_SUCURSAL"
             End If
+            Conex.CerrarConexion(_Conn)
+            Da.Dispose()
         Catch ex As Exception
             _Error = "Error al llenar ComboBox." & vbCrLf & ex.Message
 
@@ -896,6 +901,7 @@ Public Class Empresa
         _Conn = Conex.AbrirConexion
         Dim Da As New System.Data.OleDb.OleDbDataAdapter("admi_Buscar_Empresa_Usuario_Cbo @IdUsuario='" & Replace(Usuario, "'", "''") & "', @Vigencia='" & Replace(Vigencia, "'", "''") & "', @IDSistema='" & Replace(Sistema, "'", "''") & "'", _Conn)
         Try
+            dsDataset.Clear()
             Da.Fill(dsDataset)
             If dsDataset.Tables(0).Rows.Count > 0 Then
                 _Existe = True
@@ -906,6 +912,7 @@ Public Class Empresa
             Da.Dispose()
             dsDataset.Dispose()
         Catch ex As Exception
+            Conex.CerrarConexion(_Conn)
             Throw New Exception("Empresa.Buscar_Empresas" & vbCrLf & ex.Message)
         End Try
     End Sub
@@ -928,6 +935,7 @@ Public Class Empresa
             Da.Dispose()
             dsDataset.Dispose()
         Catch ex As Exception
+            Conex.CerrarConexion(_Conn)
             Throw New Exception("Empresa.Buscar_Empresas" & vbCrLf & ex.Message)
         End Try
     End Sub

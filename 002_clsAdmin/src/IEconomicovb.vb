@@ -62,7 +62,7 @@ Public Class IEconomicovb
                         & "@xml='" & Replace(_XML, "'", "''") & "'", _strConexion)
             If oCn.getError <> "" Then Throw New Exception(oCn.getError)
         Catch ex As Exception
-            Throw New Exception("IEconomicovb.Grabar" & vbCrLf & "Existen problemas al actualizar BD. Contáctese con el Administrador del Sistema." & vbCrLf & ex.Message & vbCrLf & "strconexion --> " & _strConexion)
+            Throw New Exception("IEconomicovb.Grabar" & vbCrLf & "Existen problemas al actualizar BD. Contáctese con el Administrador del Sistema." & vbCrLf & ex.Message)
         End Try
     End Sub
     Public Sub Buscar_IEconomicos()
@@ -84,6 +84,7 @@ Public Class IEconomicovb
             adpDatos.Dispose()
             dsIEconomico.Dispose()
         Catch Ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception("IEconomicovb.Buscar" & vbCrLf & Ex.Message)
         End Try
     End Sub
@@ -107,6 +108,7 @@ Public Class IEconomicovb
             adpDatos.Dispose()
             dsDatos.Dispose()
         Catch Ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception("IEconomicovb.Buscar" & vbCrLf & Ex.Message)
         End Try
     End Sub
@@ -130,6 +132,7 @@ Public Class IEconomicovb
             adpDatos.Dispose()
             dsDatos.Dispose()
         Catch Ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception("IEconomicovb.Buscar" & vbCrLf & Ex.Message)
         End Try
     End Sub

@@ -203,6 +203,7 @@ Public Class Login
                     oConn.Str_Conexion = _strConexion
                     oCmd.Connection = oConn.AbrirConexion
 
+                    Try
                     If oConn.Conexion_Exitosa Then
                         oCmd.CommandType = CommandType.StoredProcedure
                         oCmd.CommandText = "admi_Control_Acceso"
@@ -258,6 +259,12 @@ Public Class Login
                     Else
                         _Error = "Error de conexión con la Base de Datos."
                     End If
+                    Finally
+                        If oConn.Conexion_Exitosa Then
+                            oConn.CerrarConexion(oCmd.Connection)
+                            oCmd.Dispose()
+                        End If
+                    End Try
                 Else
                     _Error = "Acceso Denegado."
                 End If
@@ -285,6 +292,7 @@ Public Class Login
                     oConn.Str_Conexion = _strConexion
                     oCmd.Connection = oConn.AbrirConexion
 
+                    Try
                     If oConn.Conexion_Exitosa Then
                         oCmd.CommandType = CommandType.StoredProcedure
                         oCmd.CommandText = "admi_Control_Acceso_V2"
@@ -342,6 +350,12 @@ Public Class Login
                     Else
                         _Error = "Error de conexión con la Base de Datos."
                     End If
+                    Finally
+                        If oConn.Conexion_Exitosa Then
+                            oConn.CerrarConexion(oCmd.Connection)
+                            oCmd.Dispose()
+                        End If
+                    End Try
                 Else
                     _Error = "Acceso Denegado. Favor revise identificación de usuario y password."
                 End If
@@ -376,14 +390,16 @@ Public Class Login
                 Else
                     _Error = CStr(oCmd.Parameters.Item("@STR_ERROR").Value)
                 End If
-                oConn.CerrarConexion(oCmd.Connection)
-                oCmd.Dispose()
             Else
                 _Error = "Error de conexión con la Base de Datos."
             End If
         Catch ex As Exception
             _Error = ex.Message
         Finally
+            If oConn.Conexion_Exitosa Then
+                oConn.CerrarConexion(oCmd.Connection)
+                oCmd.Dispose()
+            End If
         End Try
         Return strPassword
     End Function

@@ -193,6 +193,7 @@ Public Class OpcUser
         ' each value sits inside a SQL string literal.
         daUser = New OleDb.OleDbDataAdapter("admi_Buscar_Opcion_Usuario '" & Replace(Usuario, "'", "''") & "','" & Replace(Sistema, "'", "''") & "','" & Replace(Programa, "'", "''") & "'", _Conn)
         Try
+            dsOpcUsuario.Clear()
             daUser.Fill(dsOpcUsuario)
             If dsOpcUsuario.Tables(0).Rows.Count > 0 Then
                 ' Each column value is converted to String. A DBNull column throws, which leaves

@@ -26,9 +26,9 @@ Public Class Paises
     Private _Conn As OleDb.OleDbConnection = Nothing
 
     ''' <summary>
-    ''' Fill appends to the existing table, and Dispose does not empty it. Repeated searches on one
-    ''' instance therefore pile up rows, and Rows(0) stays the first search's row.
-    ''' Llenar_cboPaisWForms clears it for that reason.
+    ''' Fill appends to the existing table, and Dispose does not empty it. Repeated BuscarMasivo calls
+    ''' on one instance therefore pile up rows unless it is cleared first.
+    ''' Buscar, Llenar_cboPais and Llenar_cboPaisWForms clear it for that reason.
     ''' </summary>
     Public dsDataset As New DataSet
 #End Region
@@ -108,7 +108,7 @@ Public Class Paises
 #Region "Métodos de Busqueda"
     Public Sub Buscar()
         Dim daPais As OleDb.OleDbDataAdapter
-        Dim _cnx As Conection.Conexion
+        Dim _cnx As Conection.Conexion = Nothing
 
         _Error = ""
 
@@ -125,6 +125,7 @@ Public Class Paises
             _Conn = _cnx.AbrirConexion
 
             daPais = New OleDb.OleDbDataAdapter("admi_Buscar_Paises  @IdPais='" & Replace(_IDPais, "'", "''") & "'", _Conn)
+            dsDataset.Clear()
             daPais.Fill(dsDataset)
 
             If dsDataset.Tables(0).Rows.Count > 0 Then
@@ -135,13 +136,14 @@ Public Class Paises
                 _Descripcion = ""
                 _Existe = False
             End If
-            _cnx.CerrarConexion(_Conn)
 
             daPais.Dispose()
             dsDataset.Dispose()
 
         Catch ex As Exception
             _Error = ex.Message
+        Finally
+            If _cnx IsNot Nothing AndAlso _Conn IsNot Nothing Then _cnx.CerrarConexion(_Conn)
         End Try
     End Sub
 
@@ -151,7 +153,7 @@ Public Class Paises
     ''' </summary>
     Public Sub BuscarMasivo()
         Dim daPais As OleDb.OleDbDataAdapter
-        Dim _cnx As Conection.Conexion
+        Dim _cnx As Conection.Conexion = Nothing
 
         Try
             _cnx = New Conection.Conexion
@@ -166,13 +168,13 @@ Public Class Paises
                 _Existe = False
             End If
 
-            _cnx.CerrarConexion(_Conn)
-
             daPais.Dispose()
             dsDataset.Dispose()
 
         Catch ex As Exception
             _Error = ex.Message
+        Finally
+            If _cnx IsNot Nothing AndAlso _Conn IsNot Nothing Then _cnx.CerrarConexion(_Conn)
         End Try
     End Sub
 #End Region
@@ -221,8 +223,8 @@ Public Class Paises
 
                         ' With OLE DB, stored procedure parameters bind by position, not by name.
                         ' The order of these Add calls must match the procedure's parameter order.
-                        comando.Parameters.Add("@Id_Codigo", OleDb.OleDbType.VarChar, 2).Value = Replace(_IDPais, "'", "''")
-                        comando.Parameters.Add("@Descripcion", OleDb.OleDbType.VarChar, 35).Value = Replace(_Descripcion, "'", "''")
+                        comando.Parameters.Add("@Id_Codigo", OleDb.OleDbType.VarChar, 2).Value = _IDPais
+                        comando.Parameters.Add("@Descripcion", OleDb.OleDbType.VarChar, 35).Value = _Descripcion
                         comando.Parameters.Add("@CodAduana", OleDb.OleDbType.VarChar, 35).Value = _CodAduana
                         ' Every country saved through this class gets "N" for Region, Estado and
                         ' Provincia.
@@ -242,9 +244,9 @@ Public Class Paises
                     Catch ex As Exception
                         _Error = "Existen problemas al actualizar BD. Contáctese con el Administrador del Sistema." & vbCrLf & ex.Message
                     Finally
-                        comando.Dispose()
                         ' Finally closes the connection whether or not the procedure succeeded.
                         Conexion.CerrarConexion(comando.Connection)
+                        comando.Dispose()
                     End Try
                 Else
                     ' The connection could not be opened, so no command was sent.
@@ -270,7 +272,7 @@ Public Class Paises
             Conexion.Str_Conexion = _strConexion
             comando.Connection = Conexion.AbrirConexion
 
-            ' If the connection fails, no command runs and msgError is left as it was.
+            ' If the connection fails, no command runs and msgError holds the connection error.
             If Conexion.Conexion_Exitosa Then
                 comando.CommandType = CommandType.StoredProcedure
                 comando.CommandText = "admi_Elimina_Pais"
@@ -282,12 +284,14 @@ Public Class Paises
                 If comando.Parameters("@STR_ERROR").Value <> "OK" Then
                     _Error = comando.Parameters("@STR_ERROR").Value
                 End If
+            Else
+                _Error = Conexion.getError
             End If
         Catch ex As Exception
             _Error = "Existen problemas al actualizar BD. Contáctese con el Administrador del Sistema." & vbCrLf & ex.Message
         Finally
-            comando.Dispose()
             Conexion.CerrarConexion(comando.Connection)
+            comando.Dispose()
         End Try
     End Sub
 
@@ -302,6 +306,7 @@ Public Class Paises
             _BForma = "A"
             _BBuscarTXT = ""
 
+            dsDataset.Clear()
             BuscarMasivo()
             cbo.DataSource = dsDataset.Tables(0)
             cbo.DataTextField = "PAIS_DESCRIPCION"
@@ -334,14 +339,19 @@ Public Class Paises
             BuscarMasivo()
             ' The list is bound only when rows came back. Otherwise the box stays empty.
             If dsDataset.Tables(0).Rows.Count > 0 Then
+                If AgregaVacio Then
+                    Dim drVacio As DataRow = dsDataset.Tables(0).NewRow
+                    drVacio("PAIS_DESCRIPCION") = " "
+                    drVacio("PAIS_ID_PAIS") = ""
+                    dsDataset.Tables(0).Rows.InsertAt(drVacio, 0)
+                End If
                 cbo.DataSource = dsDataset.Tables(0)
                 cbo.DisplayMember = "PAIS_DESCRIPCION"
                 cbo.ValueMember = "PAIS_ID_PAIS"
             End If
 
-            If AgregaVacio Then
+            If AgregaVacio AndAlso cbo.DataSource Is Nothing Then
                 cbo.Items.Insert(0, " ")
-                cbo.Items(0).Value = ""
             End If
 
         Catch ex As Exception
@@ -355,7 +365,7 @@ Public Class Paises
     ''' </summary>
     Public Sub Llenar_cboPaisWForms(ByRef cbo As ComboBox, ByRef ds As DataSet, Optional AgregaVacio As Boolean = False)
         Dim daDatos As OleDb.OleDbDataAdapter
-        Dim _cnx As Conection.Conexion
+        Dim _cnx As Conection.Conexion = Nothing
 
         Try
             _BOrden = "A"
@@ -374,18 +384,25 @@ Public Class Paises
             daDatos.Fill(ds)
 
             If ds.Tables(0).Rows.Count > 0 Then
+                If AgregaVacio Then
+                    Dim drVacio As DataRow = ds.Tables(0).NewRow
+                    drVacio("PAIS_DESCRIPCION") = "-- vacio --"
+                    drVacio("PAIS_ID_PAIS") = ""
+                    ds.Tables(0).Rows.InsertAt(drVacio, 0)
+                End If
                 cbo.DataSource = ds.Tables(0)
                 cbo.DisplayMember = "PAIS_DESCRIPCION"
                 cbo.ValueMember = "PAIS_ID_PAIS"
             End If
 
-            If AgregaVacio Then
+            If AgregaVacio AndAlso cbo.DataSource Is Nothing Then
                 cbo.Items.Insert(0, "-- vacio --")
-                cbo.Items(0).Value = ""
             End If
 
         Catch ex As Exception
             _Error = "Error al llenar ComboBox." & vbCrLf & ex.Message
+        Finally
+            If _cnx IsNot Nothing AndAlso _Conn IsNot Nothing Then _cnx.CerrarConexion(_Conn)
         End Try
     End Sub
 #End Region

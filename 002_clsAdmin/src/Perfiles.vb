@@ -149,15 +149,16 @@ Public Class Perfiles
             If Not IsNumeric(_IDPerfil) Then  ' SI el Código del Perfil NO es numerico 
                 _Error = "El Código del Perfil debe ser un campo numerico de dos digitos."
             Else
+                Dim cn As New Conection.Conexion
                 Try  'OK SI el Código del Perfil ha sido numerico podemos buscarlo en la BD
-                    Dim cn As New Conection.Conexion
                     cn.Str_Conexion = _strConexion
                     _Conn = cn.AbrirConexion()
                     ' The ID is an Int32, so it is placed straight into the command text. For
                     ' example, ID 5 gives "admi_Buscar_Perfiles  @IdPerfil=5".
                     Dim da As New Data.OleDb.OleDbDataAdapter("admi_Buscar_Perfiles  @IdPerfil=" & _IDPerfil, _Conn)
                     ' Fill adds rows to the existing table instead of replacing it, which is why
-                    ' the ComboBox fillers clear the DataSet before searching.
+                    ' the DataSet is cleared before searching.
+                    dsPerfil.Clear()
                     da.Fill(dsPerfil)
                     If dsPerfil.Tables(0).Rows.Count > 0 Then   ' si el Perfil ya existe 
                         ' Only the first returned row is read.
@@ -172,7 +173,6 @@ Public Class Perfiles
                         _Vigencia = "N"
                         _Existe = False
                     End If
-                    cn.CerrarConexion(_Conn)
                     da.Dispose()
                     ' Dispose does not empty the DataSet. Callers still read dsPerfil.Tables(0)
                     ' after a search.
@@ -181,6 +181,8 @@ Public Class Perfiles
                     ' Errors are only recorded. The profile fields and Existe keep whatever values
                     ' they had before the failed query.
                     _Error = ex.Message
+                Finally
+                    cn.CerrarConexion(_Conn)
                 End Try
             End If
         End If
@@ -189,8 +191,8 @@ Public Class Perfiles
     '  PROCEDIMIENTO QUE BUSCA EL CONJUNTO DE PERFILES QUE SE INDICAN
     '****************************************************************************************************
     Public Sub BuscarMasivo()
+        Dim cn As New Conection.Conexion
         Try
-            Dim cn As New Conection.Conexion
             cn.Str_Conexion = _strConexion
             _Conn = cn.AbrirConexion()
             ' IdPerfil=0 asks the procedure for a list instead of a single profile. OleDb binds
@@ -211,11 +213,12 @@ Public Class Perfiles
             Else
                 _Existe = False
             End If
-            cn.CerrarConexion(_Conn)
             da.Dispose()
             dsPerfil.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+        Finally
+            cn.CerrarConexion(_Conn)
         End Try
     End Sub   ' fin procimiento BuscarMasivo
     '*****************************************************************************************************
@@ -263,7 +266,7 @@ Public Class Perfiles
                         ' The procedure reports its own outcome here, up to 255 characters.
                         cm.Parameters.Add("@STR_ERROR", Data.OleDb.OleDbType.VarChar, 255).Direction = ParameterDirection.Output
                         cm.ExecuteNonQuery()
-                        If cm.Parameters("@STR_ERROR").Value = "OK" Then
+                        If cm.Parameters("@STR_ERROR").Value <> "OK" Then
                             _Error = cm.Parameters("@STR_ERROR").Value
                         End If
                     Catch ex As Exception
@@ -286,6 +289,7 @@ Public Class Perfiles
     '  PROCEDIMIENTO QUE ELIMINA UN Perfil DEL MANTENEDOR DE PERFILES
     '*****************************************************************************************************
     Public Sub Eliminar()
+        _Error = ""
         ' Uses the same 0 and 99 guard as Buscar.
         If _IDPerfil = 0 Or _IDPerfil = 99 Then   ' SI no ha sido seleccionado un Perfil
             _Error = "Debe ingresar código del Perfil (campo numerico de dos digitos enteros menor a 99)."
@@ -353,6 +357,7 @@ Public Class Perfiles
             _BOrden = "A"
             _BForma = "A"
             _BBuscarTXT = ""
+            dsPerfil.Clear()
             Me.BuscarMasivo()
             cbo.DataSource = dsPerfil.Tables(0)
             cbo.DataTextField = "PERF_DESCRIPCION"

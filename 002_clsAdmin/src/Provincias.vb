@@ -172,6 +172,7 @@ Public Class Provincias
                     Dim da As New Data.OleDb.OleDbDataAdapter("admi_Buscar_Provincias @IdRegion=" & _IDRegion & ", @IdProvincia=" & _IDProvincia, _Conn)
                     ' Fill appends to the existing table, which is why the WinForms fillers clear
                     ' dsDataSet before searching.
+                    dsDataSet.Clear()
                     da.Fill(dsDataSet)
                     If dsDataSet.Tables(0).Rows.Count > 0 Then   ' si la provincia ya existe 
                         ' Only the first returned row is read.
@@ -191,9 +192,10 @@ Public Class Provincias
                     ' afterwards.
                     dsDataSet.Dispose()
                 Catch ex As Exception
-                    ' Errors are only recorded. Existe and the province fields keep their earlier
-                    ' values.
+                    ' Errors are recorded and the connection is closed. Existe and the province
+                    ' fields keep their earlier values.
                     _Error = ex.Message
+                    If _Conn IsNot Nothing Then _Conn.Close()
                 End Try
             End If
         End If
@@ -230,6 +232,7 @@ Public Class Provincias
             dsDataSet.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
     End Sub   ' fin procimiento Buscar
     '*****************************************************************************************************
@@ -281,7 +284,7 @@ Public Class Provincias
                         ' The procedure reports its own outcome here, up to 255 characters.
                         cm.Parameters.Add("@STR_ERROR", Data.OleDb.OleDbType.VarChar, 255).Direction = ParameterDirection.Output
                         cm.ExecuteNonQuery()
-                        If cm.Parameters("@STR_ERROR").Value = "OK" Then
+                        If cm.Parameters("@STR_ERROR").Value <> "OK" Then
                             _Error = cm.Parameters("@STR_ERROR").Value
                         End If
                     Catch ex As Exception
@@ -304,7 +307,7 @@ Public Class Provincias
     '  PROCEDIMIENTO QUE ELIMINA UNA PROVINCIA DEL MANTENEDOR DE Provincias
     '*****************************************************************************************************
     Public Sub Eliminar()
-        If _IDRegion = 0 Then   ' SI no ha sido seleccionada una Provincia
+        If _IDRegion = 0 OrElse _IDProvincia = 0 Then   ' SI no ha sido seleccionada una Provincia
             _Error = "Debe ingresar código de la Provincia (campo numerico de dos digitos enteros)."
         Else
             Dim cn As New Conection.Conexion()
@@ -349,9 +352,10 @@ Public Class Provincias
             _Nombre = ""
             _Capital = ""
             _IDRegion = Region
+            dsDataSet.Clear()
             Me.BuscarMasivo()
-            ' dsDataSet is not cleared first, so rows from an earlier search of this object are
-            ' bound as well.
+            ' dsDataSet is cleared first, so rows from an earlier search of this object are
+            ' not bound.
             cbo.DataSource = dsDataSet.Tables(0)
             cbo.DataTextField = "PROV_DESCRIPCION"
             cbo.DataValueField = "PROV_ID_PROVINCIA"
@@ -409,6 +413,7 @@ Public Class Provincias
             _BOrden = "A"
             _BForma = "A"
             _BBuscarTXT = ""
+            _Capital = ""
             ' The DataSource is removed first because a bound ComboBox throws when its Items
             ' collection is modified.
             cbo.DataSource = Nothing
@@ -440,6 +445,7 @@ Public Class Provincias
             _BOrden = "A"
             _BForma = "A"
             _BBuscarTXT = ""
+            _Capital = ""
             cbo.DataSource = Nothing
             cbo.Items.Clear()
             ' Emptied so that Fill does not append to the caller's earlier rows.
@@ -459,6 +465,7 @@ Public Class Provincias
             ' already copied into the command text.
             _IDRegion = IDRegion_Ant
             da.Fill(ds)
+            cn.CerrarConexion(_Conn)
             If ds.Tables(0).Rows.Count > 0 Then
                 cbo.DataSource = ds.Tables(0)
                 cbo.DisplayMember = "prov_descripcion"

@@ -142,6 +142,7 @@ Public Class Regiones
 
             ' IDRegion is an Integer, so only digits are concatenated into the command text.
             Dim da As New OleDbDataAdapter("admi_Buscar_Regiones  @IdRegion=" & _IDRegion, Me._Conn)
+            dsDataSet.Clear()
             da.Fill(dsDataSet)
             If dsDataSet.Tables(0).Rows.Count > 0 Then
                 ' Each column is converted to String. A DBNull value makes the conversion throw,
@@ -161,6 +162,7 @@ Public Class Regiones
             dsDataSet.Dispose()
         Catch e As Exception
             _Error = e.Message
+            If Me._Conn IsNot Nothing Then Me._Conn.Close()
         End Try
     End Sub
 
@@ -170,6 +172,7 @@ Public Class Regiones
     ''' fields Buscar fills, so a value left there also filters the list.
     ''' </summary>
     Public Sub BuscarMasivo()
+        _Error = ""
         Try
             Dim objConexion As New Conection.Conexion
             objConexion.Str_Conexion = _strConexion
@@ -193,6 +196,7 @@ Public Class Regiones
             dsDataSet.Dispose()
         Catch e As Exception
             _Error = e.Message
+            If Me._Conn IsNot Nothing Then Me._Conn.Close()
         End Try
     End Sub
 
@@ -254,8 +258,8 @@ Public Class Regiones
                     Catch e As Exception
                         _Error = "Existen problemas al actualizar BD. Contáctese con el Administrador del Sistema." & vbCrLf & e.Message
                     Finally
-                        dtCommand.Dispose()
                         objConexion.CerrarConexion(dtCommand.Connection)
+                        dtCommand.Dispose()
                     End Try
                 Else
                     _Error = objConexion.getError
@@ -268,6 +272,7 @@ Public Class Regiones
     End Sub
 
     Public Sub Eliminar()
+        _Error = ""
         If _IDRegion = 0 Then
             _Error = "Debe ingresar código de la Región (campo numerico de dos digitos enteros)."
             Exit Sub
@@ -291,12 +296,14 @@ Public Class Regiones
                 If dtCommand.Parameters("@STR_ERROR").Value <> "OK" Then
                     _Error = dtCommand.Parameters("@STR_ERROR").Value
                 End If
+            Else
+                _Error = objConexion.getError
             End If
         Catch e As Exception
             _Error = "Existen problemas al actualizar BD. Contáctese con el Administrador del Sistema." & vbCrLf & e.Message
         Finally
-            dtCommand.Dispose()
             objConexion.CerrarConexion(dtCommand.Connection)
+            dtCommand.Dispose()
         End Try
     End Sub
 
@@ -311,6 +318,7 @@ Public Class Regiones
             _BBuscarTXT = ""
             _Nombre = ""
             _Capital = ""
+            dsDataSet.Clear()
             BuscarMasivo()
             cbo.DataSource = Me.dsDataSet.Tables(0)
             cbo.DataTextField = "REGI_DESCRIPCION"
@@ -414,6 +422,7 @@ Public Class Regiones
         Catch e As Exception
             _Error = "Error al llenar ComboBox." & vbCrLf & e.Message
         Finally
+            If Me._Conn IsNot Nothing Then Me._Conn.Close()
         End Try
     End Sub
 End Class

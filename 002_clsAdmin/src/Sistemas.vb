@@ -209,10 +209,11 @@ Public Class Sistemas
                 ' Doubling single quotes keeps the value inside the SQL string literal. Every
                 ' value concatenated into a command in this class needs the same Replace.
                 Dim demiDataAdapter As OleDbDataAdapter = New OleDbDataAdapter("admi_Buscar_Sistema_M  @IdSistema='" & Replace(_Codigo, "'", "''") & "'", _Conn)
+                dsDataset = New DataSet
                 demiDataAdapter.Fill(dsDataset)
 
-                ' Only the first row is read. dsDataset is a class field, so Fill adds to the
-                ' tables left by earlier calls on this instance.
+                ' Only the first row is read. dsDataset is renewed just before Fill, so it holds
+                ' only the tables of this search.
                 If dsDataset.Tables(0).Rows.Count > 0 Then
                     ' Values convert implicitly. A DBNull in any column throws, and the message
                     ' ends up in _Error with Existe unchanged.
@@ -248,6 +249,7 @@ Public Class Sistemas
                 dsDataset.Dispose()
             Catch ex As Exception
                 _Error = ex.Message
+                If _Conn IsNot Nothing Then _Conn.Close()
             End Try
         End If
     End Sub
@@ -258,6 +260,7 @@ Public Class Sistemas
             _Conn = objConection.AbrirConexion
 
             Dim demiDataAdapter As OleDbDataAdapter = New OleDbDataAdapter("admi_Buscar_Sistema_M  @IdSistema='', @Orden='" & Replace(_BOrden, "'", "''") & "', @Forma='" & Replace(_BForma, "'", "''") & "', @Buscar='" & Replace(_BBuscarTXT, "'", "''") & "'", _Conn)
+            dsDataset = New DataSet
             demiDataAdapter.Fill(dsDataset)
 
             If dsDataset.Tables(0).Rows.Count > 0 Then
@@ -271,6 +274,7 @@ Public Class Sistemas
             dsDataset.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
     End Sub
 
@@ -390,6 +394,7 @@ Public Class Sistemas
         Dim demiDataAdapter As OleDbDataAdapter = New OleDbDataAdapter(Comando, _Conn)
 
         Try
+            dsDataset = New DataSet
             demiDataAdapter.Fill(dsDataset)
         Catch ex As Exception
             _Error = ex.Message
@@ -405,8 +410,7 @@ Public Class Sistemas
     End Function
     Public Function Buscar_Sistemas_Usuario_V2(ByVal Usuario As String, ByVal Empresa As String, ByVal sucursal As String, ByVal Sistema As String, Optional ByVal Plataforma As String = "WIN") As DataSet
         Dim objConection As New Conection.Conexion
-        ' A fresh DataSet per call keeps earlier results out of this one. The non-V2 variants fill
-        ' the shared dsDataset instead.
+        ' A fresh DataSet per call keeps earlier results out of this one.
         dsDataset = New Data.DataSet
         objConection.Str_Conexion = _strConexion
         _Conn = objConection.AbrirConexion
@@ -439,6 +443,7 @@ Public Class Sistemas
         Dim demiDataAdapter As OleDbDataAdapter = New OleDbDataAdapter(Comando, _Conn)
 
         Try
+            dsDataset = New DataSet
             demiDataAdapter.Fill(dsDataset)
         Catch ex As Exception
             _Error = ex.Message
@@ -469,6 +474,8 @@ Public Class Sistemas
 
             demiDataAdapter = New OleDbDataAdapter("admi_Buscar_Sistema_M  @IdSistema='', @Orden='" & Replace(_BOrden, "'", "''") & "', @Forma='" & Replace(_BForma, "'", "''") & "', @Buscar='" & Replace(_BBuscarTXT, "'", "''") & "'", _Conn)
             demiDataAdapter.Fill(ds)
+            objConection.CerrarConexion(_Conn)
+            demiDataAdapter.Dispose()
 
             ' With no rows the combo is left unbound and empty. No error is set.
             If ds.Tables(0).Rows.Count > 0 Then
@@ -493,6 +500,8 @@ Public Class Sistemas
 
             demiDataAdapter = New OleDbDataAdapter("admi_Buscar_Sistema_M2  @Codigo='" & Replace(Codigo, "'", "''") & "', @Descripcion='" & Replace(Descripcion, "'", "''") & "'", _Conn)
             demiDataAdapter.Fill(ds)
+            objConection.CerrarConexion(_Conn)
+            demiDataAdapter.Dispose()
 
             If ds.Tables(0).Rows.Count > 0 Then
                 cbo.DataSource = ds.Tables(0)

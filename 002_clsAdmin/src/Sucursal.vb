@@ -111,8 +111,8 @@ Public Class Sucursal
             ComandoSQL.SelectCommand.Parameters.AddWithValue("@Forma", If(_BForma, ""))
             ComandoSQL.SelectCommand.Parameters.AddWithValue("@Buscar", If(_BBuscarTXT, ""))
             ComandoSQL.Fill(Me.dsSucursal)
-            ' Tables(0) throws if Fill produced no table. That lands in the Catch, which leaves
-            ' Existe at its previous value.
+            ' Tables(0) throws if Fill produced no table. That lands in the Catch, which sets
+            ' Existe to False.
             If Me.dsSucursal.Tables(0).Rows.Count > 0 Then
                 _Existe = True
             Else
@@ -124,6 +124,9 @@ Public Class Sucursal
             ' still be there after this call.
             Me.dsSucursal.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
+            _Existe = False
+            Me.dsSucursal.Clear()
             _Error = ex.Message
         End Try
     End Sub
@@ -153,6 +156,7 @@ Public Class Sucursal
             ComandoSQL.Dispose()
             Me.dsSucursal.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             _Error = ex.Message
         End Try
     End Sub
@@ -166,8 +170,9 @@ Public Class Sucursal
             ' The company stays in IDEmpresa for later calls. The WinForms fill methods take no
             ' company argument and rely on it being set already.
             Me._IDEmpresa = Empresa
-            ' dsSucursal is not cleared here, so rows from an earlier search on this instance are
-            ' bound again along with the new ones.
+            ' dsSucursal is cleared first, so rows from an earlier search on this instance are
+            ' not bound again along with the new ones.
+            Me.dsSucursal.Clear()
             Buscarmasivo()
 
             cbo.DataSource = Me.dsSucursal.Tables(0)
@@ -175,10 +180,10 @@ Public Class Sucursal
             cbo.DataValueField = "SUCU_ID_SUCURSAL"
             cbo.DataBind()
         Catch ex As Exception
-
+            _Error = ex.Message
         Finally
             ' This runs in Finally, so the "-- vacio --" entry is added even when the lookup or
-            ' binding failed. Errors in this method are otherwise swallowed.
+            ' binding failed. The error itself is kept in msgError.
             cbo.Items.Insert(0, "-- vacio --")
             ' The none entry's value is "0" here. The other web methods use "" or "--", so code
             ' testing for no selection must match the method that filled the list.
@@ -264,6 +269,8 @@ Public Class Sucursal
             ComandoSQL.SelectCommand.Parameters.AddWithValue("@Forma", If(Me._BForma, ""))
             ComandoSQL.SelectCommand.Parameters.AddWithValue("@Buscar", If(Me._BBuscarTXT, ""))
             ComandoSQL.Fill(ds)
+            conexion.CerrarConexion(_Conn)
+            ComandoSQL.Dispose()
 
             If ds.Tables(0).Rows.Count > 0 Then
                 cbo.DataSource = ds.Tables(0)
@@ -271,10 +278,14 @@ Public Class Sucursal
                 cbo.ValueMember = "SUCU_ID_SUCURSAL"
             End If
             If AgregaVacio Then
-                cbo.Items.Insert(0, "-- vacio --")
-                cbo.Items(0).Value = ""
+                If cbo.DataSource Is Nothing Then
+                    cbo.Items.Insert(0, "-- vacio --")
+                Else
+                    InsertarVacio(ds.Tables(0))
+                End If
             End If
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             _Error = "Error al llenar ComboBox." & vbCrLf & ex.Message
         End Try
     End Sub
@@ -308,6 +319,8 @@ Public Class Sucursal
             ComandoSQL.SelectCommand.Parameters.AddWithValue("@Forma", If(Me._BForma, ""))
             ComandoSQL.SelectCommand.Parameters.AddWithValue("@Buscar", If(Me._BBuscarTXT, ""))
             ComandoSQL.Fill(ds)
+            conexion.CerrarConexion(_Conn)
+            ComandoSQL.Dispose()
 
             If ds.Tables(0).Rows.Count > 0 Then
                 cbo.DataSource = ds.Tables(0)
@@ -315,15 +328,27 @@ Public Class Sucursal
                 cbo.ValueMember = "SUCU_ID_SUCURSAL"
             End If
             If AgregaVacio Then
-                cbo.Items.Insert(0, "-- vacio --")
-                cbo.Items(0).Value = ""
+                If cbo.DataSource Is Nothing Then
+                    cbo.Items.Insert(0, "-- vacio --")
+                Else
+                    InsertarVacio(ds.Tables(0))
+                End If
             End If
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             _Error = "Error al llenar ComboBox." & vbCrLf & ex.Message
         End Try
     End Sub
 
+    Private Sub InsertarVacio(ByVal tabla As DataTable)
+        Dim fila As DataRow = tabla.NewRow()
+        fila("SUCU_DESCRIPCION") = "-- vacio --"
+        If tabla.Columns("SUCU_ID_SUCURSAL").DataType Is GetType(String) Then fila("SUCU_ID_SUCURSAL") = ""
+        tabla.Rows.InsertAt(fila, 0)
+    End Sub
+
     Public Sub Llenar_cboWeb(ByVal cbo As Web.UI.WebControls.DropDownList, ByVal Usuario As String, ByVal Empresa As String, ByVal Vacio As Boolean)
+        Me.dsSucursal.Clear()
         ' The connection is opened outside the Try. A failure to open goes straight to the caller,
         ' while anything after it always reaches CerrarConexion in Finally.
         Dim conexion As New Conection.Conexion
@@ -466,7 +491,7 @@ Public Class Sucursal
         Catch ex As Exception
             Throw New Exception("Empresa.LLenar_ComboBox" & vbCrLf & "Existen problemas en la BD. <BR>" & ex.Message)
         Finally
-
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
     End Sub
 

@@ -23,6 +23,7 @@ Public Class USuarios
     Private _FechaHasta As Date = Date.MinValue
     Private _Password As String = Nothing
     Private _ConfPWD As String = Nothing
+    Private _PasswordBD As String = Nothing 'Password tal como viene almacenada en la BD
     Private _BOrden As String = "A" 'Campo por el cual se va a ordenar al realizar la búsqueda
     Private _BForma As String = "A" 'Formato por el cual se va a ordenar al realizar la búsqueda
     Private _BBuscarTXT As String = "" 'string a buscar dentro del resultado de la búsqueda
@@ -248,6 +249,7 @@ Public Class USuarios
                 objConexion.Str_Conexion = _strConexion
                 _Conn = objConexion.AbrirConexion
                 Dim dataAdapter As New OleDbDataAdapter("admi_Buscar_Usuario_M  @idUsuario='" & Replace(_Codigo, "'", "''") & "'", _Conn)
+                dsDataset.Clear()
                 dataAdapter.Fill(dsDataset)
 
                 If dsDataset.Tables(0).Rows.Count > 0 Then
@@ -263,6 +265,7 @@ Public Class USuarios
                     _FechaHasta = CDate(dsDataset.Tables(0).Rows(0).Item("USER_VIGENCIA_HASTA"))
                     _Password = CStr(dsDataset.Tables(0).Rows(0).Item("USER_PASSWORD"))
                     _ConfPWD = CStr(dsDataset.Tables(0).Rows(0).Item("USER_PASSWORD"))
+                    _PasswordBD = _Password
                     _Rut = CDec(dsDataset.Tables(0).Rows(0).Item("USER_RUT"))
                     _DV = CChar(dsDataset.Tables(0).Rows(0).Item("USER_DV"))
                     _Existe = True
@@ -290,6 +293,7 @@ Public Class USuarios
 
             Catch ex As Exception
                 _Error = ex.Message
+                If _Conn IsNot Nothing Then _Conn.Close()
             End Try
         End If
     End Sub
@@ -304,6 +308,7 @@ Public Class USuarios
             objConexion.Str_Conexion = _strConexion
             _Conn = objConexion.AbrirConexion
             Dim dataAdapter As New OleDbDataAdapter("admi_Buscar_Usuario_M  @idUsuario='', @Orden='" & Replace(_BOrden, "'", "''") & "', @Forma='" & Replace(_BForma, "'", "''") & "', @Buscar='" & Replace(_BBuscarTXT, "'", "''") & "', @idPerfil=" & CStr(_IDPerfil) & ", @idEmpresa='" & Replace(_IDEmpresa, "'", "''") & "', @idSucursal=" & CStr(_IDSucursal), _Conn)
+            dsDataset.Clear()
             dataAdapter.Fill(dsDataset)
 
             If dsDataset.Tables(0).Rows.Count > 0 Then
@@ -402,7 +407,7 @@ Public Class USuarios
         nodo.Attributes.Append(Agregar_Atributo("Nombre", _Nombre))
         nodo.Attributes.Append(Agregar_Atributo("ApePat", _ApePat))
         nodo.Attributes.Append(Agregar_Atributo("ApeMat", _ApeMat))
-        nodo.Attributes.Append(Agregar_Atributo("Passwd", If(_Password <> "", getMd5Hash(_Password), _Password)))
+        nodo.Attributes.Append(Agregar_Atributo("Passwd", If(_Password <> "" AndAlso _Password <> _PasswordBD, getMd5Hash(_Password), _Password)))
         nodo.Attributes.Append(Agregar_Atributo("VigDesde", CStr(_FechaDesde)))
         nodo.Attributes.Append(Agregar_Atributo("VigHasta", CStr(_FechaHasta)))
         nodo.Attributes.Append(Agregar_Atributo("RUT", CStr(_Rut)))
@@ -427,6 +432,7 @@ Public Class USuarios
         '**** Parámetros: Las propiedades _Codigo y _Password ya seteadas
         '**** Retorno   : Mensaje de error en la propiedad _Error
 
+        _Error = ""
         Try
             Dim objConexion As New Conection.Conexion
             objConexion.Execute("admi_Cambio_Password", "@Cuenta='" & Replace(_Codigo, "'", "''") & "', @Password='" & getMd5Hash(_Password) & "'", _strConexion)

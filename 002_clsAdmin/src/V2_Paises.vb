@@ -78,8 +78,9 @@ Public Class V2_Paises
         '**** Parámetros: No tiene 
         '**** Retorno   : No tiene
 
+        Dim objConexion As New Conection.Conexion
+        _Conn = Nothing
         Try
-            Dim objConexion As New Conection.Conexion
             dsDatos.Clear()
             objConexion.Str_Conexion = _strConexion
             _Conn = objConexion.AbrirConexion
@@ -102,15 +103,17 @@ Public Class V2_Paises
                 _Existe = False
             End If
 
-            'Cerramos la conexión
-            objConexion.CerrarConexion(_Conn)
-
             'Liberar recursos
             dataAdapter.Dispose()
             dsDatos.Dispose()
 
         Catch ex As Exception
             Throw New Exception("V2_Paises.Buscar" & vbNewLine & ex.Message)
+        Finally
+            'Cerramos la conexión
+            If Not _Conn Is Nothing Then
+                objConexion.CerrarConexion(_Conn)
+            End If
         End Try
 
     End Sub
@@ -168,6 +171,7 @@ Public Class V2_Paises
 
         If _DTO.Pais.Codigo = "" Then
             _Error = "Debe ingresar el codigo del Banco."
+            Throw New Exception("V2_Paises.Eliminar" & vbNewLine & _Error)
         Else
             Try
                 Dim objConexion As New Conection.Conexion

@@ -88,18 +88,20 @@ Public Class MantIndicador
     Public Sub Buscar()
         ' A Nothing date also counts as empty, because VB compares a Nothing string as equal to
         ' "". The lookup is skipped and Existe keeps its previous value.
+        _Error = ""
         If _Fecha = "" Then
             _Error = "Debe ingresar Fecha"
         Else
 
+            Dim appConn As New Conexion
             Try
-                Dim appConn As New Conexion
                 appConn.Str_Conexion = _strConexion
 
                 _Conn = appConn.AbrirConexion
                 ' Single quotes in the date are doubled so the value stays inside the quoted
                 ' literal, e.g. a'b becomes a''b.
                 Dim Adp As New OleDbDataAdapter("admi_Buscar_Indicadores  @fecha='" & Replace(_Fecha, "'", "''") & "'", _Conn)
+                dsManIndicador.Clear()
                 Adp.Fill(dsManIndicador)
 
 
@@ -124,13 +126,14 @@ Public Class MantIndicador
                 End If
 
 
-                appConn.CerrarConexion(_Conn)
                 Adp.Dispose()
                 dsManIndicador.Dispose()
             Catch ex As Exception
                 ' Only msgError is set on failure; Existe and the three values keep whatever they
                 ' held.
                 _Error = ex.Message
+            Finally
+                appConn.CerrarConexion(_Conn)
             End Try
         End If
     End Sub
@@ -141,12 +144,12 @@ Public Class MantIndicador
     ''' </summary>
     Public Sub BuscarMasivo()
 
+        Dim appConn As New Conexion
         Try
-            Dim appConn As New Conexion
             appConn.Str_Conexion = _strConexion
 
             _Conn = appConn.AbrirConexion
-            Dim Adp As New OleDbDataAdapter("admi_Buscar_Perfiles  @fecha='" & Replace(_Fecha, "'", "''") & "'", _Conn)
+            Dim Adp As New OleDbDataAdapter("admi_Buscar_Indicadores  @fecha='" & Replace(_Fecha, "'", "''") & "'", _Conn)
             Adp.Fill(dsManIndicador)
 
             If dsManIndicador.Tables(0).Rows.Count > 0 Then
@@ -155,11 +158,12 @@ Public Class MantIndicador
                 _Existe = False
             End If
 
-            appConn.CerrarConexion(_Conn)
             Adp.Dispose()
             dsManIndicador.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+        Finally
+            appConn.CerrarConexion(_Conn)
         End Try
     End Sub
 
@@ -239,8 +243,8 @@ Public Class MantIndicador
                     Finally
                         ' Runs after both success and failure, so the command is released and the
                         ' connection closed either way.
-                        Cmd.Dispose()
                         appConn.CerrarConexion(Cmd.Connection)
+                        Cmd.Dispose()
                     End Try
                 Else
                     _Error = appConn.getError
@@ -252,7 +256,7 @@ Public Class MantIndicador
     End Sub
 
     Public Sub Eliminar()
-        If _Fecha = 0 Then
+        If _Fecha = "" Then
             _Error = "Debe ingresar código del Perfil (campo numerico de dos digitos enteros)."
         Else
             Dim appConn As New Conexion
@@ -279,8 +283,8 @@ Public Class MantIndicador
             Catch ex As Exception
                 _Error = "Existen problemas al actualizar BD. Contáctese con el Administrador del Sistema." & vbCrLf & ex.Message
             Finally
-                Cmd.Dispose()
                 appConn.CerrarConexion(Cmd.Connection)
+                Cmd.Dispose()
             End Try
         End If
     End Sub

@@ -37,6 +37,7 @@ Public Class Menu
         _Conn = appConn.AbrirConexion
 
         Dim Adp As New OleDbDataAdapter("admi_Presentar_Menu_ASP '" & Replace(Sistema, "'", "''") & "','" & Replace(Usuario, "'", "''") & "'", _Conn)
+        dsMenu = New DataSet
         Try
             Adp.Fill(dsMenu)
         Catch ex As Exception

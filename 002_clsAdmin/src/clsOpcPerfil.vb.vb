@@ -202,6 +202,7 @@ Public Class OpcPerfil
 
         Dim Adp As New OleDbDataAdapter("admi_Buscar_Opcion_Perfil '" & Replace(Usuario, "'", "''") & "','" & Replace(Sistema, "'", "''") & "','" & Replace(Programa, "'", "''") & "'", _Conn)
         Try
+            dsOpcPerfil.Clear()
             Adp.Fill(dsOpcPerfil)
 
             ' Only the first row is read, and any further rows are ignored. Column text is stored
@@ -229,7 +230,15 @@ Public Class OpcPerfil
             End If
 
         Catch ex As Exception
-            ' If the read fails, the flags may keep values from an earlier call.
+            ' If the read fails, every action is denied.
+            _opcGrabar = "N"
+            _opcEliminar = "N"
+            _opcBuscar = "N"
+            _opcImprimir = "N"
+            _opcCancelar = "N"
+            _opcOtro01 = "N"
+            _opcOtro02 = "N"
+            _opcOtro03 = "N"
             _Error = ex.Message
         Finally
             Adp.Dispose()

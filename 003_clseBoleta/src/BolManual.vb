@@ -112,15 +112,16 @@ Public Class BolManual
             _Conn = cnn.AbrirConexion()
             Dim _myDtAdapter As OleDbDataAdapter
             ' Characters 1-2 of Periodo become the month and characters 4-7 the year, giving
-            ' 'YYYY-MM'. An empty Periodo sends SQL null instead. The field keeps the converted
-            ' text after the call.
+            ' 'YYYY-MM'. An empty Periodo sends SQL null instead. The field keeps the text that
+            ' was set.
+            Dim _perSql As String
             If _periodo <> "" Then
-                _periodo = "'" & SqlTexto(Mid(_periodo, 4, 4)) & "-" & SqlTexto(Mid(_periodo, 1, 2)) & "'"
+                _perSql = "'" & SqlTexto(Mid(_periodo, 4, 4)) & "-" & SqlTexto(Mid(_periodo, 1, 2)) & "'"
             Else
-                _periodo = "null"
+                _perSql = "null"
             End If
             _Sql = ""
-            _Sql = "Fact_Buscar_Boleta_Manual_Sucursal @Periodo=" & _periodo
+            _Sql = "Fact_Buscar_Boleta_Manual_Sucursal @Periodo=" & _perSql
 
             _myDtAdapter = New OleDbDataAdapter(_Sql, _Conn)
             dsBolMan.Clear()
@@ -133,6 +134,7 @@ Public Class BolManual
             dsBolMan.Dispose()
         Catch ex As Exception
             ' Only the message is kept; the original exception type and stack trace are lost.
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
     End Sub

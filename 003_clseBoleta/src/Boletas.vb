@@ -191,6 +191,7 @@ Public Class Boletas
             dsBoletas.Dispose()
 
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
     End Sub
@@ -213,7 +214,7 @@ Public Class Boletas
                 ", @Receptor='" & Replace(_Receptor, "'", "''") & "'" & _
                 ", @FechaD='" & Format(_FecDesde, "yyyy-MM-dd") & "'" & _
                 ", @FechaH='" & Format(_FecHasta, "yyyy-MM-dd") & "'" & _
-                ", @Buscar='" & Replace(_BBuscarTXT, "'", "''''  ") & "'" & _
+                ", @Buscar='" & Replace(_BBuscarTXT, "'", "''''") & "'" & _
                 ", @RutCLiente='" & Replace(_RUT, "'", "''") & "'" & _
                 ", @Orden='" & Replace(_BOrden, "'", "''") & "'" & _
                 ", @Forma='" & Replace(_BForma, "'", "''") & "'" & _
@@ -237,6 +238,7 @@ Public Class Boletas
             dsBoletas.Dispose()
 
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
     End Sub
@@ -312,6 +314,7 @@ Public Class Boletas
             dsBol.Dispose()
 
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
     End Sub
@@ -345,6 +348,7 @@ Public Class Boletas
             DACliente.Dispose()
 
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
     End Sub

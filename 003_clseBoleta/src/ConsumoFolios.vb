@@ -166,6 +166,7 @@ Public Class ConsumoFolios
             _myDtAdapter.Dispose()
             dsConFolios.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing AndAlso _Conn.State <> ConnectionState.Closed Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
     End Sub
@@ -197,6 +198,7 @@ Public Class ConsumoFolios
             _myDtAdapter.Dispose()
             dsConFolios.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing AndAlso _Conn.State <> ConnectionState.Closed Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
     End Sub
@@ -225,6 +227,7 @@ Public Class ConsumoFolios
             _myDtAdapter.Dispose()
             dsConFoliosDetalle.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing AndAlso _Conn.State <> ConnectionState.Closed Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
         Return dsConFoliosDetalle
@@ -252,7 +255,7 @@ Public Class ConsumoFolios
                                             ", @FchInicio='" & SqlTexto(_FechaD) & "'" & _
                                             ", @FchFinal='" & SqlTexto(_FechaH) & "'" & _
                                             ", @SecEnvio=0" & _
-                                            ", @TasaIVA=" & _TasaIVA
+                                            ", @TasaIVA=" & _TasaIVA.ToString(System.Globalization.CultureInfo.InvariantCulture)
             _myDtAdapter = New OleDbDataAdapter(_Sql, _Conn)
             dsConFolios.Clear()
             _myDtAdapter.Fill(dsConFolios)
@@ -263,6 +266,7 @@ Public Class ConsumoFolios
             _myDtAdapter.Dispose()
             dsConFolios.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing AndAlso _Conn.State <> ConnectionState.Closed Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
     End Sub

@@ -242,10 +242,10 @@ Public Class DTEBoleta
                 buffer = _txtArchivo.Split(Chr(10))
                 For a = 0 To buffer.Length - 1
                     If InStr(buffer(a), Chr(13)) > 0 Then
-                        ' A carriage return is trimmed off and put back at the very end, so it
-                        ' stays on the last field of the split. s strips it again only to test for
+                        ' A carriage return is removed so that it does not stay on the last field
+                        ' of the split. s strips it again only to test for
                         ' a blank line.
-                        buffer(a) = Trim(Replace(buffer(a), Chr(13), "")) & Chr(13)
+                        buffer(a) = Trim(Replace(buffer(a), Chr(13), ""))
                     Else
                         buffer(a) = Trim(buffer(a))
                     End If
@@ -332,6 +332,7 @@ Public Class DTEBoleta
                 ' TipoDTE.ToString gives the enum name, e.g. "Item39", and dropping "Item" leaves
                 ' "39" for the lookup. The folio returned by the database replaces the one in the
                 ' XML.
+                _Tipodocto = CInt(Val(Replace(_clsBoleta.SetDTE.DTE(0).Documento.Encabezado.IdDoc.TipoDTE.ToString, "Item", "")))
                 _Folio = Buscar_Folio(Replace(_clsBoleta.SetDTE.DTE(0).Documento.Encabezado.IdDoc.TipoDTE.ToString, "Item", ""), _clsBoleta.SetDTE.DTE(0).Documento.Encabezado.IdDoc.Folio, IIf(_ControlFolio, "S", "N"))
                 _clsBoleta.SetDTE.DTE(0).Documento.Encabezado.IdDoc.Folio = _Folio
                 If _clsBoleta.SetDTE.DTE(0).Documento.ID = "" Then
@@ -1053,9 +1054,9 @@ Public Class DTEBoleta
     Private Function Buscar_Folio(ByVal TipoDocto As String, ByVal Folio As Integer, ByVal ControlFolio As String) As Integer
         Dim msgString As String
         _dsCAF.Clear()
+        Dim Conex As New Conection.Conexion
 
         Try
-            Dim Conex As New Conection.Conexion
             Conex.Str_Conexion = _strConexion
             _Conn = Conex.AbrirConexion()
 
@@ -1075,6 +1076,7 @@ Public Class DTEBoleta
             _dsCAF.Dispose()
         Catch ex As Exception
             Folio = 0
+            If _Conn IsNot Nothing AndAlso _Conn.State <> ConnectionState.Closed Then Conex.CerrarConexion(_Conn)
             msgString = ex.Message()
             If InStr(msgString, "DTEBoleta") > 0 Then
                 msgString = msgString.Replace("DTEBoleta", "DTEBoleta.Buscar_Folio")
@@ -1093,9 +1095,9 @@ Public Class DTEBoleta
     Public Function Existe_Boleta(ByVal TipoDocto As String, ByVal Folio As Integer) As Boolean
         Dim resul As Boolean = False
         Dim msgString As String
+        Dim Conex As New Conection.Conexion
 
         Try
-            Dim Conex As New Conection.Conexion
             Conex.Str_Conexion = _strConexion
             _Conn = Conex.AbrirConexion()
 
@@ -1104,6 +1106,7 @@ Public Class DTEBoleta
             Dim _da = New OleDb.OleDbDataAdapter(sSql, _Conn)
             _da.SelectCommand.Parameters.AddWithValue("@TipoDocto", If(TipoDocto, ""))
             _da.SelectCommand.Parameters.AddWithValue("@NroDocto", Folio)
+            _dsBoleta.Clear()
             _da.Fill(_dsBoleta)
             If _dsBoleta.Tables(0).Rows.Count > 0 Then
                 _xmlDTE = _dsBoleta.Tables(0).Rows(0).Item("BOEL_XML")
@@ -1114,6 +1117,7 @@ Public Class DTEBoleta
             _dsBoleta.Dispose()
         Catch ex As Exception
             Folio = 0
+            If _Conn IsNot Nothing AndAlso _Conn.State <> ConnectionState.Closed Then Conex.CerrarConexion(_Conn)
             msgString = ex.Message()
             If InStr(msgString, "DTEBoleta") > 0 Then
                 msgString = msgString.Replace("DTEBoleta", "DTEBoleta.Existe_Boleta")
@@ -1128,10 +1132,10 @@ Public Class DTEBoleta
     End Function
     Public Sub Grabar_Boleta()
         Dim msgString As String
+        Dim Conex As New Conection.Conexion
         Try
             Dim dsTemporal As New DataSet
             Dim sSql As String
-            Dim Conex As New Conection.Conexion
             Conex.Str_Conexion = _strConexion
             _Conn = Conex.AbrirConexion()
 
@@ -1154,6 +1158,7 @@ Public Class DTEBoleta
             dsTemporal.Dispose()
         Catch ex As Exception
             msgString = ex.Message()
+            If _Conn IsNot Nothing AndAlso _Conn.State <> ConnectionState.Closed Then Conex.CerrarConexion(_Conn)
 
             If InStr(msgString, "DTEBoleta") > 0 Then
                 ' The failure message carries the whole XML that was being saved.

@@ -580,7 +580,7 @@ Public Class DTEBoletaMovil
             ' Numero de Folio
             If s_buffer(9) = "81643200-6" Then
                 If Val(s_buffer(2)) = 0 Then
-                    _FolioInterno = Val(s_buffer(3))
+                    _FolioInterno = Val(s_buffer(2))
                     _Folio = Buscar_Folio(s_buffer(1), _FolioInterno, IIf(_ControlFolio = True, "S", "N"))
                 Else
                     _FolioInterno = Val(s_buffer(2))
@@ -1097,8 +1097,8 @@ Public Class DTEBoletaMovil
     Private Function Buscar_Folio(ByVal TipoDocto As String, ByVal Folio As Integer, ByVal ControlFolio As String) As Integer
         ' copiado y adaptado de SoapForm.ds2xml
         _dsCAF.Clear()
+        Dim conex As New Conexion
         Try
-            Dim conex As New Conexion
             ' Abrir conex
             conex.Str_Conexion = _strConexion
             _Conn = conex.AbrirConexion
@@ -1120,6 +1120,9 @@ Public Class DTEBoletaMovil
             _dsCAF.Dispose()
 
         Catch ex As Exception
+            If _Conn IsNot Nothing AndAlso _Conn.State <> ConnectionState.Closed Then
+                conex.CerrarConexion(_Conn)
+            End If
             Folio = 0
             Dim _Err As String = ex.Message
             If InStr(_Err, "DTEBoleta") > 0 Then

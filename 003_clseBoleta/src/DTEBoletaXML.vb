@@ -227,13 +227,13 @@ Public Class DTEBoletaXML
 
             If _TipoArchivo = "TXT" Then
 
-                ' The text is split on LF only. Lines that also contained a CR get it back after
-                ' trimming, so the last field of such a line keeps a trailing CR.
+                ' The text is split on LF only. Any CR in a line is removed before it is trimmed,
+                ' so the last field of such a line holds no trailing CR.
                 Lineas = _txtArchivo.Split(ControlChars.Lf)
 
                 For Indice = 0 To Lineas.Length - 1
                     If InStr(Lineas(Indice), ControlChars.Cr) > 0 Then
-                        Lineas.SetValue(Trim(Replace(Lineas(Indice), ControlChars.Cr, "")) & ControlChars.Cr, Indice)
+                        Lineas.SetValue(Trim(Replace(Lineas(Indice), ControlChars.Cr, "")), Indice)
                     Else
                         Lineas.SetValue(Trim(Lineas(Indice)), Indice)
                     End If
@@ -581,7 +581,7 @@ Public Class DTEBoletaXML
             ' key and the CAF data that the TED uses.
             If s_buffer(9) = "99999999-9" Then
                 If Val(s_buffer(2)) = 0 Then
-                    _FolioInterno = Val(s_buffer(3))
+                    _FolioInterno = Val(s_buffer(2))
                     _Folio = Buscar_Folio(s_buffer(1), _FolioInterno, IIf(_ControlFolio, "S", "N"))
                 Else
                     _FolioInterno = Val(s_buffer(2))
@@ -875,6 +875,8 @@ Public Class DTEBoletaXML
             End If
 
             _Detalle.NmbItem = s_buffer(5)
+
+            If _Detalle.InfoTicket Is Nothing AndAlso String.Join("", s_buffer, 6, 10) <> "" Then _Detalle.InfoTicket = New xsdenvioBOLETA_V11.BOLETADefTypeDocumentoDetalleInfoTicket
 
 
             If s_buffer(6) <> "" Then

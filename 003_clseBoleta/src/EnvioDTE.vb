@@ -43,6 +43,8 @@ Public Class EnvioDTE
 
         Catch ex As Exception
 
+            If _Conn IsNot Nothing Then _Conn.Close()
+
             ' Callers get a plain Exception with the original message, but not the original type.
             Throw New Exception(ex.Message)
 

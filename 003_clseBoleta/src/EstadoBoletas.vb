@@ -139,6 +139,7 @@ Public Class EstadoBoletas
         Catch ex As Exception
 
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
 
     End Sub

@@ -161,6 +161,7 @@ Public Class LibroBoleta
 
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
             ' Only the message carries over into the new exception, after msgError is set.
             Throw New Exception(ex.Message)
         End Try
@@ -305,6 +306,8 @@ Public Class LibroBoleta
         Catch ex As Exception
             ' msgError stays empty on this path. Only the exception carries the message.
             Throw New Exception(ex.Message)
+        Finally
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
 
     End Sub

@@ -28,7 +28,7 @@ Public Class POS_IBM
     Public Sub Imprime_Boleta_Electronica(ByVal _clsboleta As EnvioBOLETA, ByVal www As String)
 
         Dim rut As New clsValviria.RUT
-        ' The port is opened before the Try block and closed only after all commands are sent.
+        ' The port is opened before the Try block and closed when the block ends, even on error.
         Dim Impresora As Object = ImpresoraPOS.Abrir(_PuertoImpresora, _Bits)
 
         Try
@@ -48,10 +48,10 @@ Public Class POS_IBM
 
             Dim nL As Integer  'Length Low
             Dim nH As Integer  'Length High
-            ' The data length is split into high and low bytes. For example, 300 characters gives
-            ' nH = 1 and nL = 44.
-            nH = (Len(XMLTimbre) \ 256)
-            nL = (Len(XMLTimbre) Mod 256)
+            ' The data length plus the three header bytes is split into high and low bytes. For
+            ' example, 300 characters gives nH = 1 and nL = 47.
+            nH = ((Len(XMLTimbre) + 3) \ 256)
+            nL = ((Len(XMLTimbre) + 3) Mod 256)
             Dim m As Integer
             'Número de columnas
             m = 15
@@ -93,10 +93,10 @@ Public Class POS_IBM
 
             Impresora.WriteLine((Chr(&H1B)) & ("@"))
 
-            Impresora.Close()
-
         Catch ex As Exception
             Throw New Exception(ex.Message)
+        Finally
+            Impresora.Close()
         End Try
 
     End Sub

@@ -148,6 +148,7 @@ Public Class Clasificacion
             dsClasificacion.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
     End Sub
 
@@ -180,6 +181,7 @@ Public Class Clasificacion
             dsClasificacion.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
     End Sub
 

@@ -530,6 +530,7 @@ Public Class Clientes
             dsClientes.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
     End Sub
     ''' <summary>
@@ -562,6 +563,7 @@ Public Class Clientes
             dsClientes.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
     End Sub
     ''' <summary>
@@ -601,6 +603,7 @@ Public Class Clientes
             dsClientes.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
     End Sub
     ''' <summary>
@@ -849,6 +852,7 @@ Public Class Clientes
             dsClientes.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
     End Sub
 End Class

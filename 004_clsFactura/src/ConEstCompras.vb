@@ -476,6 +476,7 @@ Public Class ConEstCompras
         Dim err_RutFAC As String = ""
 
         _Error = ""
+        _Existe = False
 
         ' Val reads leading digits only. An empty string, "0" or "abc" stops here with a message,
         ' while "12abc" reads as 12.
@@ -488,8 +489,8 @@ Public Class ConEstCompras
                 _NroDes = _NroDocto
                 _NroHas = _NroDocto
             End If
-            ' An empty supplier skips validation. _RUT then keeps its previous value, which is 0
-            ' on a new object, and that value is still sent as @RutProveedor.
+            ' An empty supplier skips validation. _RUT is then reset to 0, and that value is sent
+            ' as @RutProveedor.
             If _RutProveedor <> "" Then
                 '
                 '   VALIDAPERSONALIZADA V10.DTE.xsd
@@ -507,6 +508,8 @@ Public Class ConEstCompras
                 _RUT = rutFAC.RUT
                 _DV = rutFAC.DV_Rut
                 _RutProveedor = rutFAC.Rut_Con_Formato
+            Else
+                _RUT = 0
             End If
 
             If err_RutFAC = "" Then
@@ -522,6 +525,7 @@ Public Class ConEstCompras
                                                                                       "@NroHas='" & Replace(_NroHas, "'", "''") & "', " & _
                                                                                       "@RutProveedor='" & Replace(_RUT, "'", "''") & "'", _Conn)
 
+                    dsConEstCompras.Clear()
                     adpDatos.Fill(dsConEstCompras)
 
                     ' A document counts as found only when the second result set has at least one
@@ -582,6 +586,7 @@ Public Class ConEstCompras
 
                 Catch ex As Exception
                     _Error = ex.Message
+                    If _Conn IsNot Nothing Then _Conn.Close()
                 End Try
             End If
         End If
@@ -654,6 +659,7 @@ Public Class ConEstCompras
                 dsConEstCompras.Dispose()
             Catch ex As Exception
                 _Error = ex.Message
+                If _Conn IsNot Nothing Then _Conn.Close()
             End Try
         End If
     End Sub

@@ -144,6 +144,9 @@ Public Class ConEstProductos
             dsConEstProductos.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If objData IsNot Nothing AndAlso _Conn IsNot Nothing AndAlso _Conn.State <> ConnectionState.Closed Then
+                objData.CerrarConexion(_Conn)
+            End If
         End Try
     End Sub
 #End Region

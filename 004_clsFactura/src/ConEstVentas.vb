@@ -599,7 +599,7 @@ Public Class ConEstVentas
         _Error = ""
 
         Dim dataadap As OleDbDataAdapter
-        Dim conexion As Conection.Conexion
+        Dim conexion As Conection.Conexion = Nothing
 
         ' Val reads leading digits and returns 0 for an empty or non-numeric string. That means
         ' the default "0", "" and "abc" all stop here with the error, while "12abc" continues as
@@ -607,13 +607,14 @@ Public Class ConEstVentas
         If Val(_NroDocto) = 0 Then
             _Error = "Debe ingresar el Nro del Pedido."
         Else
-            If Not _NroDocto = 0 Then
+            If Not Val(_NroDocto) = 0 Then
                 ' Setting both ends of the range to the same number makes the range procedure
                 ' return just this one document.
-                _NroDes = CInt(_NroDocto)
-                _NroHas = CInt(_NroDocto)
+                _NroDes = CInt(Val(_NroDocto))
+                _NroHas = CInt(Val(_NroDocto))
             End If
 
+            _RUT = 0
             If _RutCliente <> "" Then
                 ' The validator normalises the input, and the formatted RUT replaces what the
                 ' caller set. Its error text is appended with a tab and <BR> for display as HTML.
@@ -638,13 +639,14 @@ Public Class ConEstVentas
 
                     ' Single quotes are doubled because each value is placed inside a quoted
                     ' literal. Parameters are passed by name, so their order differs from
-                    ' BuscarMasivo without effect. @RutClte gets _RUT, which stays 0 unless a RUT
-                    ' has been validated on this instance.
+                    ' BuscarMasivo without effect. @RutClte gets _RUT, which is 0 unless a RUT
+                    ' is given for this call.
                     dataadap = New OleDbDataAdapter("Fact_Buscar_Ventas @TipoDoc='" & Replace(_TipoDoc, "'", "''") & "', " & _
                                                            "@NroDes='" & Replace(_NroDes, "'", "''") & "', " & _
                                                            "@NroHas='" & Replace(_NroHas, "'", "''") & "', " & _
                                                            "@RutClte='" & Replace(_RUT, "'", "''") & "'", _Conn)
 
+                    dsConEstVentas.Clear()
                     dataadap.Fill(dsConEstVentas)
 
                     ' Existence is decided by the line-item result set, Tables(1), while the
@@ -667,6 +669,7 @@ Public Class ConEstVentas
                         _Exento = dsConEstVentas.Tables(0).Rows(0).Item("DEFA_MONTO_EXENTO")
                         _MtoDesctoAfecto = dsConEstVentas.Tables(0).Rows(0).Item("DEFA_DESCTO_AFECTO")
                         _MtoDesctoExento = dsConEstVentas.Tables(0).Rows(0).Item("DEFA_DESCTO_EXENTO")
+                        _TotalDescto = _MtoDesctoAfecto + _MtoDesctoExento
                         _Neto = dsConEstVentas.Tables(0).Rows(0).Item("DEFA_NETO")
                         _TotalDocto = dsConEstVentas.Tables(0).Rows(0).Item("DEFA_TOTAL_DOCTO")
                         _SaldoDocto = dsConEstVentas.Tables(0).Rows(0).Item("FACT_SALDO_DOCTO")
@@ -720,7 +723,6 @@ Public Class ConEstVentas
                         _Existe = False
                     End If
 
-                    conexion.CerrarConexion(_Conn)
                     ' Dispose does not clear the tables, so dsConEstVentas still holds the results
                     ' afterwards.
                     dsConEstVentas.Dispose()
@@ -728,6 +730,8 @@ Public Class ConEstVentas
                 Catch exception As System.Exception
                     ' An exception replaces any message gathered earlier in this call.
                     _Error = exception.Message
+                Finally
+                    If conexion IsNot Nothing AndAlso _Conn IsNot Nothing Then conexion.CerrarConexion(_Conn)
                 End Try
             End If
         End If
@@ -768,8 +772,9 @@ Public Class ConEstVentas
 
         If rutCorrecto = "" Then
 
+            Dim conexion As Conection.Conexion = Nothing
             Try
-                Dim conexion As New Conection.Conexion
+                conexion = New Conection.Conexion
                 Dim dataadap As OleDbDataAdapter
 
                 conexion.Str_Conexion = _strConexion
@@ -790,12 +795,13 @@ Public Class ConEstVentas
                 Else
                     _Existe = False
                 End If
-                conexion.CerrarConexion(_Conn)
                 dataadap.Dispose()
                 dsConEstVentas.Dispose()
 
             Catch exception As System.Exception
                 _Error = exception.Message
+            Finally
+                If conexion IsNot Nothing AndAlso _Conn IsNot Nothing Then conexion.CerrarConexion(_Conn)
             End Try
         End If
     End Sub

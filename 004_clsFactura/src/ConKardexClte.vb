@@ -270,6 +270,7 @@ Public Class ConKardexClte
     Public Sub BuscarMasivo()
         Me.dsKardexClte.Clear()
         _Error = ""
+        Dim MasivoDAO As OleDb.OleDbDataAdapter = Nothing
         Try
             Dim SistemaDAO As New Conection.Conexion
             SistemaDAO.Str_Conexion = _strConexion
@@ -277,7 +278,7 @@ Public Class ConKardexClte
             ' Text values have each quote doubled so they stay inside their literal: 12'3 is sent
             ' as '12''3'. An unset value goes as ''. The address ID is an Integer and is
             ' concatenated as digits.
-            Dim MasivoDAO As New OleDb.OleDbDataAdapter("FACT_BUSCAR_KARDEX_CLTE @FchaDes='" & Replace(Me._FchaDes, "'", "''") & "', @FchaHas='" & Replace(Me._FchaHas, "'", "''") & "', @RutClte='" & Replace(Me._RutClte, "'", "''") & "', @IdDirFacturacion='" & Me._IdDirFacturacion & "'", _Conn)
+            MasivoDAO = New OleDb.OleDbDataAdapter("FACT_BUSCAR_KARDEX_CLTE @FchaDes='" & Replace(Me._FchaDes, "'", "''") & "', @FchaHas='" & Replace(Me._FchaHas, "'", "''") & "', @RutClte='" & Replace(Me._RutClte, "'", "''") & "', @IdDirFacturacion='" & Me._IdDirFacturacion & "'", _Conn)
             Me.dsKardexClte.Clear()
             MasivoDAO.Fill(Me.dsKardexClte)
             ' If the procedure returns no result set, Tables(0) throws and that message ends up in
@@ -292,6 +293,8 @@ Public Class ConKardexClte
             Me.dsKardexClte.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If MasivoDAO IsNot Nothing Then MasivoDAO.Dispose()
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
     End Sub
 End Class

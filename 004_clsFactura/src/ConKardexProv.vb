@@ -257,13 +257,15 @@ Public Class ConKardexProv
     Public Sub BuscarMasivo()
         Me.dsKardexProv.Clear()
         _Error = ""
+        Dim SistemaDAO As Conection.Conexion = Nothing
+        Dim MasivoDAO As OleDb.OleDbDataAdapter = Nothing
         Try
-            Dim SistemaDAO As New Conection.Conexion
+            SistemaDAO = New Conection.Conexion
             SistemaDAO.Str_Conexion = _strConexion
             _Conn = SistemaDAO.AbrirConexion
             ' The supplier RUT is passed under the name @RutClte. The call binds by name, so it
             ' must match the procedure's parameter. Quotes are doubled, and unset values go as ''.
-            Dim MasivoDAO As New OleDb.OleDbDataAdapter("FACT_BUSCAR_KARDEX_PROV @FchaDes='" & Replace(Me._FchaDes, "'", "''") & "', @FchaHas='" & Replace(Me._FchaHas, "'", "''") & "', @RutClte='" & Replace(Me._RutPro, "'", "''") & "'", _Conn)
+            MasivoDAO = New OleDb.OleDbDataAdapter("FACT_BUSCAR_KARDEX_PROV @FchaDes='" & Replace(Me._FchaDes, "'", "''") & "', @FchaHas='" & Replace(Me._FchaHas, "'", "''") & "', @RutClte='" & Replace(Me._RutPro, "'", "''") & "'", _Conn)
             Me.dsKardexProv.Clear()
             MasivoDAO.Fill(Me.dsKardexProv)
             ' If the procedure returns no result set, Tables(0) throws and that message ends up in
@@ -278,6 +280,8 @@ Public Class ConKardexProv
             Me.dsKardexProv.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If SistemaDAO IsNot Nothing AndAlso _Conn IsNot Nothing AndAlso _Conn.State <> ConnectionState.Closed Then SistemaDAO.CerrarConexion(_Conn)
+            If MasivoDAO IsNot Nothing Then MasivoDAO.Dispose()
         End Try
     End Sub
 End Class

@@ -303,9 +303,9 @@ Public Class ConPagosPorCobrar
             _Conn = SistemaDAO.AbrirConexion
             ' The number fields hold only digits, so doubling quotes there changes nothing. Text
             ' fields have their quotes doubled, and unset ones go as ''. TipoDocumento and
-            ' MontoFact are concatenated directly. The amount becomes text in the current
-            ' culture's number format, so 1234.5 may be sent as 1234,5.
-            Dim MasivoDAO As New OleDb.OleDbDataAdapter("Fact_Buscar_PagosPorCobrar @NroDes='" & Replace(Me._NroDes, "'", "''") & "', @NroHas='" & Replace(Me._NroHas, "'", "''") & "', @FchaDes='" & Replace(Me._FchaDes, "'", "''") & "', @FchaHas='" & Replace(Me._FchaHas, "'", "''") & "', @RutClte='" & Replace(Me._RutClte, "'", "''") & "', @TipoDocumento='" & Me._TipoDocumento & "', @MontoFact='" & Me._MontoFact & "'", _Conn)
+            ' MontoFact are concatenated directly. The amount becomes text in the invariant
+            ' number format, so 1234.5 is sent as 1234.5.
+            Dim MasivoDAO As New OleDb.OleDbDataAdapter("Fact_Buscar_PagosPorCobrar @NroDes='" & Replace(Me._NroDes, "'", "''") & "', @NroHas='" & Replace(Me._NroHas, "'", "''") & "', @FchaDes='" & Replace(Me._FchaDes, "'", "''") & "', @FchaHas='" & Replace(Me._FchaHas, "'", "''") & "', @RutClte='" & Replace(Me._RutClte, "'", "''") & "', @TipoDocumento='" & Me._TipoDocumento & "', @MontoFact='" & Me._MontoFact.ToString(System.Globalization.CultureInfo.InvariantCulture) & "'", _Conn)
             Me.dsConPagosPorCobrar.Clear()
             MasivoDAO.Fill(Me.dsConPagosPorCobrar)
             ' If the procedure returns no result set, Tables(0) throws and that message ends up in
@@ -320,6 +320,7 @@ Public Class ConPagosPorCobrar
             Me.dsConPagosPorCobrar.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
     End Sub
     ''' <summary>
@@ -341,7 +342,7 @@ Public Class ConPagosPorCobrar
             Dim SistemaDAO As New Conection.Conexion
             SistemaDAO.Str_Conexion = _strConexion
             _Conn = SistemaDAO.AbrirConexion
-            Dim MasivoDAO As New OleDb.OleDbDataAdapter("Fact_Buscar_Cientes_CuentaCorrentistas @NroDes='" & Replace(Me._NroDes, "'", "''") & "', @NroHas='" & Replace(Me._NroHas, "'", "''") & "', @FchaDes='" & Replace(Me._FchaDes, "'", "''") & "', @FchaHas='" & Replace(Me._FchaHas, "'", "''") & "', @RutClte='" & Replace(Me._RutClte, "'", "''") & "', @TipoDocumento='" & Me._TipoDocumento & "', @MontoFact='" & Me._MontoFact & "'", _Conn)
+            Dim MasivoDAO As New OleDb.OleDbDataAdapter("Fact_Buscar_Cientes_CuentaCorrentistas @NroDes='" & Replace(Me._NroDes, "'", "''") & "', @NroHas='" & Replace(Me._NroHas, "'", "''") & "', @FchaDes='" & Replace(Me._FchaDes, "'", "''") & "', @FchaHas='" & Replace(Me._FchaHas, "'", "''") & "', @RutClte='" & Replace(Me._RutClte, "'", "''") & "', @TipoDocumento='" & Me._TipoDocumento & "', @MontoFact='" & Me._MontoFact.ToString(System.Globalization.CultureInfo.InvariantCulture) & "'", _Conn)
             Me.dsConPagosPorCobrar.Clear()
             MasivoDAO.Fill(Me.dsConPagosPorCobrar)
             If Me.dsConPagosPorCobrar.Tables(0).Rows.Count > 0 Then
@@ -354,6 +355,7 @@ Public Class ConPagosPorCobrar
             Me.dsConPagosPorCobrar.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
     End Sub
     ''' <summary>
@@ -375,7 +377,7 @@ Public Class ConPagosPorCobrar
             Dim SistemaDAO As New Conection.Conexion
             SistemaDAO.Str_Conexion = _strConexion
             _Conn = SistemaDAO.AbrirConexion
-            Dim MasivoDAO As New OleDb.OleDbDataAdapter("Fact_Buscar_FacturasCuentaCorrentistas @NroDes='" & Replace(Me._NroDes, "'", "''") & "', @NroHas='" & Replace(Me._NroHas, "'", "''") & "', @FchaDes='" & Replace(Me._FchaDes, "'", "''") & "', @FchaHas='" & Replace(Me._FchaHas, "'", "''") & "', @RutClte='" & Replace(Me._RutClte, "'", "''") & "', @TipoDocumento='" & Me._TipoDocumento & "', @MontoFact='" & Me._MontoFact & "'", _Conn)
+            Dim MasivoDAO As New OleDb.OleDbDataAdapter("Fact_Buscar_FacturasCuentaCorrentistas @NroDes='" & Replace(Me._NroDes, "'", "''") & "', @NroHas='" & Replace(Me._NroHas, "'", "''") & "', @FchaDes='" & Replace(Me._FchaDes, "'", "''") & "', @FchaHas='" & Replace(Me._FchaHas, "'", "''") & "', @RutClte='" & Replace(Me._RutClte, "'", "''") & "', @TipoDocumento='" & Me._TipoDocumento & "', @MontoFact='" & Me._MontoFact.ToString(System.Globalization.CultureInfo.InvariantCulture) & "'", _Conn)
             Me.dsFactCuenCorrentistas.Clear()
             MasivoDAO.Fill(Me.dsFactCuenCorrentistas)
             If Me.dsFactCuenCorrentistas.Tables(0).Rows.Count > 0 Then
@@ -388,6 +390,7 @@ Public Class ConPagosPorCobrar
             Me.dsFactCuenCorrentistas.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
     End Sub
 End Class

@@ -275,6 +275,7 @@ Public Class ConPedidos
 
                Dim _da As OleDbDataAdapter
                _da = New OleDbDataAdapter("Fact_Buscar_Pedido @NroPedido='" & Replace(_NroPedido, "'", "''") & "'", _Conn)
+               dsPedido.Clear()
 
                _da.Fill(dsPedido)
 
@@ -320,6 +321,7 @@ Public Class ConPedidos
                dsPedido.Dispose()
            Catch ex As Exception
                _Error = ex.Message
+               If Not _Conn Is Nothing Then _Conn.Close()
            End Try
        End Sub
 	Public Sub Buscar_inf_pedido()
@@ -332,6 +334,7 @@ Public Class ConPedidos
 			Dim _da As OleDbDataAdapter
 			_da = New OleDbDataAdapter("Fact_Buscar_InfPedido @NroPedido='" & Replace(_NroPedido, "'", "''") & "', @EstPedido='" & Replace("", "'", "''") & "', @RutCliente='" & Replace(_RUTClienteInf, "'", "''") & "',@FechaDesde='" & Replace(_FechaPedidoDesde, "'", "''") & "',@FechaHasta='" & Replace(_FechaPedidoHasta, "'", "''") & "', @OrdCompra='" & Replace(NroOc, "'", "''") & "',@CodCliente='" & Replace(_CodCliente, "'", "''") & "', @Orden='" & Replace(_BOrden, "'", "''") & "', @Forma='" & Replace(_BForma, "'", "''") & "' ", _Conn)
 
+			dsPedido2.Clear()
 			_da.Fill(dsPedido2)
 
 			If dsPedido2.Tables(0).Rows.Count > 0 Then
@@ -357,6 +360,7 @@ Public Class ConPedidos
 
 		Catch ex As Exception
 			_Error = ex.Message
+			If Not _Conn Is Nothing Then _Conn.Close()
 		End Try
 	End Sub
 	Public Sub BuscarMasivo()
@@ -383,6 +387,7 @@ Public Class ConPedidos
 
            Catch ex As Exception
                _Error = ex.Message
+               If Not _Conn Is Nothing Then _Conn.Close()
            End Try
        End Sub
        Private Function Validar_Datos() As Boolean

@@ -52,6 +52,7 @@ Public Class ConsAlvoto
 			dsConsulta.Dispose()
 		Catch ex As Exception
 			_Error = ex.Message
+			If _Conn IsNot Nothing Then _Conn.Close()
 			Throw New Exception(ex.Message)
 		End Try
 	End Sub
@@ -73,6 +74,7 @@ Public Class ConsAlvoto
 			dsConsulta.Dispose()
 		Catch ex As Exception
 			_Error = ex.Message
+			If _Conn IsNot Nothing Then _Conn.Close()
 			Throw New Exception(ex.Message)
 		End Try
 	End Sub
@@ -96,6 +98,7 @@ Public Class ConsAlvoto
 			dsDetalle.Dispose()
 		Catch ex As Exception
 			_Error = ex.Message
+			If _Conn IsNot Nothing Then _Conn.Close()
 			Throw New Exception(ex.Message)
 		End Try
 	End Sub
@@ -118,6 +121,7 @@ Public Class ConsAlvoto
 			dsConsulta.Dispose()
 		Catch ex As Exception
 			_Error = ex.Message
+			If _Conn IsNot Nothing Then _Conn.Close()
 			Throw New Exception(ex.Message)
 		End Try
 	End Sub
@@ -158,6 +162,7 @@ Public Class ConsAlvoto
 			_da.Dispose()
 			dscaja.Dispose()
 		Catch ex As Exception
+			If _Conn IsNot Nothing Then _Conn.Close()
 			Throw New Exception(ex.Message)
 		End Try
 	End Sub

@@ -131,6 +131,7 @@ Public Class Contribuyentes
             dsA.Dispose()
             dsContElect.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
     End Sub
@@ -199,10 +200,13 @@ Public Class Contribuyentes
                     If Not IsNumeric(columna(2)) Then
                         ' A name containing ";" spills into the following fields. Each pass joins
                         ' field 2 onto the name with a space and shifts later fields left by one,
-                        ' until field 2 is numeric; the last field keeps its value. Example:
+                        ' until field 2 is numeric or no fields remain to shift; the last field
+                        ' keeps its value. Example:
                         ' "R;Foo;Bar;80;F;E;x" gives name "Foo Bar", number "80", date "F" and
                         ' email "E".
-                        Do While Not IsNumeric(columna(2))
+                        Dim pasos As Integer = 0
+                        Do While Not IsNumeric(columna(2)) AndAlso pasos < columna.Length - 3
+                            pasos += 1
                             columna(1) = columna(1) & " " & columna(2)
                             For j = 2 To columna.Length - 1
                                 If j < columna.Length - 1 Then
@@ -218,7 +222,7 @@ Public Class Contribuyentes
                     _RutContElect = _RUT.RUT
                     _DV = _RUT.DV_Rut
                     _Razon_Social = columna(1)
-                    ' Implicit conversion to Int32. Field 2 has passed IsNumeric above.
+                    ' Implicit conversion to Int32. A non-numeric field 2 raises an error here.
                     _Nro_Resolucion = columna(2)
                     _Fecha_Resolucion = columna(3)
                     _Email = columna(4)

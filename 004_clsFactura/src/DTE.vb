@@ -924,7 +924,7 @@ Public Class DTE
         ' PorcentajeDescto.
         Dim Detalle As New DetalleDTE
         If DescripcionCorta = "" Then
-            DescripcionCorta = Mid(DescripcionCorta, 1, 80)
+            DescripcionCorta = Mid(DescripcionLarga, 1, 80)
         End If
         ' Line feeds become "^" and the text is cut at 1000 characters; Mid returns shorter text
         ' unchanged. Example: "a" & vbLf & "b" is stored as "a^b".
@@ -1173,7 +1173,7 @@ Public Class DTE
                 ElseIf _TipoDocto = 55 Or _TipoDocto = 56 Then
                     Cmd = "Fact_Actualiza_Facturador_ND '" & Replace(_docxml.InnerXml, "'", "''") & "'"
                 Else
-                    If _TipoDoctoReferencia = 50 Or _TipoDoctoReferencia = 52 Then
+                    If Val(_TipoDoctoReferencia) = 50 Or Val(_TipoDoctoReferencia) = 52 Then
 
                         Cmd = "Fact_Actualiza_Facturador_GD '" & Replace(_docxml.InnerXml, "'", "''") & "'"
                     Else
@@ -1194,6 +1194,7 @@ Public Class DTE
                 FacturadorCMD.Dispose()
                 dt.Dispose()
             Catch ex As Exception
+                If Not IsNothing(_Conn) Then _Conn.Close()
                 Throw New Exception("Existen problemas al actualizar BD. Contáctese con el Administrador del Sistema.<BR>" & ex.Message & vbCrLf & SQL)
             End Try
         End If
@@ -1229,7 +1230,7 @@ Public Class DTE
         If _RutReceptor.RUT = 0 Then
             _Error &= "- Debe ingresar el Rut del Emisor." & vbCrLf
         End If
-        If IsNothing(_FechaEmision) Then
+        If _FechaEmision = System.DateTime.MinValue Then
             _Error &= "- Debe ingresar la fecha de emisión del documento." & vbCrLf
         End If
         If IsNothing(_FechaVcto) Then
@@ -1522,10 +1523,10 @@ Public Class DTE
             NroDoctoCMD.Fill(dsNroDocto)
 
             If dsNroDocto.Tables(0).Rows.Count > 0 Then
-                _NroDocto = dsNroDocto.Tables(0).Rows(0)("DESCBANCO")
+                Me._NroDocto = dsNroDocto.Tables(0).Rows(0)("DESCBANCO")
                 _Existe = True
             Else
-                _NroDocto = 0
+                Me._NroDocto = 0
             End If
             cnn.CerrarConexion(_Conn)
             NroDoctoCMD.Dispose()
@@ -1592,6 +1593,7 @@ Public Class DTE
 
 
             Dim NCCMD As New OleDb.OleDbDataAdapter(Cmd, _Conn)
+            dsNotaCredito.Clear()
             NCCMD.Fill(dsNotaCredito)
 
             If dsNotaCredito.Tables(0).Rows.Count > 0 Then
@@ -1703,7 +1705,7 @@ Public Class DTE
                                         Fila("Razon") = _DTE.Item.Referencia(i).RazonRef
                                     End If
 
-                                    If RefDocto.IndGlobalSpecified Then
+                                    If _DTE.Item.Referencia(i).IndGlobalSpecified Then
                                         Fila("Indicador") = "S"
                                     Else
                                         Fila("Indicador") = ""
@@ -1751,6 +1753,7 @@ Public Class DTE
             NCCMD.Dispose()
             dsNotaCredito.Dispose()
         Catch ex As Exception
+            If Not IsNothing(_Conn) Then _Conn.Close()
             _Error = ex.Message
         End Try
 

@@ -83,6 +83,7 @@ Public Class DoctosReferencia
             ds.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
     End Sub
     'llena los combobox con tipos de documentos y datos adicionales

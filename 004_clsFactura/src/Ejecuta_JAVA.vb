@@ -61,8 +61,11 @@ Public Class Ejecuta_JAVA
                 ' sent as one string literal. Doubling single quotes keeps that string as a single
                 ' literal.
                 Dim dadPregunta As New OleDbDataAdapter("Ejecuta_Java  '" & Replace(stf_concat, "'", "''") & "'", _Conn)
-                dadPregunta.Fill(dsResultado)
-                Conexion_BD.CerrarConexion(_Conn)
+                Try
+                    dadPregunta.Fill(dsResultado)
+                Finally
+                    Conexion_BD.CerrarConexion(_Conn)
+                End Try
 
 
                 dadPregunta.Dispose()
@@ -91,8 +94,11 @@ Public Class Ejecuta_JAVA
                 Dim stf_concat As String = ""
                 stf_concat = _ArchivoBAT & " " & _RutCliente
                 Dim dadPregunta As New OleDbDataAdapter("Ejecuta_Java  '" & Replace(stf_concat, "'", "''") & "'", _Conn)
-                dadPregunta.Fill(dsResultado)
-                Conexion_BD.CerrarConexion(_Conn)
+                Try
+                    dadPregunta.Fill(dsResultado)
+                Finally
+                    Conexion_BD.CerrarConexion(_Conn)
+                End Try
 
 
                 dadPregunta.Dispose()

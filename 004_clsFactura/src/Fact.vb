@@ -201,11 +201,12 @@ Public Class ListaPrecio
             Exit Sub
         End If
 
+        Dim cone As New Conexion
         Try
-            Dim cone As New Conexion
             cone.Str_Conexion = _strConexion
             _Conn = cone.AbrirConexion
             Dim da As New OleDbDataAdapter("Fact_Buscar_ListaPrecio @IDLPrecio='" & Replace(_IDLPrecio, "'", "''") & "', @IDCodProducto='" & Replace(_CodProducto, "'", "''") & "'", _Conn)
+            dsLPrecio.Clear()
             da.Fill(dsLPrecio)
             If dsLPrecio.Tables(0).Rows.Count > 0 Then
                 _IDLPrecio = dsLPrecio.Tables(0).Rows(0).Item("LPCA_ID_LISTA")
@@ -221,11 +222,12 @@ Public Class ListaPrecio
             Else
                 _Existe = False
             End If
-            cone.CerrarConexion(_Conn)
             da.Dispose()
             dsLPrecio.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+        Finally
+            If _Conn IsNot Nothing Then cone.CerrarConexion(_Conn)
         End Try
 
     End Sub
@@ -233,8 +235,8 @@ Public Class ListaPrecio
     Public Sub BuscarMasivo()
         dsLPrecio.Clear()
         _Error = ""
+        Dim cone As New Conexion
         Try
-            Dim cone As New Conexion
             cone.Str_Conexion = _strConexion
             _Conn = cone.AbrirConexion
             Dim da As New OleDbDataAdapter("Fact_Buscar_ListaPrecio_Masivo @IDLPrecio='" & Replace(_IDLPrecio, "'", "''") & "', @Orden='" & Replace(_BOrden, "'", "''") & "', @Forma='" & Replace(_BForma, "'", "''") & "', @Buscar='" & Replace(_BBuscarTXT, "'", "''") & "'", _Conn)
@@ -246,11 +248,12 @@ Public Class ListaPrecio
             Else
                 _Existe = False
             End If
-            cone.CerrarConexion(_Conn)
             da.Dispose()
             dsLPrecio.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+        Finally
+            If _Conn IsNot Nothing Then cone.CerrarConexion(_Conn)
         End Try
 
     End Sub
@@ -665,8 +668,8 @@ Public Class Login
 
         ' Realiza la consulta del usuario
         _Error = ""
+        Dim cone As New Conexion
         Try
-            Dim cone As New Conexion
             cone.Str_Conexion = _strConexion
             _Conn = cone.AbrirConexion
             Dim da As New OleDbDataAdapter("SP_ACCESO_USUARIO  @Cta='" & Replace(_IDUsuario, "'", "''") & "', @us_pas='" & Replace(_Password, "'", "''") & "'", _Conn)
@@ -694,6 +697,8 @@ Public Class Login
             End If
         Catch ex As Exception
             _Error = ex.Message
+        Finally
+            If _Conn IsNot Nothing Then cone.CerrarConexion(_Conn)
         End Try
     End Sub
 

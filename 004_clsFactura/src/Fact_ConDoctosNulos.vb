@@ -586,8 +586,8 @@ Public ReadOnly Property SaldoDocto() As Integer
 
 
         ' The RUT is validated and stored in its formatted form. The body and check digit are kept
-        ' even when validation fails. When RutCliente is empty, _RUT is left alone, so it is 0 on
-        ' a new instance or keeps the value from an earlier search.
+        ' even when validation fails. When RutCliente is empty, _RUT is set to 0, so no earlier
+        ' customer is sent.
         If Me._RutCliente <> "" Then
             Val.RutValidar(Me._RutCliente)
             Me._RutCliente = Val.Rut_Con_Formato
@@ -605,6 +605,8 @@ Public ReadOnly Property SaldoDocto() As Integer
             _DV = Val.DV_Rut
             Me._RutCliente = Val.Rut_Con_Formato
 
+        Else
+            _RUT = 0
         End If
         ' A validation message skips the query entirely. This method then returns without
         ' throwing, so the caller has to read msgError.
@@ -651,6 +653,7 @@ Public ReadOnly Property SaldoDocto() As Integer
                 ' Errors are kept, not rethrown. Existe is not reset on this path, so it still
                 ' holds the result of the previous search.
                 Me._Error = ex.Message
+                If Not Me._Conn Is Nothing Then Me._Conn.Close()
             End Try
 
         Else
@@ -858,6 +861,7 @@ Public Class ConDoctosProv
 
             Catch ex As Exception
                 Me._Error = ex.Message
+                If Not _Conn Is Nothing Then _Conn.Close()
                 ' Unlike ConDoctosNulos, errors are rethrown after being stored. Only the message
                 ' is carried over, not the original exception type.
                 Throw New Exception(ex.Message)

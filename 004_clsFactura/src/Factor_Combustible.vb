@@ -74,12 +74,12 @@ Public Class FACTOR_COMBUSTIBLE
                 Throw New Exception("Debe ingresar el año.")
             End If
 
+            Dim cnn As Conection.Conexion = Nothing
+            Dim dsA As OleDb.OleDbDataAdapter = Nothing
             Try
-                Dim cnn As Conection.Conexion
                 cnn = New Conection.Conexion
                 cnn.Str_Conexion = _strConexion
                 _Conn = cnn.AbrirConexion
-                Dim dsA As OleDb.OleDbDataAdapter
                 ' Anno is an integer and goes unquoted.
                 dsA = New OleDb.OleDbDataAdapter("Fact_Buscar_FACTOR_COMBUSTIBLE @ano = " & _Anno, _Conn)
                 dsA.Fill(dsFactor)
@@ -88,12 +88,13 @@ Public Class FACTOR_COMBUSTIBLE
                 Else
                     _Existe = False
                 End If
-                cnn.CerrarConexion(_Conn)
-                dsA.Dispose()
                 dsFactor.Dispose()
             Catch ex As Exception
                 ' Both catch blocks rethrow only the message, so the original stack trace is lost.
                 Throw New Exception(ex.Message)
+            Finally
+                If cnn IsNot Nothing AndAlso _Conn IsNot Nothing Then cnn.CerrarConexion(_Conn)
+                If dsA IsNot Nothing Then dsA.Dispose()
             End Try
 
         Catch ex As Exception

@@ -350,6 +350,7 @@ Public Class Factura
     ''' </summary>
     Public Sub Grabar()
         If Validar_Datos() Then
+            Dim dadPregunta As OleDbDataAdapter = Nothing
             Try
                 Dim dsFactura As New DataSet
                 Dim Conexion_BD As New Conection.Conexion
@@ -367,7 +368,7 @@ Public Class Factura
 
                 ' The whole XML document is sent as one quoted string literal, with single quotes
                 ' doubled.
-                Dim dadPregunta As New OleDbDataAdapter("Fact_Actualiza_Facturador '" & Replace(_docxml.InnerXml, "'", "''") & "'", _Conn)
+                dadPregunta = New OleDbDataAdapter("Fact_Actualiza_Facturador '" & Replace(_docxml.InnerXml, "'", "''") & "'", _Conn)
                 dsFacturador.Clear()
                 dadPregunta.Fill(dsFactura)
                 If dsFactura.Tables(0).Rows.Count > 0 Then
@@ -379,6 +380,8 @@ Public Class Factura
                 dadPregunta.Dispose()
                 dsFactura.Dispose()
             Catch ex As Exception
+                If Not dadPregunta Is Nothing Then dadPregunta.Dispose()
+                If Not _Conn Is Nothing Then _Conn.Close()
                 _Error = "Existen problemas al actualizar BD. Contáctese con el Administrador del Sistema.<BR>" & ex.Message
             End Try
         End If
@@ -401,8 +404,8 @@ Public Class Factura
             If _NroDocto = 0 Then _Error += "- Debe ingresar el Numero de Documento." + vbCrLf
         End If
         If _RutReceptor.RUT = 0 Then _Error += "- Debe ingresar el Rut del Emisor." + vbCrLf
-        If IsNothing(_FechaEmision) Then _Error += "- Debe ingresar la fecha de emisión del documento." + vbCrLf
-        If IsNothing(_FechaVcto) Then _Error += "- Debe ingresar la fecha de vencimiento del documento." + vbCrLf
+        If _FechaEmision = Date.MinValue Then _Error += "- Debe ingresar la fecha de emisión del documento." + vbCrLf
+        If _FechaVcto = Date.MinValue Then _Error += "- Debe ingresar la fecha de vencimiento del documento." + vbCrLf
         ' Types 30, 33, 45 and 46 need a positive taxable amount. Types 32 and 34 need a zero
         ' taxable amount and a positive exempt amount.
         If _TipoDocto = 30 Or _TipoDocto = 33 Or _TipoDocto = 46 Or _TipoDocto = 45 Then
@@ -543,22 +546,27 @@ Public Class Factura
     ''' </summary>
     Public Sub Folio_Disponible(ByVal _NroDocto)
         _Error = ""
+        _Existe = False
+        Dim dadPregunta As OleDbDataAdapter = Nothing
         Try
             Dim Conexion_BD As New Conection.Conexion
             Conexion_BD.Str_Conexion = _strConexion
             _Conn = Conexion_BD.AbrirConexion
-            Dim dadPregunta As New OleDbDataAdapter("Fact_Buscar_Ultimo_Folio @NroDocto='" & Replace(_NroDocto, "'", "''") & "'", _Conn)
+            dadPregunta = New OleDbDataAdapter("Fact_Buscar_Ultimo_Folio @NroDocto='" & Replace(_NroDocto, "'", "''") & "'", _Conn)
+            dsNroDocto.Clear()
             dadPregunta.Fill(dsNroDocto)
             If dsNroDocto.Tables(0).Rows.Count > 0 Then
-                _NroDocto = dsNroDocto.Tables(0).Rows(0)("DESCBANCO")
+                Me._NroDocto = dsNroDocto.Tables(0).Rows(0)("DESCBANCO")
                 _Existe = True
             Else
-                _NroDocto = 0
+                Me._NroDocto = 0
             End If
             Conexion_BD.CerrarConexion(_Conn)
             dadPregunta.Dispose()
             dsNroDocto.Dispose()
         Catch ex As Exception
+            If Not dadPregunta Is Nothing Then dadPregunta.Dispose()
+            If Not _Conn Is Nothing Then _Conn.Close()
             _Error = ex.Message
         End Try
     End Sub

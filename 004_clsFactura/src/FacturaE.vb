@@ -281,7 +281,7 @@ Public Class Producto
                 _CodBarra = dsProducto.Tables(0).Rows(0)("PROD_CODIGO_BARRA")
                 _Vigencia = dsProducto.Tables(0).Rows(0)("ESTADO")
                 _AfectoIVA = dsProducto.Tables(0).Rows(0)("PROD_AFECTO_IMPTO")
-                _TasaOtroImpto = dsProducto.Tables(0).Rows(0)("TIMP_ID_CODIGO")
+                _TasaOtroImpto = dsProducto.Tables(0).Rows(0)("TIMP_PORCENTAJE")
                 _Existe = True
             Else
                 _Existe = False
@@ -294,6 +294,7 @@ Public Class Producto
 
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
 
     End Sub

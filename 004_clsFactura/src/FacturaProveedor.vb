@@ -558,6 +558,7 @@ Public Class FacturaProveedor
         _NroReferencia = ""
         _FecReferencia = Nothing
         _SubTotal = 0
+        _Afecto = 0
         _Exento = 0
         _PorDescto = 0
         _MtoDesctoAfecto = 0
@@ -578,6 +579,7 @@ Public Class FacturaProveedor
         _Telefono = ""
 
         _detalle.Clear()
+        _detalleImpto.Clear()
 
         _BOrden = "A"
         _BForma = "A"
@@ -693,6 +695,7 @@ Public Class FacturaProveedor
                 da.Dispose()
                 dsdatos.Dispose()
             Catch ex As Exception
+                If Not _Conn Is Nothing Then _Conn.Close()
                 ' Errors are not rethrown, so callers must read msgError after Grabar.
                 _Error = "Existen problemas al actualizar BD. Contáctese con el Administrador del Sistema.<BR>" & ex.Message
             End Try
@@ -760,11 +763,11 @@ Public Class FacturaProveedor
             _Error = _Error & "- Debe ingresar el Rut del Emisor." & vbCrLf
         End If
 
-        If IsNothing(_FechaEmision) Then
+        If _FechaEmision = Nothing Then
             _Error = _Error & "- Debe ingresar la fecha de emisión del documento." & vbCrLf
         End If
 
-        If IsNothing(_FechaVcto) Then
+        If _FechaVcto = Nothing Then
             _Error = _Error & "- Debe ingresar la fecha de vencimiento del documento." & vbCrLf
         End If
 
@@ -1024,6 +1027,8 @@ Public Class FacturaProveedor
             ' Three result sets come back: table 0 holds the header, table 1 the lines and
             ' table 2 their extra taxes.
             da = New OleDbDataAdapter("Fact_Buscar_FacturaProveedor @Rut=" & _RutReceptor.RUT & " , @TipoDocto=" & _TipoDocto & ",@NroDocto=" & _NroDocto, _Conn)
+            dsDocto.Clear()
+            _dtDatos.Rows.Clear()
             da.Fill(dsDocto)
 
             If dsDocto.Tables(0).Rows.Count > 0 Then
@@ -1100,8 +1105,10 @@ Public Class FacturaProveedor
             objcnx.CerrarConexion(_Conn)
             dsDocto.Dispose()
         Catch SqlEx As OleDbException
+            If Not _Conn Is Nothing Then _Conn.Close()
             _Error = SqlEx.Message
         Catch Ex As Exception
+            If Not _Conn Is Nothing Then _Conn.Close()
             _Error = Ex.Message
         End Try
     End Sub

@@ -416,6 +416,7 @@ Public Class Facturador
         Catch ex As Exception
 
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
             ' Unlike Grabar and Eliminar, the search methods also show a modal message box
             ' besides setting msgError.
             MsgBox(_Error, MsgBoxStyle.Critical, "ERROR")
@@ -456,6 +457,7 @@ Public Class Facturador
             dsFacturador.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
             MsgBox(_Error, MsgBoxStyle.Critical, "ERROR")
         End Try
 

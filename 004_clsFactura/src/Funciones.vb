@@ -309,6 +309,8 @@ Public Class FacturarGuias
             ' Single quotes are doubled so a quote inside the value stays inside the SQL string
             ' literal.
             daDatos = New OleDbDataAdapter("Fact_Buscar_DoctosCancelados @NroComprobante='" & Replace(_NroComprobante, "'", "''") & "'", _Conn)
+            dsProFacturarcionGuia.Clear()
+            _dtDatos.Clear()
             daDatos.Fill(dsProFacturarcionGuia)
 
             ' Table 0 holds the payment header, of which only the first row is read; table 1 holds
@@ -343,6 +345,7 @@ Public Class FacturarGuias
             dsProFacturarcionGuia.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
     End Sub
     Public Sub BuscarMasivo()
@@ -385,6 +388,7 @@ Public Class FacturarGuias
             dsProFacturarcionGuia.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
     End Sub
     ''' <summary>
@@ -430,6 +434,7 @@ Public Class FacturarGuias
         Catch ex As Exception
             ' The <BR> separates the fixed message from the exception text when shown as HTML.
             _Error = "Existen problemas al actualizar BD. Contáctese con el Administrador del Sistema.<BR>" & ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
 
     End Sub
@@ -463,7 +468,7 @@ Public Class FacturarGuias
 
         ' Only a payment smaller than the applied total is rejected; overpayment passes. E.g. a
         ' payment of 100000 with abonos 60000 and 50000 reports a difference of $-10000.
-        If CDbl(Replace(_MontoPago, ",", "")) < TotalDocumento Then
+        If _MontoPago < TotalDocumento Then
             Dim MontoDiferencia As Double = _MontoPago - TotalDocumento
             _Error += "- El Total del Abono ingresado no corresponde con el Monto de Pago registrado. Se encuentra una diferencia de $" & Format(MontoDiferencia, "###0") & ".-" & vbCrLf
         End If

@@ -38,8 +38,10 @@ Public Class InfAdminWeb
     ''' </summary>
     Public Sub comPagoProveedores(ByVal correlativo As Int32)
 
+        Dim cnn As Conection.Conexion = Nothing
+        _Conn = Nothing
+        _Error = Nothing
         Try
-            Dim cnn As Conection.Conexion
             cnn = New Conection.Conexion
             cnn.Str_Conexion = _strConexion
             _Conn = cnn.AbrirConexion
@@ -55,13 +57,14 @@ Public Class InfAdminWeb
             Else
                 _Existe = False
             End If
-            cnn.CerrarConexion(_Conn)
             dsA.Dispose()
             ' Disposing dsInf leaves its tables readable by the caller.
             dsInf.Dispose()
         Catch ex As Exception
             ' On failure, Existe keeps the value the previous call left.
             _Error = ex.Message
+        Finally
+            If _Conn IsNot Nothing Then cnn.CerrarConexion(_Conn)
         End Try
 
     End Sub

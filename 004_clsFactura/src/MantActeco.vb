@@ -166,6 +166,7 @@ Public Class MantActeco
             dsDatasetMantActeco.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
     End Sub
 #End Region
@@ -327,8 +328,13 @@ Public Class MantActeco
                 cbo.ValueMember = "ACEC_ACTECO"
             End If
             If AgregaVacio = True Then
-                cbo.Items.Insert(0, " ")
-                cbo.Items(0).Value = ""
+                If cbo.DataSource Is Nothing Then
+                    cbo.Items.Insert(0, " ")
+                Else
+                    Dim fila As DataRow = dsDatasetMantActeco.Tables(0).NewRow()
+                    fila("ACEC_DESCRIPCION") = " "
+                    dsDatasetMantActeco.Tables(0).Rows.InsertAt(fila, 0)
+                End If
             End If
 
 
@@ -366,7 +372,7 @@ Public Class MantActeco
         Catch ex As Exception
             _Error = "Error al llenar ComboBox." & vbCrLf & ex.Message
         Finally
-
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
     End Sub
 
@@ -382,7 +388,8 @@ Public Class MantActeco
             cbo.DataTextField = "ACEC_DESCRIPCION"
             cbo.DataValueField = "ACEC_ACTECO"
             cbo.DataBind()
-        Catch
+        Catch ex As Exception
+            _Error = "Error al llenar ComboBox." & vbCrLf & ex.Message
         Finally
             If Todos = "T" Then
                 cbo.Items.Insert(0, "Todos")

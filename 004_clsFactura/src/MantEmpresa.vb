@@ -9,7 +9,7 @@ Public Class MantEmpresa
     Private _CodInterno As Integer = 0
     Private _RazonSocial As String = ""
     Private _Giro As String = ""
-    Private _Direccion As String = 0
+    Private _Direccion As String = ""
     Private _Pais As String = ""
     Private _Ciudad As String = ""
     Private _Region As String = ""
@@ -245,6 +245,7 @@ Public Class MantEmpresa
             objConn.Str_Conexion = _strConexion
             _Conn = objConn.AbrirConexion
             Dim SqlAdapter As New OleDb.OleDbDataAdapter("Fact_Buscar_MantEmpresa @RutEmpresa=" & _RutEmpresa, _Conn)
+            dsDatasetMantEmpresa.Clear()
             SqlAdapter.Fill(dsDatasetMantEmpresa)
 
             If dsDatasetMantEmpresa.Tables(0).Rows.Count > 0 Then
@@ -273,8 +274,8 @@ Public Class MantEmpresa
                 _DVEmpresa = ""
                 _CodInterno = 0
                 _RazonSocial = ""
-                _Direccion = 0
-                _Comuna = 0
+                _Direccion = ""
+                _Comuna = ""
                 _Ciudad = ""
                 _FechaResolucion = ""
                 _NumResolucion = 0
@@ -285,6 +286,7 @@ Public Class MantEmpresa
             SqlAdapter.Dispose()
             dsDatasetMantEmpresa.Dispose()
         Catch objException As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             _Error = objException.Message
         End Try
     End Sub
@@ -383,6 +385,7 @@ Public Class MantEmpresa
             Try
 
                 Dim SqlAdapter As New OleDb.OleDbDataAdapter("admi_Buscar_Empresas_Sistema @ID_Sistema='" & Replace(id_Sistema, "'", "''") & "', @RUT='" & Replace(_Rut_Empresa, "'", "''") & "'", _Conn)
+                dsDataSistemaEmpresa.Clear()
                 SqlAdapter.Fill(dsDataSistemaEmpresa)
                 If dsDataSistemaEmpresa.Tables(0).Rows.Count = 0 Then
                     Throw New Exception("No existe empresa para procesar.")

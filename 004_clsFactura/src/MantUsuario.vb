@@ -135,6 +135,7 @@ Public Class MantUsuario
                 objConn.Str_Conexion = _strConexion
                 _Conn = objConn.AbrirConexion
                 Dim SqlAdapter As New OleDb.OleDbDataAdapter("Fact_Buscar_MantUsuario @ID='" & Replace(_ID, "'", "''") & "'", _Conn)
+                dsDatasetMantActeco.Clear()
                 SqlAdapter.Fill(dsDatasetMantActeco)
                 If dsDatasetMantActeco.Tables(0).Rows.Count > 0 Then
                     _ID = dsDatasetMantActeco.Tables(0).Rows(0)("USER_Cuenta")
@@ -160,6 +161,7 @@ Public Class MantUsuario
                 SqlAdapter.Dispose()
                 dsDatasetMantActeco.Dispose()
             Catch objException As Exception
+                If _Conn IsNot Nothing Then _Conn.Close()
                 _Error = objException.Message
                 MsgBox(_Error, 16, "ERROR")
             End Try
@@ -183,6 +185,7 @@ Public Class MantUsuario
             SqlAdapter.Dispose()
             dsDatasetMantActeco.Dispose()
         Catch objException As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             _Error = objException.Message
             MsgBox(_Error, 16, "ERROR")
         End Try

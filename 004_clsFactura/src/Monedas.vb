@@ -164,6 +164,8 @@ Public Class Monedas
                     ' in the command text.
                     daMoneda = New OleDb.OleDbDataAdapter("Fact_Buscar_Moneda @IDMoneda='" & Replace(_IdMoneda, "'", "''") & "'", _Conn)
 
+                    dsMoneda.Clear()
+
                     daMoneda.Fill(dsMoneda)
 
                     ' Only the first row is read; any further rows are ignored.
@@ -194,6 +196,7 @@ Public Class Monedas
                 Catch ex As Exception
                     ' On failure Existe keeps whatever value it had before the call.
                     _Error = ex.Message
+                    If _Conn IsNot Nothing Then _Conn.Close()
                 End Try
             End If
 
@@ -214,6 +217,7 @@ Public Class Monedas
 
                 ' An unset field is sent as an empty string, because & treats Nothing as "".
                 daMoneda = New OleDb.OleDbDataAdapter("Fact_Buscar_Moneda @IDMoneda='" & Replace(_IdMoneda, "'", "''") & "', @Orden='" & Replace(_BOrden, "'", "''") & "', @Forma='" & Replace(_BForma, "'", "''") & "', @Buscar='" & Replace(_BBuscarTXT, "'", "''") & "'", _Conn)
+                dsMoneda.Clear()
                 daMoneda.Fill(dsMoneda)
 
                 ' Existe here means the list has at least one row.
@@ -232,6 +236,7 @@ Public Class Monedas
                 dsMoneda.Dispose()
             Catch ex As Exception
                 _Error = ex.Message
+                If _Conn IsNot Nothing Then _Conn.Close()
             End Try
 
         End Sub
@@ -325,6 +330,8 @@ Public Class Monedas
         End Sub
 
         Public Sub Eliminar()
+
+            _Error = ""
 
             If _IdMoneda = "" Then
                 _Error = "Debe ingresar el Código de la Moneda."

@@ -600,6 +600,7 @@ Public Class NotaCreditoProveedor
         _FecReferencia = Nothing
 
         _SubTotal = 0
+        _Afecto = 0
         _Exento = 0
         _PorDescto = 0
         _MtoDesctoAfecto = 0
@@ -623,6 +624,7 @@ Public Class NotaCreditoProveedor
 
 
         _detalle.Clear()
+        _detalleImpto.Clear()
 
         'Limpia los datos de la busqueda
         _BOrden = "A"
@@ -760,6 +762,7 @@ Public Class NotaCreditoProveedor
                 ' Any failure from connecting, building the XML or running the procedure ends up
                 ' only in msgError.
                 _Error = "Existen problemas al actualizar BD. Contáctese con el Administrador del Sistema.<BR>" & excGrabar.Message
+                If Not _Conn Is Nothing Then _Conn.Close()
             End Try
 
         End If
@@ -833,11 +836,11 @@ Public Class NotaCreditoProveedor
             _Error = _Error & "- Debe ingresar el Rut del Emisor." & vbCrLf
         End If
 
-        If IsNothing(_FechaEmision) Then
+        If _FechaEmision = Date.MinValue Then
             _Error = _Error & "- Debe ingresar la fecha de emisión del documento." & vbCrLf
         End If
 
-        If IsNothing(_FechaVcto) Then
+        If _FechaVcto = Date.MinValue Then
             _Error = _Error & "- Debe ingresar la fecha de vencimiento del documento." & vbCrLf
         End If
 
@@ -1135,6 +1138,8 @@ Public Class NotaCreditoProveedor
                 ' set before calling.
                 Dim Adap1 As New OleDbDataAdapter("Fact_Buscar_NotaCreditoProveedor @Rut=" & _RutReceptor.RUT & " , @TipoDocto=" & _TipoDocto & ",@NroDocto=" & _NroDocto, _Conn)
 
+                dsDocto.Clear()
+                _dtDatos.Clear()
                 Adap1.Fill(dsDocto)
 
                 ' The result is read as three tables: header in table 0, lines in table 1 and
@@ -1179,7 +1184,7 @@ Public Class NotaCreditoProveedor
 
 
                     For Each FilaTabla In dsDocto.Tables(1).Rows
-                        ' Rows are added to whatever _dtDatos already holds.
+                        ' Rows are added to _dtDatos, which is emptied before the query.
                         FilaTabla1 = _dtDatos.NewRow
 
                         'Carga Valores 
@@ -1222,6 +1227,7 @@ Public Class NotaCreditoProveedor
 
             Catch e As Exception
                 _Error = e.Message
+                If Not _Conn Is Nothing Then _Conn.Close()
             End Try
         End If
     End Sub

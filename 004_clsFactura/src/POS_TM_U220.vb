@@ -125,9 +125,9 @@ Public Class POS_TM_U220
             EnvioImpresora += "---------------------------------" & vbLf
             For i As Integer = 0 To _Detalle.Count - 1
                 ' Right-aligns the quantity in 7 characters, e.g. 2.5 gives "2.50", padded
-                ' with 3 spaces. With more than 7 characters, such as 10000.00, Mid gets a
-                ' negative length and throws.
-                EnvioImpresora += String.Concat(Mid("     ", 1, 7 - Len(Format(Me.LineaDetalle(i).Cantidad, "0.00"))), Format(Me.LineaDetalle(i).Cantidad, "0.00")) & " "
+                ' with 3 spaces. With more than 7 characters, such as 10000.00, no padding
+                ' is added.
+                EnvioImpresora += String.Concat(Mid("     ", 1, Math.Max(0, 7 - Len(Format(Me.LineaDetalle(i).Cantidad, "0.00")))), Format(Me.LineaDetalle(i).Cantidad, "0.00")) & " "
                 EnvioImpresora += Me.LineaDetalle(i).UnidadMedida & " "
                 ' A longer description is not broken with a line feed; the rest follows after
                 ' 6 spaces, e.g. a 30-character text prints 24, 6 spaces, then the last 6.
@@ -204,12 +204,13 @@ Public Class POS_TM_U220
             End If
             ' OpenSerialPort with only a name uses the SerialPort defaults: 9600 baud, no
             ' parity, 8 data bits, one stop bit.
-            Dim serialPrinter As SerialPort = My.Computer.Ports.OpenSerialPort(_PuertoImpresora)
+            Using serialPrinter As SerialPort = My.Computer.Ports.OpenSerialPort(_PuertoImpresora)
 
-            ' SerialPort encodes text as ASCII by default, so characters such as ñ or accented
-            ' letters are sent as "?". WriteLine also appends a line feed.
-            serialPrinter.WriteLine(data)
-            serialPrinter.Close()
+                ' SerialPort encodes text as ASCII by default, so characters such as ñ or accented
+                ' letters are sent as "?". WriteLine also appends a line feed.
+                serialPrinter.WriteLine(data)
+                serialPrinter.Close()
+            End Using
         Catch ex As Exception
             Throw New System.Exception(ex.Message)
         End Try

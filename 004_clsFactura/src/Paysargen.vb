@@ -325,6 +325,7 @@ Public Class ConPagosPorPagar
             dsConPagosPorPagar.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
     End Sub
   
@@ -646,6 +647,7 @@ Public Class ConPagosRegistrados
             dsConPagosRegistrados.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
     End Sub
 
@@ -964,6 +966,7 @@ Public Class ConPagosRegistradosProv
             dsConPagosRegistradosProv.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
     End Sub
 

@@ -277,6 +277,7 @@ Public Class Pedidos
                 Dim cmd As New OleDbCommand("EXEC Fact_Buscar_Pedido @NroPedido=?", _Conn)
                 Agregar_Parametro(cmd, _NroPedido)
                 da = New OleDb.OleDbDataAdapter(cmd)
+                dsPedido.Clear()
                 da.Fill(dsPedido)
                 ' Table 0 is the order header and table 1 its detail lines, so the procedure
                 ' must return both result sets.
@@ -310,7 +311,7 @@ Public Class Pedidos
                         dr.Item("Descripcion") = oRow.Item("PROD_DESCRIPCION")
                         ' Doubled single quotes are turned back into one, undoing the escaping
                         ' applied on save, e.g. "O''Higgins" becomes "O'Higgins".
-                        dr.Item("Observacion") = Replace(oRow.Item("PEDE_OBSERVACION"), "''", "'")
+                        If Not IsDBNull(oRow.Item("PEDE_OBSERVACION")) Then dr.Item("Observacion") = Replace(oRow.Item("PEDE_OBSERVACION"), "''", "'")
                         dr.Item("Cantidad") = oRow.Item("PEDE_CANTIDAD")
                         dr.Item("UnidMedida") = oRow.Item("UNIM_ABREVIACION")
                         dr.Item("CodUnidMedida") = oRow.Item("UNIM_ID_UNIDAD_MEDIDA")
@@ -331,6 +332,7 @@ Public Class Pedidos
                 dsPedido.Dispose()
             Catch ex As Exception
                 _Error = ex.Message
+                If _Conn IsNot Nothing Then _Conn.Close()
             End Try
         End If
     End Sub
@@ -369,6 +371,7 @@ Public Class Pedidos
             dsPedido.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
     End Sub
 
@@ -406,6 +409,7 @@ Public Class Pedidos
             Catch ex As Exception
                 ' The message contains "<BR>" so it can be shown as HTML.
                 _Error = "Existen problemas al actualizar BD. Contáctese con el Administrador del Sistema.<BR>" & ex.Message
+                If _Conn IsNot Nothing Then _Conn.Close()
             End Try
         End If
     End Sub
@@ -475,6 +479,7 @@ Public Class Pedidos
         Next
     End Sub
     Public Sub Eliminar()
+        _Error = ""
         ' Only empty text or Nothing is rejected here. Unlike Buscar, there is no numeric
         ' check.
         If _NroPedido = "" Then

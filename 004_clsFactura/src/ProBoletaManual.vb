@@ -181,7 +181,7 @@ Public Class ProBoletaManual
         _Error = ""
         ' When this check fails, nothing is queried and Existe keeps the value from the
         ' previous call.
-        If Not (IsDate(_IDFechaEmision)) Then
+        If Not (IsDate(_IDFechaEmision)) OrElse _IDFechaEmision = Date.MinValue Then
             _Error = "Debe ingresar la fecha de Emisión valida (dd/mm/aaaa)."
             Exit Sub
         End If
@@ -195,6 +195,7 @@ Public Class ProBoletaManual
             ' receives whatever layout the thread culture produces. Single quotes are doubled
             ' so the literal stays closed.
             Dim da As New OleDbDataAdapter("Fact_Buscar_BoletaManual @IDFechaEmision='" & Replace(_IDFechaEmision, "'", "''") & "', @TipoDocto='" & _TipoDocto & "'", _Conn)
+            dsBoletaManual.Clear()
             da.Fill(dsBoletaManual)
 
             ' Only the first row is copied into the folio and amount fields. Existe is True
@@ -216,6 +217,7 @@ Public Class ProBoletaManual
             ' Failures are reported only through msgError. Existe and the folio fields keep
             ' their earlier values.
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
 
     End Sub
@@ -224,6 +226,7 @@ Public Class ProBoletaManual
     '-----------------------------------------------------------------
     Public Sub BuscarMasivo()
 
+        _Error = ""
         Try
             Dim Buscar As New Conection.Conexion
             Buscar.Str_Conexion = _strConexion
@@ -244,6 +247,7 @@ Public Class ProBoletaManual
             dsBoletaManual.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
 
     End Sub
@@ -256,7 +260,7 @@ Public Class ProBoletaManual
         _Error = ""
 
 
-        If Not (IsDate(_IDFechaEmision)) Then
+        If Not (IsDate(_IDFechaEmision)) OrElse _IDFechaEmision = Date.MinValue Then
             _Error += "- Fecha de Emision es inconsistente (dd/mm/aaaa)." & vbCrLf
         End If
         If _FolioDesde = 0 Then
@@ -347,6 +351,7 @@ Public Class ProBoletaManual
     '----------------------------------------------------------------
     Public Sub Eliminar()
 
+        _Error = ""
         Try
             Dim Eliminar As New Conection.Conexion
             Dim docs As String = ""
@@ -376,6 +381,7 @@ Public Class ProBoletaManual
     ''' matched.
     ''' </summary>
     Public Sub Buscar_Grilla()
+        _Error = ""
         Try
             Dim Buscar As New Conection.Conexion
             Buscar.Str_Conexion = _strConexion
@@ -386,6 +392,7 @@ Public Class ProBoletaManual
             ' 0 here, whatever TipoDocto holds.
             Str = "Fact_Buscar_VerBoletas_Manual_GRD @TipoDoc=0, @Mes=" & _grdMes & ", @Ano =" & _grdAno & ", @Orden='" & Replace(_grdOrden, "'", "''") & "', @Forma='" & Replace(_grdForma, "'", "''") & "'"
             Dim da As New OleDbDataAdapter(Str, _Conn)
+            dsBoletaGRD.Clear()
             da.Fill(dsBoletaGRD)
 
             If dsBoletaGRD.Tables(0).Rows.Count > 0 Then
@@ -398,6 +405,7 @@ Public Class ProBoletaManual
             dsBoletaGRD.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
     End Sub
 End Class

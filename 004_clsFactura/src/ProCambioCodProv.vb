@@ -203,6 +203,7 @@ Public Class ProCambioCodProv
             dsProCambioCodProv.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
     End Sub
     ''' <summary>
@@ -230,6 +231,7 @@ Public Class ProCambioCodProv
                 dsGrabar.Dispose()
             Catch ex As Exception
                 _Error = "Existen problemas al actualizar BD. Contáctese con el Administrador del Sistema.<BR>" & ex.Message
+                If _Conn IsNot Nothing Then _Conn.Close()
             End Try
         End If
     End Sub

@@ -37,7 +37,7 @@ Public Class ProCancelacionClte
     Private _Conn As OleDbConnection = Nothing
 
     ''' <summary>
-    ''' BuscarMasivo clears this before filling; Buscar fills it without clearing.
+    ''' BuscarMasivo and Buscar clear this before filling.
     ''' </summary>
     Public dsProCancelacionClte As New DataSet
     Private _dtDatos As New DataTable
@@ -305,6 +305,7 @@ Public Class ProCancelacionClte
 
             ' Single quotes are doubled so the value stays inside the quoted literal.
             Dim dta As New OleDbDataAdapter("Fact_Buscar_DoctosCancelados @NroComprobante='" & Replace(_NroComprobante, "'", "''") & "'", _Conn)
+            dsProCancelacionClte.Clear()
             dta.Fill(dsProCancelacionClte)
 
             If dsProCancelacionClte.Tables(0).Rows.Count > 0 Then
@@ -321,7 +322,8 @@ Public Class ProCancelacionClte
 
 
                 Dim r As DataRow
-                ' Lines are appended; _dtDatos is not emptied here, so earlier rows stay.
+                ' Earlier rows are removed before the lines of this receipt are added.
+                _dtDatos.Rows.Clear()
                 For Each row As DataRow In dsProCancelacionClte.Tables(1).Rows
                     r = _dtDatos.NewRow()
                     r.Item("TIPO_DOCTO") = row.Item("TIPO_DOCTO")
@@ -349,6 +351,7 @@ Public Class ProCancelacionClte
             dsProCancelacionClte.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
     End Sub
 
@@ -396,6 +399,7 @@ Public Class ProCancelacionClte
             dsProCancelacionClte.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
     End Sub
 
@@ -438,6 +442,7 @@ Public Class ProCancelacionClte
             Catch ex As Exception
                 ' The message holds an HTML line break, for display in a page.
                 _Error = "Existen problemas al actualizar BD. Contáctese con el Administrador del Sistema.<BR>" & ex.Message
+                If _Conn IsNot Nothing Then _Conn.Close()
             End Try
         End If
     End Sub
@@ -471,8 +476,8 @@ Public Class ProCancelacionClte
             End If
         End If
 
-        ' Only negative amounts are rejected here; zero passes.
-        If _MontoPago < 0 Then
+        ' Zero and negative amounts are rejected here.
+        If _MontoPago <= 0 Then
             _Error &= "- El Monto de pago debe ser mayor a 0." & vbCrLf
         End If
 
@@ -542,8 +547,8 @@ Public Class ProCancelacionClte
             docEnc.Attributes.Append(Agregar_Atributo("XML_TIPO_DOCTO", row(1)))
             docEnc.Attributes.Append(Agregar_Atributo("XML_NRO_DOCTO", row(3)))
             docEnc.Attributes.Append(Agregar_Atributo("XML_FACT_FECHA_VCTO", row(4)))
-            ' Sends CLTE_RUT without its final character.
-            docEnc.Attributes.Append(Agregar_Atributo("XML_CLTE_RUT", Mid(row(5), 1, Len(row(5)) - 1)))
+            ' Sends CLTE_RUT without its hyphen and final character.
+            docEnc.Attributes.Append(Agregar_Atributo("XML_CLTE_RUT", Mid(Replace(row(5), "-", ""), 1, Len(Replace(row(5), "-", "")) - 1)))
             docEnc.Attributes.Append(Agregar_Atributo("XML_MONTO_DOCTO", Replace(row(7), ",", ".")))
             docEnc.Attributes.Append(Agregar_Atributo("XML_MONTO_ABONO", Replace(row(8), ",", ".")))
             Linea += 1

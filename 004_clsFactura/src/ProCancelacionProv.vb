@@ -308,6 +308,8 @@ Public Class ProCancelacionProv
             ' Result table 0 holds the receipt header and table 1 its documents; both are read by
             ' index below.
             Dim da As OleDbDataAdapter = New OleDbDataAdapter("Fact_Buscar_DoctosCanceladosProv @NroComprobante='" & Replace(_NroComprobante, "'", "''") & "'", _Conn)
+            dsProCancelacionProv.Clear()
+            _dtDatos.Rows.Clear()
             da.Fill(dsProCancelacionProv)
             Dim dr As DataRow
 
@@ -324,7 +326,7 @@ Public Class ProCancelacionProv
                 _MontoPago = dsProCancelacionProv.Tables(0).Rows(0)("MONTO_PAGO")
 
 
-                ' Rows are appended to _dtDatos, which this method never clears.
+                ' Rows are appended to _dtDatos, which is cleared before the search.
                 For Each odr As DataRow In dsProCancelacionProv.Tables(1).Rows
                     dr = _dtDatos.NewRow()
 
@@ -355,6 +357,7 @@ Public Class ProCancelacionProv
             dsProCancelacionProv.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If conn IsNot Nothing AndAlso _Conn IsNot Nothing Then conn.CerrarConexion(_Conn)
         End Try
 
     End Sub
@@ -385,9 +388,10 @@ Public Class ProCancelacionProv
             _FchaHas = "31/12/2050"
         End If
 
+        Dim conn As Conection.Conexion = Nothing
         Try
 
-            Dim conn As New Conection.Conexion()
+            conn = New Conection.Conexion()
             conn.Str_Conexion = _strConexion
             _Conn = conn.AbrirConexion()
 
@@ -405,6 +409,7 @@ Public Class ProCancelacionProv
             dsProCancelacionProv.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If conn IsNot Nothing AndAlso _Conn IsNot Nothing Then conn.CerrarConexion(_Conn)
         End Try
 
     End Sub
@@ -414,9 +419,10 @@ Public Class ProCancelacionProv
         ' Nothing is sent to the database while any validation message exists; the messages are
         ' left in _Error.
         If Not Validar_Datos() Then Exit Sub
+        Dim conn As Conection.Conexion = Nothing
         Try
             dsCancelacionPago = New DataSet()
-            Dim conn As New Conection.Conexion()
+            conn = New Conection.Conexion()
 
             conn.Str_Conexion = _strConexion
             _Conn = conn.AbrirConexion()
@@ -445,6 +451,7 @@ Public Class ProCancelacionProv
             End If
 
         Catch ex As Exception
+            If conn IsNot Nothing AndAlso _Conn IsNot Nothing Then conn.CerrarConexion(_Conn)
             ' The message carries an HTML line break because it is shown as markup.
             _Error = "Existen problemas al actualizar BD. Contáctese con el Administrador del Sistema.<BR>" & ex.Message
         End Try
@@ -479,8 +486,8 @@ Public Class ProCancelacionProv
         End If
 
 
-        ' Only negative amounts are rejected; zero passes this check.
-        If _MontoPago < 0 Then
+        ' Zero and negative amounts are rejected.
+        If _MontoPago <= 0 Then
             _Error &= "- El Monto de pago debe ser mayor a 0." & vbCrLf
 
         End If
@@ -501,7 +508,7 @@ Public Class ProCancelacionProv
 
         ' Only a payment below the credited total is rejected; a larger payment passes. The
         ' difference is then negative: 1000 paid against 1200 credited is shown as "$-200".
-        If Replace(_MontoPago, ",", "") < MontoTotalAbono Then
+        If _MontoPago < MontoTotalAbono Then
             Dim Diferencia As Double
             Diferencia = _MontoPago - MontoTotalAbono
             _Error &= "- El Total del Abono ingresado no corresponde con el Monto de Pago registrado. Se encuentra una diferencia de $" & Format(Diferencia, "###0") & ".-" & vbCrLf

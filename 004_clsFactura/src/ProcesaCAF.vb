@@ -126,6 +126,7 @@ Public Class ProcesaCAF
             dsCaf.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
     End Sub
 
@@ -157,6 +158,7 @@ Public Class ProcesaCAF
             dsCaf.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
     End Sub
 
@@ -226,6 +228,7 @@ Public Class ProcesaCAF
             dsCafDisponible.Dispose()
         Catch ex As Exception
             ' Errors are thrown here, so msgError stays empty for this method.
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception("Existen problemas al actualizar BD. Contáctese con el Administrador del Sistema.<BR>" & ex.Message)
         End Try
     End Sub

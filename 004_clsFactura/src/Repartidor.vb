@@ -172,6 +172,7 @@ Public Class Repartidor
             dsRepartidor.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
     End Sub
 
@@ -209,6 +210,7 @@ Public Class Repartidor
             dsRepartidor.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
     End Sub
 
@@ -262,7 +264,8 @@ Public Class Repartidor
 
     Sub Eliminar()
         ' Deleting needs only the RUT. A zero RUT stops before any database call, and msgError is
-        ' not cleared on success.
+        ' cleared first.
+        _Error = ""
         If _RUT.RUT = 0 Then
             _Error = "Debe ingresar RUT."
             Exit Sub

@@ -198,6 +198,7 @@ Public Class Reparto
             dsReparto.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
     End Sub
 
@@ -270,6 +271,7 @@ Public Class Reparto
 
             Catch ex As Exception
                 _Error = "Existen problemas al actualizar BD. Contáctese con el Administrador del Sistema.<BR>" & ex.Message
+                If _Conn IsNot Nothing Then _Conn.Close()
             End Try
         End If
     End Sub

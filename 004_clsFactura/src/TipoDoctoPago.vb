@@ -164,6 +164,7 @@ Public Class TipoDoctoPago
             dsTipoDoctoPago.Dispose()
         Catch ex As Exception
                 _Error = ex.Message
+                If _Conn IsNot Nothing Then _Conn.Close()
         End Try
 
     End Sub
@@ -204,6 +205,7 @@ Public Class TipoDoctoPago
             dsTipoDoctoPago.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
 
     End Sub

@@ -183,6 +183,7 @@ Public Class TipoImpuesto
             Dim cmdBuscar As New OleDbDataAdapter("Fact_Buscar_TipoImpuesto @IdImpuesto='" _
                                                      & Replace(_IdImpuesto, "'", "''") & "'", _Conn)
 
+            dsTipImpusto.Clear()
             cmdBuscar.Fill(dsTipImpusto)
 
             If dsTipImpusto.Tables(0).Rows.Count > 0 Then
@@ -206,6 +207,7 @@ Public Class TipoImpuesto
             dsTipImpusto.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing AndAlso _Conn.State <> ConnectionState.Closed Then _Conn.Close()
         End Try
 
     End Sub
@@ -245,6 +247,7 @@ Public Class TipoImpuesto
             dsTipImpusto.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing AndAlso _Conn.State <> ConnectionState.Closed Then _Conn.Close()
         End Try
 
     End Sub
@@ -347,10 +350,11 @@ Public Class TipoImpuesto
 #Region "Eliminar con XML"
 
     ''' <summary>
-    ''' Zero counts as no id. _Error is not cleared on entry, so after a successful delete
-    ''' msgError may still show an earlier message.
+    ''' Zero counts as no id. _Error is cleared on entry, so after a successful delete
+    ''' msgError is "".
     ''' </summary>
     Public Sub Eliminar()
+        _Error = ""
 
         If _IdImpuesto = 0 Then
             _Error = "Debe ingresar el Código del Impuesto."
@@ -426,9 +430,10 @@ Public Class TipoImpuesto
 
     'Llenar combo
     Public Sub Llenar_cboBanco(ByRef cbo As DropDownList)
-        ' dsTipImpusto is not cleared before this fill, so Fill appends to any rows already
+        ' dsTipImpusto is cleared before this fill, since Fill appends to any rows already
         ' loaded on this instance. The placeholder is inserted in Finally even if the fill
         ' failed.
+        dsTipImpusto.Clear()
         Try
             'combo de tipos de impuesto 
             _BOrden = "A"
@@ -451,6 +456,7 @@ Public Class TipoImpuesto
 
     'Llenar combo
     Public Sub Llenar_cboBancoNom(ByRef cbo As DropDownList)
+        dsTipImpusto.Clear()
         Try
             'combo de tipos de impuesto 
             _BOrden = "A"

@@ -140,6 +140,7 @@ Public Class TipoTraslado
                 oconTipoTraslado.Str_Conexion = _strConexion
                 _Conn = oconTipoTraslado.AbrirConexion()
                 Dim odapTipoTraslado As New OleDb.OleDbDataAdapter("Fact_Buscar_TipoTraslado @IDTipoTraslado='" & Replace(_IDTipoTraslado, "'", "''") & "'", _Conn)
+                dsTipoTraslado.Tables.Clear()
                 odapTipoTraslado.Fill(dsTipoTraslado)
 
                 If dsTipoTraslado.Tables(0).Rows.Count > 0 Then
@@ -161,12 +162,14 @@ Public Class TipoTraslado
                 dsTipoTraslado.Dispose()
             Catch ex As Exception
                 _Error = ex.Message
+                If _Conn IsNot Nothing Then _Conn.Close()
             End Try
         End If
     End Sub
 
     Sub BuscarMasivo()
         Dim oconTipoTraslado As New Conexion
+        _Error = ""
         Try
             oconTipoTraslado.Str_Conexion = _strConexion
             _Conn = oconTipoTraslado.AbrirConexion()
@@ -174,6 +177,7 @@ Public Class TipoTraslado
             ' holds is sent along with the order and filter. Single quotes are doubled in every
             ' value.
             Dim odapTipoTraslado As New OleDb.OleDbDataAdapter("Fact_Buscar_TipoTraslado @IDTipoTraslado='" & Replace(_IDTipoTraslado, "'", "''") & "', @Orden='" & Replace(_BOrden, "'", "''") & "', @Forma='" & Replace(_BForma, "'", "''") & "', @Buscar='" & Replace(_BBuscarTXT, "'", "''") & "'", _Conn)
+            dsTipoTraslado.Tables.Clear()
             odapTipoTraslado.Fill(dsTipoTraslado)
 
             If dsTipoTraslado.Tables(0).Rows.Count > 0 Then
@@ -186,6 +190,7 @@ Public Class TipoTraslado
             dsTipoTraslado.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
     End Sub
 

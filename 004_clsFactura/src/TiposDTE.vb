@@ -142,11 +142,14 @@ Public Class TiposDTE
             dsDatasetTiposDTE.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing AndAlso _Conn.State <> ConnectionState.Closed Then _Conn.Close()
         End Try
     End Sub
 
     Sub BuscarMasivo()
         Dim oconn As New Conexion
+        dsDatasetTiposDTE.Clear()
+        _Error = ""
         Try
             oconn.Str_Conexion = _strConexion
             _Conn = oconn.AbrirConexion()
@@ -166,6 +169,7 @@ Public Class TiposDTE
             dsDatasetTiposDTE.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing AndAlso _Conn.State <> ConnectionState.Closed Then _Conn.Close()
         End Try
     End Sub
 
@@ -224,6 +228,7 @@ Public Class TiposDTE
         If _Codigo = 0 Then
             _Error = "Debe ingresar código de Tipo DTE(campo numerico de digitos enteros)."
         Else
+            _Error = ""
             Try
                 Dim oConn As New Conexion
                 Dim StrXMLE As String = ""
@@ -249,7 +254,7 @@ Public Class TiposDTE
         ' Resetting here means msgError afterwards lists only the problems found in this run.
         _Error = "" 'Inicializa Variable Error
         '//////////////////Valida Ingreso de Codigo/////////////////////
-        If Not IsNumeric(_Codigo) Then
+        If _Codigo = 0 Then
             _Error &= "- Debe ingresar un codigo numerico." & vbCrLf
         End If
         If _Descripcion = "" Then

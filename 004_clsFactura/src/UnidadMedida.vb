@@ -147,6 +147,7 @@ Public Class Transportista
             dsTrans.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
     End Sub
 
@@ -195,7 +196,7 @@ Public Class Transportista
     End Sub
     Sub Eliminar()
         _Error = ""
-        If _RutTrans <> 0 Then
+        If _RutTrans <> "" AndAlso _RutTrans <> "0" Then
             Try
                 Dim Conn As New Conection.Conexion
                 Dim xmlRes As String = ""
@@ -237,7 +238,7 @@ Public Class Transportista
     End Sub
     Private Function Validar_Datos() As Boolean
         _Error = ""
-        If _RutTrans = 0 Then _Error &= "- Debe ingresar el Rut del Transportista." & vbCrLf
+        If _RutTrans = "" OrElse _RutTrans = "0" Then _Error &= "- Debe ingresar el Rut del Transportista." & vbCrLf
         If _Patente = "" Then _Error &= "- Debe ingresar la Patente." & vbCrLf
         If _Error = "" Then
             Return True
@@ -407,6 +408,7 @@ Public Class UnidadMedida
             dsUnidMedida.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
     End Sub
 
@@ -432,9 +434,11 @@ Public Class UnidadMedida
             dsUnidMedida.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
     End Sub
     Sub Eliminar()
+        _Error = ""
         If _IdUnidMedida = "" Then
             _Error &= "- Debe ingresar el Id de la Unidad de Medida<BR>"
             Exit Sub

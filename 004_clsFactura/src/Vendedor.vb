@@ -106,6 +106,7 @@ Public Class Vendedor
                 dsVendedor.Dispose()
 
             Catch ex As Exception
+                If _Conn IsNot Nothing Then _Conn.Close()
                 Throw New Exception(ex.Message)
             End Try
         Catch ex As Exception
@@ -140,6 +141,7 @@ Public Class Vendedor
             da.Dispose()
             dsVendedor.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception("Existen problemas al actualizar BD. Contáctese con el Administrador del Sistema.<BR>" & ex.Message)
         End Try
     End Sub
@@ -172,6 +174,7 @@ Public Class Vendedor
                     x.Execute("Fact_Elimina_Vendedor", "'" & Replace(sXML, "'", "''") & "'", _strConexion)
                     If x.getError <> "" Then Throw New Exception(x.getError)
                 Catch ex As Exception
+                    Throw New Exception(ex.Message)
                 End Try
             Else
                 Throw New Exception("Debe Ingresar el Codigo del vendedor.")
@@ -247,6 +250,7 @@ Public Class Vendedor
             da.Dispose()
             dsSincronizacionVendedor.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception("Existen problemas al actualizar BD. Contáctese con el Administrador del Sistema.<BR>" & ex.Message)
         End Try
 
@@ -283,6 +287,7 @@ Public Class Vendedor
             da.Dispose()
             dsSincronizacionVendedorExcel.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception("Existen problemas al actualizar BD. Contáctese con el Administrador del Sistema.<BR>" & ex.Message)
         End Try
 
@@ -319,6 +324,7 @@ Public Class Vendedor
             da.Dispose()
             dsEstVendedor.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception("Existen problemas al actualizar BD. Contáctese con el Administrador del Sistema.<BR>" & ex.Message)
         End Try
 
@@ -352,6 +358,8 @@ Public Class Vendedor
                 ds.Dispose()
 
             Catch ex As Exception
+                If _Conn IsNot Nothing Then _Conn.Close()
+                Throw New Exception(ex.Message)
             End Try
 
             ' This refills dsVendedor with the current code, name and RUT filters and overwrites

@@ -277,6 +277,7 @@ Public Class Boletas
             dsBoletas.Dispose()
 
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
     End Sub
@@ -382,6 +383,7 @@ Public Class Boletas
             DACliente.Dispose()
 
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
     End Sub

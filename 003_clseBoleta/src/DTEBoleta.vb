@@ -568,7 +568,7 @@ Public Class DTEBoleta
             'Folio del documento
             If s_buffer(9) = "81643200-6" Then
                 If Val(s_buffer(2)) = 0 Then
-                    _FolioInterno = Val(s_buffer(3))
+                    _FolioInterno = Val(s_buffer(2))
                     _Folio = Buscar_Folio(s_buffer(1), _FolioInterno, IIf(_ControlFolio, "S", "N"))
                 Else
                     _FolioInterno = Val(s_buffer(2))
@@ -809,6 +809,7 @@ Public Class DTEBoleta
                 _Detalle.RUTMandante = s_buffer(4)
             End If
             _Detalle.NmbItem = s_buffer(5)
+            If _Detalle.InfoTicket Is Nothing AndAlso String.Join("", s_buffer, 6, 10) <> "" Then _Detalle.InfoTicket = New xsdenvioBOLETA_V11.BOLETADefTypeDocumentoDetalleInfoTicket
             If s_buffer(6) <> "" Then
                 ' Folio Ticket (S/N)
                 _Detalle.InfoTicket.FolioTicket = s_buffer(6)

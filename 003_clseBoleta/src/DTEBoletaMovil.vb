@@ -263,7 +263,7 @@ Public Class DTEBoletaMovil
                     Dim linea_procesar As String
                     ' Valida que la linea no venga con caracter extra (ENTER - LF) al final de cada linea
                     If InStr(vec(rows), Chr(13)) > 0 Then
-                        vec(rows) = Trim(Replace(vec(rows), Chr(13), "")) & Chr(13)
+                        vec(rows) = Trim(Replace(vec(rows), Chr(13), ""))
                     Else
                         vec(rows) = Trim(vec(rows))
                     End If
@@ -275,9 +275,8 @@ Public Class DTEBoletaMovil
                     ' Blank and whitespace-only lines are skipped.
                     If linea_procesar <> "" Then
 
-                        ' The split uses vec(rows), not linea_procesar, so on CRLF input the last
-                        ' field keeps its trailing Chr(13). Most record types accept one extra
-                        ' field so a trailing pipe is tolerated; ENC requires exactly 35.
+                        ' Most record types accept one extra field so a trailing pipe is tolerated;
+                        ' ENC requires exactly 35.
                         Dim s_buffer() As String = vec(rows).Split(Chr(124))
 
                         ' Unknown record tags are ignored. ENC must come first, because the other
@@ -826,6 +825,8 @@ Public Class DTEBoletaMovil
             End If
 
             _Detalle.NmbItem = s_buffer(5)
+
+            If _Detalle.InfoTicket Is Nothing AndAlso String.Join("", s_buffer, 6, 10) <> "" Then _Detalle.InfoTicket = New xsdenvioBOLETA_V11.BOLETADefTypeDocumentoDetalleInfoTicket
 
             If s_buffer(6) <> "" Then
                 _Detalle.InfoTicket.FolioTicket = s_buffer(6)

@@ -248,7 +248,7 @@ Public Class LibroBoleta
 
             Dim Query As String = ""
 
-            Query = "Fact_Libro_Boletas @RutEmisor='" & Replace(_RUTEmisor, "'", "''") & "', @RutEnvia='" & Replace(_RUTEnvia, "'", "''") & "', @FchResol='" & Replace(_FechaResolucion, "'", "''") & "', @NroResol=" & _NroResolucion & ", @FchInicio='" & Replace(_FechaD, "'", "''") & "', @FchFinal='" & Replace(_FechaH, "'", "''") & "', @TipoLibro=" & IIf(_TipoLibro = "", "null", "'" & Replace(_TipoLibro, "'", "''") & "'") & ", @FolioNotificacion=" & IIf(_FolNotificacion = 0, "null", _FolNotificacion) & ", @TasaIVA=" & _TasaIVA
+            Query = "Fact_Libro_Boletas @RutEmisor='" & Replace(_RUTEmisor, "'", "''") & "', @RutEnvia='" & Replace(_RUTEnvia, "'", "''") & "', @FchResol='" & Replace(_FechaResolucion, "'", "''") & "', @NroResol=" & _NroResolucion & ", @FchInicio='" & Replace(_FechaD, "'", "''") & "', @FchFinal='" & Replace(_FechaH, "'", "''") & "', @TipoLibro=" & IIf(_TipoLibro = "", "null", "'" & Replace(_TipoLibro, "'", "''") & "'") & ", @FolioNotificacion=" & IIf(_FolNotificacion = 0, "null", _FolNotificacion) & ", @TasaIVA=" & _TasaIVA.ToString(System.Globalization.CultureInfo.InvariantCulture)
 
             Dim ds As New OleDb.OleDbDataAdapter(Query, _Conn)
             dsLibBol.Clear()

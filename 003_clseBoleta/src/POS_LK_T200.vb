@@ -157,10 +157,11 @@ Public Class POS_LK_T200
             objCom1.WriteLine("")
             objCom1.WriteLine("")
             objCom1.WriteLine(Chr(27) & "i")
-            objCom1.Close()
         Catch ex As Exception
 
             Throw New Exception(ex.Message)
+        Finally
+            objCom1.Close()
         End Try
     End Sub
 

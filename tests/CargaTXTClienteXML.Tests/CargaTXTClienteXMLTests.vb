@@ -23,7 +23,7 @@ Public Class CargaTXTClienteXMLTests
             dt.Columns.Add(c)
         Next
         Using servidor As New SincronizarServer.ServidorSincronizar
-            For Each tipo In {39, 33}
+            For Each tipo In {39, 41, 33}
                 Dim f = New wsSincronizar.Sincronizar With {.Url = servidor.Url}.SolicitarFolios(Rut, tipo, 10)
                 dt.Rows.Add(f.TipoDocto, f.FolioInicio, f.FolioTermino, f.FolioDisponible, f.CAFXML, f.PrivateKey, f.CAF_Fecha_Autorizacion, f.CAF_Fecha_Vencimiento)
             Next
@@ -65,6 +65,16 @@ Public Class CargaTXTClienteXMLTests
         Assert.Contains("SignatureValue", xml)
         Assert.True(File.Exists(Path.Combine(Dir, "out", Hoy, "B1.TXT")))
         Assert.True(File.Exists(Path.Combine(Dir, "pdf", Hoy, "DTE-39-00000001.pdf")))
+    End Sub
+
+    <Fact>
+    Public Sub BoletaExentaXml_BecomesASignedEnvioBoleta()
+        Dejar("B41.XML", "<DTE version=""1.0"" xmlns=""http://www.sii.cl/SiiDte""><Documento><Encabezado><IdDoc><TipoDTE>41</TipoDTE><Folio>0</Folio><FchEmis>" & Format(Now, "yyyy-MM-dd") & "</FchEmis><IndServicio>3</IndServicio></IdDoc>" &
+            "<Emisor><RUTEmisor>" & Rut & "</RUTEmisor><RznSocEmisor>EMPRESA PRUEBA</RznSocEmisor><GiroEmisor>VENTA AL DETALLE</GiroEmisor><DirOrigen>AV. CENTRAL 100</DirOrigen><CmnaOrigen>SANTIAGO</CmnaOrigen><CiudadOrigen>SANTIAGO</CiudadOrigen></Emisor>" &
+            "<Receptor><RUTRecep>66666666-6</RUTRecep></Receptor><Totales><MntExe>1000</MntExe><MntTotal>1000</MntTotal></Totales></Encabezado>" &
+            "<Detalle><NroLinDet>1</NroLinDet><IndExe>1</IndExe><NmbItem>LIBRO</NmbItem><QtyItem>1</QtyItem><PrcItem>1000</PrcItem><MontoItem>1000</MontoItem></Detalle></Documento></DTE>")
+        Assert.Contains("<EnvioBOLETA", File.ReadAllText(Path.Combine(Dir, "dte", "DTE_41_000000001.XML")))
+        Assert.True(File.Exists(Path.Combine(Dir, "out", Hoy, "B41.XML")))
     End Sub
 
     <Fact>

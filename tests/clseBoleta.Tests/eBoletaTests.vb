@@ -16,8 +16,13 @@ Public Class BoletaProcesada
         ""})
 
     Public Sub New()
-        Dim pfx = M.Certificado()
         M.TablaCaf(39, 1, 50)
+        Xml = Procesar(M, Txt)
+    End Sub
+
+    ''' <summary>A TXT boleta through Procesar_Archivo, with the CAF table already in M's folder.</summary>
+    Public Shared Function Procesar(ByVal M As Material, ByVal texto As String) As String
+        Dim pfx = M.Certificado()
         File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Esquemas", "EnvioBOLETA_v11.xsd"), Path.Combine(M.Carpeta, "EnvioBOLETA_v11.xsd"))
         Dim d As New clseBoleta.DTEBoletaXML
         d.DirectorioCaf = M.Carpeta
@@ -30,8 +35,8 @@ Public Class BoletaProcesada
         d.RUTSII = "60803000-K"
         d.FechaResol = "2026-01-05"
         d.NumeroResol = "0"
-        Xml = d.Procesar_Archivo(Txt)
-    End Sub
+        Return d.Procesar_Archivo(texto)
+    End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Directory.Delete(M.Carpeta, True)
@@ -79,6 +84,20 @@ Public Class DTEBoletaXMLTests
             Assert.True(sx.CheckSignature())
         Next
         Assert.Equal("#" & doc.SelectSingleNode("//s:SetDTE", ns).Attributes("ID").Value, CType(sx.SignedInfo.References(0), Reference).Uri)
+    End Sub
+
+    <Fact>
+    Public Sub Procesar_Archivo_DatosDeTicketYCodigoAlFinalDeLineaCrLf()
+        Dim m As New Material
+        Try
+            m.TablaCaf(39, 1, 50)
+            Dim doc As New XmlDocument
+            doc.LoadXml(BoletaProcesada.Procesar(m, BoletaProcesada.Txt.Replace("|CAFE GRANDE||", "|CAFE GRANDE|15|") & "ITEM|INT1|7801234" & vbCrLf))
+            Assert.Equal("15", doc.GetElementsByTagName("FolioTicket")(0).InnerText)
+            Assert.Equal("7801234", doc.GetElementsByTagName("VlrCodigo")(0).InnerText)
+        Finally
+            Directory.Delete(m.Carpeta, True)
+        End Try
     End Sub
 
     <Fact>

@@ -1233,7 +1233,7 @@ Public Class DTE
         If _FechaEmision = System.DateTime.MinValue Then
             _Error &= "- Debe ingresar la fecha de emisión del documento." & vbCrLf
         End If
-        If IsNothing(_FechaVcto) Then
+        If _FechaVcto = System.DateTime.MinValue Then
             _Error &= "- Debe ingresar la fecha de vencimiento del documento." & vbCrLf
         End If
         ' This check uses the Afecto and Exento set by the caller, before they are recomputed
@@ -1514,12 +1514,14 @@ Public Class DTE
     ''' </summary>
     Public Sub Folio_Disponible(ByVal _NroDocto)
         _Error = ""
+        _Existe = False
         Try
 
             Dim cnn As New Conection.Conexion
             cnn.Str_Conexion = _strConexion
             _Conn = cnn.AbrirConexion()
             Dim NroDoctoCMD As New OleDb.OleDbDataAdapter("Fact_Buscar_Ultimo_Folio @NroDocto='" & Replace(_NroDocto, "'", "''") & "'", _Conn)
+            dsNroDocto.Clear()
             NroDoctoCMD.Fill(dsNroDocto)
 
             If dsNroDocto.Tables(0).Rows.Count > 0 Then
@@ -1532,6 +1534,7 @@ Public Class DTE
             NroDoctoCMD.Dispose()
             dsNroDocto.Dispose()
         Catch ex As Exception
+            If Not IsNothing(_Conn) Then _Conn.Close()
             _Error = ex.Message
         End Try
     End Sub
@@ -1772,6 +1775,7 @@ Public Class DTE
             cnn.Str_Conexion = _strConexion
             _Conn = cnn.AbrirConexion()
             Dim dtDoctosCMD As New OleDb.OleDbDataAdapter("Fact_Buscar_Doctos @NroDocto='" & Replace(_Num_Documento, "'", "''") & "' , @TipoDocto='" & Replace(_TipoDoctoString, "'", "''") & "', @FchaDes='" & Replace(_FechaDesde, "'", "''") & "', @FchaHas='" & Replace(_FechaHasta, "'", "''") & "'", _Conn)
+            dsDoctos.Clear()
             dtDoctosCMD.Fill(dsDoctos)
 
             If dsDoctos.Tables(0).Rows.Count > 0 Then
@@ -1783,6 +1787,7 @@ Public Class DTE
             dtDoctosCMD.Dispose()
             dsDoctos.Dispose()
         Catch ex As Exception
+            If Not IsNothing(_Conn) Then _Conn.Close()
             _Error = ex.Message
         End Try
     End Sub
@@ -1812,6 +1817,7 @@ Public Class DTE
             dtFacturasCMD.Dispose()
             dsVerFactura.Dispose()
         Catch ex As Exception
+            If Not IsNothing(_Conn) Then _Conn.Close()
             _Error = ex.Message
         End Try
     End Sub
@@ -1841,6 +1847,7 @@ Public Class DTE
             dtGuiaCMD.Dispose()
             dsVerGuia.Dispose()
         Catch ex As Exception
+            If Not IsNothing(_Conn) Then _Conn.Close()
             _Error = ex.Message
 
         End Try

@@ -353,6 +353,7 @@ Public Class Producto
 
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
 
     End Sub
@@ -385,6 +386,7 @@ Public Class Producto
 
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
 
     End Sub
@@ -698,6 +700,7 @@ Public Class Provconfianza
 
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
 
     End Sub
@@ -721,6 +724,7 @@ Public Class Provconfianza
 
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
 
     End Sub

@@ -673,6 +673,7 @@ Public Class Login
             cone.Str_Conexion = _strConexion
             _Conn = cone.AbrirConexion
             Dim da As New OleDbDataAdapter("SP_ACCESO_USUARIO  @Cta='" & Replace(_IDUsuario, "'", "''") & "', @us_pas='" & Replace(_Password, "'", "''") & "'", _Conn)
+            dsUsuario.Clear()
             da.Fill(dsUsuario)
             ' Verifica si se han encontrado usuarios
             If dsUsuario.Tables(0).Rows.Count > 0 Then

@@ -770,8 +770,8 @@ Public Class ConDoctosProv
         Dim Val As New RUT
 
 
-        ' The same RUT handling as ConDoctosNulos applies. When RutReceptor is empty, _RUT keeps 0
-        ' or the value from an earlier call, and that value is still sent as @RutReceptor.
+        ' The same RUT handling as ConDoctosNulos applies. When RutReceptor is empty, _RUT is set
+        ' to 0, so no earlier supplier is sent as @RutReceptor.
         If Me._RutReceptor <> "" Then
 
 
@@ -789,6 +789,8 @@ Public Class ConDoctosProv
             _DV = Val.DV_Rut
             Me._RutReceptor = Val.Rut_Con_Formato
 
+        Else
+            _RUT = 0
         End If
         If valRut = "" Then
             Try

@@ -630,6 +630,8 @@ Public Class ConEstCompras
             _RUT = rutFAC.RUT
             _DV = rutFAC.DV_Rut
             _RutProveedor = rutFAC.Rut_Con_Formato
+        Else
+            _RUT = 0
         End If
 
         If err_RutFAC = "" Then

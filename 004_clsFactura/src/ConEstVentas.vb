@@ -758,6 +758,7 @@ Public Class ConEstVentas
             _NroDes = 0
         End If
 
+        _RUT = 0
         If _RutCliente <> "" Then
             xcf.RutValidar(_RutCliente) : _RutCliente = xcf.Rut_Con_Formato 'Pasamos el código del rut
             If Not xcf.RutException = "" Then

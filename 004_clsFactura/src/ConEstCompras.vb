@@ -484,10 +484,10 @@ Public Class ConEstCompras
             _Error = "Debe ingresar el Nro del Pedido."
             Exit Sub
         Else
-            If _NroDocto <> 0 Then
+            If Val(_NroDocto) <> 0 Then
                 ' A single-document lookup is a range whose two ends are both NroDocto.
-                _NroDes = _NroDocto
-                _NroHas = _NroDocto
+                _NroDes = CInt(Val(_NroDocto))
+                _NroHas = CInt(Val(_NroDocto))
             End If
             ' An empty supplier skips validation. _RUT is then reset to 0, and that value is sent
             ' as @RutProveedor.

@@ -605,15 +605,16 @@ Public Class VentasConsolidadas
         If Val(_NroDocto) = 0 Then
             _Error = "Debe ingresar el Nro del Pedido."
         Else
-            If _NroDocto = 0 Then
+            If Val(_NroDocto) = 0 Then
             Else
                 ' Both bounds receive the same number, so the procedure looks up a single
                 ' document. For example, "1500" sets NroDes = NroHas = 1500.
-                _NroDes = _NroDocto
-                _NroHas = _NroDocto
+                _NroDes = CInt(Val(_NroDocto))
+                _NroHas = CInt(Val(_NroDocto))
             End If
-            ' _RUT is not reset when RutCliente is empty. The value from an earlier search, or 0
-            ' on a new instance, is still sent as @RutClte.
+            ' _RUT is reset to 0 when RutCliente is empty, so no earlier customer is sent as
+            ' @RutClte.
+            _RUT = 0
             If _RutCliente <> "" Then
                 ValRut.RutValidar(_RutCliente)
                 _RutCliente = ValRut.Rut_Con_Formato
@@ -641,6 +642,7 @@ Public Class VentasConsolidadas
                                                          "@NroDes='" & Replace(_NroDes, "'", "''") & "', " & _
                                                          "@NroHas='" & Replace(_NroHas, "'", "''") & "', " & _
                                                          "@RutClte='" & Replace(_RUT, "'", "''") & "'", _Conn)
+                    dsConEstVentas.Clear()
                     dat.Fill(dsConEstVentas)
                     ' Existence is judged by the line result set. A header without lines counts as
                     ' not found, and none of the header fields are loaded.
@@ -661,6 +663,7 @@ Public Class VentasConsolidadas
                         _Exento = dsConEstVentas.Tables(0).Rows(0)("DEFA_MONTO_EXENTO")
                         _MtoDesctoAfecto = dsConEstVentas.Tables(0).Rows(0)("DEFA_DESCTO_AFECTO")
                         _MtoDesctoExento = dsConEstVentas.Tables(0).Rows(0)("DEFA_DESCTO_EXENTO")
+                        _TotalDescto = _MtoDesctoAfecto + _MtoDesctoExento
                         _Neto = dsConEstVentas.Tables(0).Rows(0)("DEFA_NETO")
                         _TotalDocto = dsConEstVentas.Tables(0).Rows(0)("DEFA_TOTAL_DOCTO")
                         _SaldoDocto = dsConEstVentas.Tables(0).Rows(0)("FACT_SALDO_DOCTO")
@@ -716,6 +719,7 @@ Public Class VentasConsolidadas
                     dsConEstVentas.Dispose()
                 Catch ex As Exception
                     _Error = ex.Message
+                    If _Conn IsNot Nothing Then _Conn.Close()
                 End Try
             End If
         End If
@@ -743,8 +747,9 @@ Public Class VentasConsolidadas
                 _NroHas = 999999999
             End If
         End If
-        ' Same validation as in Buscar. An invalid RUT skips the query, and _RUT keeps any earlier
-        ' value when RutCliente is empty.
+        ' Same validation as in Buscar. An invalid RUT skips the query, and _RUT is reset to 0
+        ' when RutCliente is empty.
+        _RUT = 0
         If _RutCliente <> "" Then
             Val.RutValidar(_RutCliente)
             _RutCliente = Val.Rut_Con_Formato
@@ -788,6 +793,7 @@ Public Class VentasConsolidadas
                 dsConEstVentas.Dispose()
             Catch ex As Exception
                 _Error = ex.Message
+                If _Conn IsNot Nothing Then _Conn.Close()
             End Try
         End If
     End Sub

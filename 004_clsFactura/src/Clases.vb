@@ -68,6 +68,7 @@ Public Class SimcronizarDTE
             dsDTE.Dispose()
 
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             ' Errors reach the caller as a new Exception carrying only the original message.
             Throw New System.Exception(ex.Message)
         End Try
@@ -100,6 +101,7 @@ Public Class SimcronizarDTE
             dsOtrPar.Dispose()
 
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New System.Exception("Error Busqueda de parametros: " & ex.Message)
         End Try
     End Sub
@@ -271,6 +273,7 @@ Public Class TipoDocto
             dsTipoDocto.Dispose()
 
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             _Error = ex.Message
         End Try
     End Sub
@@ -467,6 +470,7 @@ Public Class TipoDocto
             dsEstados.Dispose()
 
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             _Error = ex.Message
         End Try
     End Sub
@@ -498,6 +502,7 @@ Public Class TipoDocto
             ds.Dispose()
 
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New System.Exception(ex.Message)
         End Try
         Return _CUDP_Descripcion

@@ -265,6 +265,7 @@ Public Class LibroCV
             MyDataAdapter.Dispose()
             dsLibroCV.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             ' Existe is not reset on failure, so it keeps the value from the previous call.
             _Error = ex.Message
         End Try
@@ -397,6 +398,7 @@ Public Class LibroCV
             MyDataAdapter.Dispose()
             dsLibroCV.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             _Error = ex.Message
         End Try
 
@@ -462,6 +464,7 @@ Public Class LibroCV
             MyDataAdapter.Dispose()
             dsLibroCV.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             _Error = ex.Message
         End Try
 
@@ -566,6 +569,7 @@ Public Class LibroCV
             MyDataAdapter.Dispose()
             dsDoctosSP.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             _Error = ex.Message
         End Try
     End Sub
@@ -616,6 +620,7 @@ Public Class LibroCV
             MyDataAdapter.Dispose()
             dsLibroCV.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             _Error = ex.Message
         End Try
 

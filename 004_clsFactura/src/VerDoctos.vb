@@ -294,6 +294,7 @@ Public Class VerDoctos
                     dsVerDoctos.Dispose()
                 End If
             Catch ex As Exception
+                If _Conn IsNot Nothing Then _Conn.Close()
                 Throw New Exception(ex.Message)
             End Try
         End If
@@ -335,6 +336,7 @@ Public Class VerDoctos
             dsVerDoctos.Dispose()
 
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
 
@@ -373,6 +375,7 @@ Public Class VerDoctos
             cDatos.CerrarConexion(_Conn)
             da.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
     End Sub
@@ -408,6 +411,7 @@ Public Class VerDoctos
             cDatos.CerrarConexion(_Conn)
             da.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
     End Sub
@@ -624,6 +628,7 @@ Public Class VerDoctos
                 da.Dispose()
                 dsVerDoctos.Dispose()
             Catch ex As Exception
+                If _Conn IsNot Nothing Then _Conn.Close()
                 Throw New Exception(ex.Message)
             End Try
         End If
@@ -761,6 +766,7 @@ Public Class VerDoctos
             da.Dispose()
             dsVerDoctos.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
 
@@ -791,6 +797,7 @@ Public Class VerDoctos
             da.Dispose()
             dsVerDoctos.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
 
@@ -823,6 +830,7 @@ Public Class VerDoctos
             da.Dispose()
             dsVerDoctos.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
 

@@ -244,6 +244,7 @@ Public Class VerDoctosProv
                 End If
 
             Catch ex As Exception
+                If _Conn IsNot Nothing Then _Conn.Close()
                 _Error = ex.Message()
             End Try
         End If
@@ -314,6 +315,7 @@ Public Class VerDoctosProv
                 dsVerDoctos.Dispose()
 
             Catch ex As Exception
+                If _Conn IsNot Nothing Then _Conn.Close()
                 Throw New Exception(ex.Message)
             End Try
         End If
@@ -350,6 +352,7 @@ Public Class VerDoctosProv
             DaDocto.Dispose()
             dsVerDoctos.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             _Error = ex.Message()
         End Try
 
@@ -435,6 +438,7 @@ Public Class VerDoctosProv
             Conetor.CerrarConexion(_Conn)
             DaDocto.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
 

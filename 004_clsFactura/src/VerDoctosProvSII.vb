@@ -239,6 +239,7 @@ Public Class VerDoctosProvSII
                     dsVerDoctos.Dispose()
                 End If
             Catch ex As Exception
+                If _Conn IsNot Nothing Then _Conn.Close()
                 _Error = ex.Message
             End Try
         End If
@@ -270,6 +271,7 @@ Public Class VerDoctosProvSII
             'limpia
             da.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
     End Sub
@@ -329,6 +331,7 @@ Public Class VerDoctosProvSII
             Return Rs
 
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception("Error Busqueda de parametros: " & ex.Message)
         End Try
 

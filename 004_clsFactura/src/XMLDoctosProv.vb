@@ -125,6 +125,7 @@ Public Class XMLDoctosProv
                 da.Dispose()
                 dsDatos.Dispose()
             Catch ex As Exception
+                If _Conn IsNot Nothing Then _Conn.Close()
                 _Error = ex.Message
                 Throw New Exception(ex.Message)
             End Try

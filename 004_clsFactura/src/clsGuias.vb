@@ -354,6 +354,7 @@ Public Class Guias
                 conexion.CerrarConexion(_Conn)
                 dsPedido.Dispose()
             Catch ex As Exception
+                If _Conn IsNot Nothing Then _Conn.Close()
                 _Error = ex.Message
             End Try
         End If
@@ -378,6 +379,7 @@ Public Class Guias
             da.Dispose()
             dsPedido.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             _Error = ex.Message
         End Try
     End Sub
@@ -402,6 +404,7 @@ Public Class Guias
                 da.Dispose()
                 ds.Dispose()
             Catch ex As Exception
+                If _Conn IsNot Nothing Then _Conn.Close()
                 _Error = "Existen problemas al actualizar BD. Contáctese con el Administrador del Sistema.<BR>" & ex.Message
             End Try
         End If
@@ -529,6 +532,7 @@ Public Class Guias
             da.Dispose()
             dsPedido.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
     End Sub

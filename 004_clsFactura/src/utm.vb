@@ -119,6 +119,7 @@ Public Class Utm
             dsUtm.Dispose()
 
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             _Error = ex.Message
             MsgBox(_Error, MsgBoxStyle.Critical, "ERROR")
         End Try

@@ -82,6 +82,7 @@ Public Class UtmValides
             dsUtm.Dispose()
 
             Catch ex As Exception
+                If _Conn IsNot Nothing Then _Conn.Close()
                 Throw New Exception(ex.Message)
             End Try
         Catch Exa As Exception

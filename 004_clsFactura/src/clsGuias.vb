@@ -311,6 +311,7 @@ Public Class Guias
                 conexion.Str_Conexion = _strConexion
                 _Conn = conexion.AbrirConexion
                 Dim da As New OleDbDataAdapter("Fact_Buscar_Pedido @NroPedido='" & Replace(_NroPedido, "'", "''") & "'", _Conn)
+                dsPedido.Clear()
                 da.Fill(dsPedido)
                 Dim dr As DataRow
                 If dsPedido.Tables(0).Rows.Count > 0 Then

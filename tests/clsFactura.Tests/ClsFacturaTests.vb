@@ -90,4 +90,54 @@ Public Class ClsFacturaTests
         Assert.Contains("   2.50 KG Harina" & vbLf, ticket)
         Assert.EndsWith(Chr(27) & "i" & vbLf & vbLf, ticket)
     End Sub
+
+    ''' <summary>DTE: an unset issue or due date is reported, not saved as year 0001.</summary>
+    <Fact>
+    Public Sub DTE_Validar_AsksForUnsetDates()
+        Dim dte As New clsFactura.DTE With {.TipoDocto = 33, .Direccion_Despacho = "Av. Uno 123"}
+        Assert.False(dte.Validar_Datos())
+        Assert.Contains("- Debe ingresar la fecha de emisión del documento.", dte.msgError)
+        Assert.Contains("- Debe ingresar la fecha de vencimiento del documento.", dte.msgError)
+    End Sub
+
+    ''' <summary>DTE: an item with no short description takes the first 80 characters of the long one.</summary>
+    <Fact>
+    Public Sub DTE_AgregarDetalle_TakesTheNameFromTheLongDescription()
+        Dim dte As New clsFactura.DTE
+        dte.AgregarDetalle("P1", "", New String("A"c, 100), 1, "UN", "1", 1000, 0, 0, 1000)
+        Assert.Equal(New String("A"c, 80), CType(dte.ArregloDetalle(0), clsFactura.DetalleDTE).DescripcionCorta)
+    End Sub
+
+    ''' <summary>Contribuyentes: a line whose resolution number has letters ends with an error instead of looping forever.</summary>
+    <Fact>
+    Public Sub Contribuyentes_GrabarWEB_EndsOnAResolutionWithLetters()
+        Dim c As New clsFactura.Contribuyentes
+        Dim fallo As Exception = Nothing
+        Dim hilo As New Threading.Thread(Sub()
+                                             Try
+                                                 c.GrabarContribuyenteWEB({"RUT;NOMBRE;RESOLUCION;FECHA;EMAIL;", "76086428-5;Empresa SpA;A-15;15/03/2014;dte@empresa.cl;"})
+                                             Catch ex As Exception
+                                                 fallo = ex
+                                             End Try
+                                         End Sub) With {.IsBackground = True}
+        hilo.Start()
+        Assert.True(hilo.Join(10000))
+        Assert.NotNull(fallo)
+    End Sub
+
+    ''' <summary>FacturarGuias: under a comma-decimal culture a payment below the abonos is refused.</summary>
+    <Fact>
+    Public Sub FacturarGuias_Grabar_RefusesAPaymentBelowTheAbonos()
+        Dim cultura = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("es-CL")
+        Try
+            Dim g As New clsFactura.FacturarGuias
+            g.MontoPago = 999.5
+            g.TablaDDatos.Rows.Add("S", 33, "Factura", "10", "", "1-9", "Cliente", 1000, 1000)
+            g.Grabar()
+            Assert.Contains("- El Total del Abono ingresado no corresponde", g.msgError)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = cultura
+        End Try
+    End Sub
 End Class

@@ -70,6 +70,7 @@ Public Class InfAdminWeb
     End Sub
     Public Sub comPagoCliente(ByVal correlativo As Int32)
 
+        _Error = Nothing
         Try
             Dim cnn As Conection.Conexion
             cnn = New Conection.Conexion
@@ -90,12 +91,14 @@ Public Class InfAdminWeb
             dsInf.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
 
     End Sub
 
     Public Sub Clientes()
 
+        _Error = Nothing
         Try
             Dim cnn As Conection.Conexion
             cnn = New Conection.Conexion
@@ -118,11 +121,13 @@ Public Class InfAdminWeb
             dsInf.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
 
     End Sub
     Public Sub ACTECO()
 
+        _Error = Nothing
         Try
             Dim cnn As Conection.Conexion
             cnn = New Conection.Conexion
@@ -143,11 +148,13 @@ Public Class InfAdminWeb
             dsInf.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
 
     End Sub
     Public Sub Proveedores()
 
+        _Error = Nothing
         Try
             Dim cnn As Conection.Conexion
             cnn = New Conection.Conexion
@@ -168,6 +175,7 @@ Public Class InfAdminWeb
             dsInf.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
 
     End Sub

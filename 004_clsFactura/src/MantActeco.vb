@@ -141,8 +141,8 @@ Public Class MantActeco
             _Conn = bd.AbrirConexion
             ' _Codigo is an Integer, so the concatenation yields only digits and needs no quoting.
             Dim da As New OleDb.OleDbDataAdapter("Fact_Buscar_MantActeco @codigo=" & _Codigo, _Conn)
-            ' Fill appends rows to dsDatasetMantActeco and Rows(0) is read afterwards. Callers
-            ' that reuse the object must clear the dataset first, as the combo fillers do.
+            ' Fill appends rows, so the dataset is cleared first and Rows(0) is this code's row.
+            dsDatasetMantActeco.Clear()
             da.Fill(dsDatasetMantActeco)
             ' When no row is found, the fields are reset so the properties do not keep values from
             ' an earlier lookup.
@@ -173,6 +173,7 @@ Public Class MantActeco
 
 #Region "Método Buscar Masivo"
     Public Sub BuscarMasivo()
+        _Error = ""
         Try
             Dim bd As New Conection.Conexion
             bd.Str_Conexion = _strConexion
@@ -180,6 +181,7 @@ Public Class MantActeco
             ' Apostrophes are doubled so each value stays inside its quoted SQL literal. The code
             ' goes in as 0 and only the order, form and search text are passed.
             Dim da As New OleDb.OleDbDataAdapter("Fact_Buscar_MantActeco  @Codigo=0, @Orden='" & Replace(_BOrden, "'", "''") & "', @Forma='" & Replace(_BForma, "'", "''") & "', @Buscar='" & Replace(_BBuscarTXT, "'", "''") & "'", _Conn)
+            dsDatasetMantActeco.Clear()
             da.Fill(dsDatasetMantActeco)
             If dsDatasetMantActeco.Tables(0).Rows.Count > 0 Then
                 _Existe = True
@@ -192,6 +194,7 @@ Public Class MantActeco
 
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
     End Sub
 #End Region

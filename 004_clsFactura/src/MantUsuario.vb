@@ -169,11 +169,13 @@ Public Class MantUsuario
     End Sub
 
     Public Sub BuscarMasivo()
+        _Error = ""
         Try
             Dim objConn As New Conection.Conexion
             objConn.Str_Conexion = _strConexion
             _Conn = objConn.AbrirConexion
             Dim SqlAdapter As New OleDb.OleDbDataAdapter("Fact_Buscar_MantUsuario  @ID='', @Orden='" & _BOrden & "', @Forma='" & _BForma & "', @Buscar='" & _BBuscarTXT & "'", _Conn)
+            dsDatasetMantActeco.Clear()
             SqlAdapter.Fill(dsDatasetMantActeco)
 
             If dsDatasetMantActeco.Tables(0).Rows.Count > 0 Then
@@ -242,6 +244,7 @@ Public Class MantUsuario
 
     End Sub
     Public Sub Eliminar()
+        _Error = ""
         If _ID = "" Then
             _Error = "Debe ingresar ID Usuario."
         Else

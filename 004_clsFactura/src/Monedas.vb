@@ -204,10 +204,11 @@ Public Class Monedas
 
         ''' <summary>
         ''' Lists currencies using IdMoneda and the Orden, Forma and BuscarTXT fields. Unlike
-        ''' Buscar, it does not clear msgError first and does not require a code.
+        ''' Buscar, it does not require a code.
         ''' </summary>
         Public Sub BuscarMasivo()
 
+            _Error = ""
             Try
                 Dim objConec As New Conection.Conexion
                 Dim daMoneda As OleDb.OleDbDataAdapter

@@ -771,6 +771,7 @@ Public Class NotaCreditoProveedor
 
 
     Public Sub Eliminar()
+        _Error = ""
         Try
             '**************************************************************
             ' Establecemos la conección y eliminamos el documento, 

@@ -235,6 +235,7 @@ Public Class ProBoletaManual
             ' text. No fields are copied back; the rows stay in dsBoletaManual for the caller
             ' to list.
             Dim da As New OleDbDataAdapter("Fact_Buscar_BoletaManual @IDFechaEmision='" & _IDFechaEmision & "', @TipoDocto='" & _TipoDocto & "', @Orden='" & Replace(_BOrden, "'", "''") & "', @Forma='" & Replace(_BForma, "'", "''") & "', @Buscar='" & Replace(_BBuscarTXT, "'", "''") & "'", _Conn)
+            dsBoletaManual.Clear()
             da.Fill(dsBoletaManual)
 
             If dsBoletaManual.Tables(0).Rows.Count > 0 Then

@@ -497,7 +497,7 @@ Public Class ProCancelacionClte
 
         ' Only an applied total above the payment is rejected; a smaller total passes. Example:
         ' payment 100000 and applied 120000 gives a difference shown as $-20000.
-        If CDbl(Replace(_MontoPago, ",", "")) < TotalAbono Then
+        If _MontoPago < TotalAbono Then
             Dim MontoDiff As Double = _MontoPago - TotalAbono
             _Error &= "- El Total del Abono ingresado no corresponde con el Monto de Pago registrado. Se encuentra una diferencia de $" & Format(MontoDiff, "###0") & ".-" & vbCrLf
         End If

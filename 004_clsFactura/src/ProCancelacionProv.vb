@@ -334,8 +334,7 @@ Public Class ProCancelacionProv
                     dr("DESC_DOCTO") = odr("DESC_DOCTO")
                     dr("NRO_DOCTO") = odr("NRO_DOCTO")
                     dr("DTEP_Fecha_dte") = odr("DTEP_Fecha_dte")
-                    ' Stores the RUT as "number-DV"; Armar_XML_CancelacionCliente depends on this
-                    ' format.
+                    ' Stores the RUT as "number-DV".
                     dr("CLTE_RUT") = odr("CLTE_RUT") & "-" & odr("CLTE_DV")
                     dr("DESC_CLTE") = odr("DESC_CLTE")
                     dr("MONTO_DOCTO") = odr("MONTO_DOCTO")
@@ -558,10 +557,10 @@ Public Class ProCancelacionProv
             eTemp.Attributes.Append(Agregar_Atributo("XML_TIPO_DOCTO", Docto_Row(1)))
             eTemp.Attributes.Append(Agregar_Atributo("XML_NRO_DOCTO", Docto_Row(3)))
             eTemp.Attributes.Append(Agregar_Atributo("XML_DTEP_Fecha_dte", Docto_Row(4)))
-            ' Drops only the final character of "RUT-DV" as built in Buscar, so "12345678-9" is
-            ' sent as "12345678-". An empty value makes Mid receive length -1 and throw, which
-            ' Grabar reports through _Error.
-            eTemp.Attributes.Append(Agregar_Atributo("XML_CLTE_RUT", Mid(Docto_Row(5), 1, Len(Docto_Row(5)) - 1)))
+            ' Drops the hyphen and the final character of "RUT-DV" as built in Buscar, so
+            ' "12345678-9" is sent as "12345678". An empty value makes Mid receive length -1 and
+            ' throw, which Grabar reports through _Error.
+            eTemp.Attributes.Append(Agregar_Atributo("XML_CLTE_RUT", Mid(Replace(Docto_Row(5), "-", ""), 1, Len(Replace(Docto_Row(5), "-", "")) - 1)))
             eTemp.Attributes.Append(Agregar_Atributo("XML_MONTO_DOCTO", Replace(Docto_Row(7), ",", ".")))
             eTemp.Attributes.Append(Agregar_Atributo("XML_MONTO_ABONO", Replace(Docto_Row(8), ",", ".")))
             sNroLinea += 1

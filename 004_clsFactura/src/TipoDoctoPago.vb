@@ -174,10 +174,11 @@ Public Class TipoDoctoPago
 
     ''' <summary>
     ''' Lists payment document types ordered by Orden and Forma and filtered by BuscarTXT. The
-    ''' DataSet is not cleared here, and neither is _Error, so msgError may still show an
-    ''' earlier message.
+    ''' DataSet and _Error are cleared first.
     ''' </summary>
     Public Sub BuscarMasivo()
+        dsTipoDoctoPago.Clear()
+        _Error = ""
 
 
         Try
@@ -276,8 +277,9 @@ Public Class TipoDoctoPago
     'funcion para eliminar datos
     Public Sub Eliminar()
 
-        ' A code of 0 counts as not entered. _Error is not cleared on entry, so after a
-        ' successful delete msgError may still hold an earlier message.
+        ' A code of 0 counts as not entered. _Error is cleared on entry, so after a
+        ' successful delete msgError is "".
+        _Error = ""
         If _Codigo = 0 Then
             _Error = "Debe ingresar código de Tipo Docto Pago(campo numerico de digitos enteros)."
             Exit Sub

@@ -216,10 +216,12 @@ Public Class TipoImpuesto
 #Region "Buscar Masivo"
 
     ''' <summary>
-    ''' Lists tax types ordered by Orden and Forma and filtered by BuscarTXT. Neither the
-    ''' DataSet nor _Error is cleared here.
+    ''' Lists tax types ordered by Orden and Forma and filtered by BuscarTXT. The DataSet and
+    ''' _Error are cleared first.
     ''' </summary>
     Public Sub BuscarMasivo()
+        dsTipImpusto.Clear()
+        _Error = ""
 
 
         Try

@@ -258,6 +258,7 @@ Public Class TipoTraslado
     End Sub
 
     Sub Eliminar()
+        _Error = ""
         If _IDTipoTraslado = "" Then
             _Error = "Debe ingresar el Código del TipoTraslado."
         Else

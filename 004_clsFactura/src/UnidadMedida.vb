@@ -172,6 +172,7 @@ Public Class Transportista
             dsTrans.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
     End Sub
     Sub Grabar()

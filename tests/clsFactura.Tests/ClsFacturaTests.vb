@@ -140,4 +140,31 @@ Public Class ClsFacturaTests
             Threading.Thread.CurrentThread.CurrentCulture = cultura
         End Try
     End Sub
+
+    ''' <summary>
+    ''' A quantity of 10000 or more fills the 7-character column: the line prints unpadded.
+    ''' </summary>
+    <Fact>
+    Public Sub POS_TM_U220_PrintsAQuantityOfTenThousand()
+        Dim archivo As String = Configuration.ConfigurationManager.AppSettings("ArchivoImpresoraPOS")
+        File.Delete(archivo)
+        Dim pos As New clsFactura.POS_TM_U220
+        pos.NroPedido = 124
+        pos.AgregarDetalle(12000D, "KG", "Azucar", "")
+        pos.Imprimir_POS()
+
+        Assert.Contains(vbLf & "12000.00 KG Azucar" & vbLf, File.ReadAllText(archivo))
+    End Sub
+
+    ''' <summary>
+    ''' A carrier with no RUT is refused with a message, on delete and on save.
+    ''' </summary>
+    <Fact>
+    Public Sub Transportista_RefusesAMissingRutWithAMessage()
+        Dim trans As New clsFactura.Transportista
+        trans.Eliminar()
+        Assert.Equal("Debe Ingresar el R.U.T. del Transportista", trans.msgError)
+        trans.Grabar()
+        Assert.StartsWith("- Debe ingresar el Rut del Transportista.", trans.msgError)
+    End Sub
 End Class

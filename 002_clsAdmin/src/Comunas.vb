@@ -219,11 +219,11 @@ Public Class Comunas
 
     End Sub
     ''' <summary>
-    ''' Runs the list search with the current region, province, text, order and form. _Error is not
-    ''' reset here, so a message from an earlier call stays. _Existe tells whether any row came
-    ''' back.
+    ''' Runs the list search with the current region, province, text, order and form. _Error and
+    ''' dsDataSet are reset first. _Existe tells whether any row came back.
     ''' </summary>
     Public Sub BuscarMasivo()
+        _Error = ""
 
         Dim cnx As Conection.Conexion
         Dim da As System.Data.OleDb.OleDbDataAdapter
@@ -236,6 +236,7 @@ Public Class Comunas
             ' Single quotes are doubled so the text stays inside its literal, e.g. ab'c becomes
             ' ab''c.
             da = New OleDb.OleDbDataAdapter("admi_Buscar_Comunas @IdRegion=" & _IDRegion & ", @idProvincia=" & _IDProvincia & ", @idComuna=0, @Buscar='" & Replace(_BBuscarTXT, "'", "''") & "', @Orden='" & Replace(_BOrden, "'", "''") & "', @Forma='" & Replace(_BForma, "'", "''") & "'", _Conn)
+            dsDataSet.Clear()
             da.Fill(dsDataSet)
 
             If dsDataSet.Tables(0).Rows.Count > 0 Then
@@ -320,8 +321,8 @@ Public Class Comunas
                     Catch ex As Exception
                         _Error = "Existen problemas al actualizar BD. Contáctese con el Administrador del Sistema." & vbNewLine & ex.Message
                     Finally
-                        cmd.Dispose()
                         cnx.CerrarConexion(cmd.Connection)
+                        cmd.Dispose()
                     End Try
                 Else
                     _Error = cnx.getError
@@ -383,13 +384,15 @@ Public Class Comunas
                     If cmd.Parameters("@STR_ERROR").Value <> "OK" Then
                         _Error = cmd.Parameters("@STR_ERROR").Value
                     End If
+                Else
+                    _Error = cnx.getError
                 End If
 
             Catch ex As Exception
                 _Error = "Existen problemas al actualizar BD. Contáctese con el Administrador del Sistema." & vbNewLine & ex.Message
             Finally
-                cmd.Dispose()
                 cnx.CerrarConexion(cmd.Connection)
+                cmd.Dispose()
             End Try
         End If
 

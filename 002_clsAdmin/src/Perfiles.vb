@@ -191,6 +191,7 @@ Public Class Perfiles
     '  PROCEDIMIENTO QUE BUSCA EL CONJUNTO DE PERFILES QUE SE INDICAN
     '****************************************************************************************************
     Public Sub BuscarMasivo()
+        _Error = ""
         Dim cn As New Conection.Conexion
         Try
             cn.Str_Conexion = _strConexion
@@ -206,6 +207,7 @@ Public Class Perfiles
             da.SelectCommand.Parameters.AddWithValue("@Forma", If(_BForma, ""))
             da.SelectCommand.Parameters.AddWithValue("@Buscar", If(_BBuscarTXT, ""))
             da.SelectCommand.Parameters.AddWithValue("@Vigencia", If(_BVigencia, ""))
+            dsPerfil.Clear()
             da.Fill(dsPerfil)
             ' Existe here only means that at least one row matched the criteria.
             If dsPerfil.Tables(0).Rows.Count > 0 Then    ' si existe el conjunto buscado 
@@ -272,10 +274,9 @@ Public Class Perfiles
                     Catch ex As Exception
                         _Error = "Existen problemas al actualizar BD. Contáctese con el Administrador del Sistema." & vbCrLf & ex.Message
                     Finally
-                        ' Disposing the command leaves cm.Connection assigned, so it can still be
-                        ' handed to CerrarConexion.
-                        cm.Dispose()
+                        ' The connection is closed before Dispose, which clears cm.Connection.
                         cn.CerrarConexion(cm.Connection)
+                        cm.Dispose()
                     End Try
                 Else   ' no es exitosa la conexico a la BD
                     _Error = cn.getError
@@ -311,12 +312,14 @@ Public Class Perfiles
                     If cm.Parameters("@STR_ERROR").Value <> "OK" Then
                         _Error = cm.Parameters("@STR_ERROR").Value
                     End If
+                Else
+                    _Error = cn.getError
                 End If
             Catch ex As Exception
                 _Error = "Existen problemas al actualizar BD. Contáctese con el Administrador del Sistema." & vbCrLf & ex.Message
             Finally
-                cm.Dispose()
                 cn.CerrarConexion(cm.Connection)
+                cm.Dispose()
             End Try
         End If
     End Sub

@@ -204,6 +204,7 @@ Public Class Provincias
     '  PROCEDIMIENTO QUE BUSCA EL CONJUNTER DE Provincias QUE SE INDICAN
     '****************************************************************************************************
     Public Sub BuscarMasivo()
+        _Error = ""
         Try
             Dim cn As New Conection.Conexion
             cn.Str_Conexion = _strConexion
@@ -220,6 +221,7 @@ Public Class Provincias
             ' _Capital also acts as a filter, so a capital left over from Buscar narrows the list.
             ' The ComboBox fillers reset it to "" for that reason.
             da.SelectCommand.Parameters.AddWithValue("@Capital", If(_Capital, ""))
+            dsDataSet.Clear()
             da.Fill(dsDataSet)
             ' Existe here only means that at least one row matched.
             If dsDataSet.Tables(0).Rows.Count > 0 Then    ' si existe el conjunto buscado 
@@ -290,10 +292,9 @@ Public Class Provincias
                     Catch ex As Exception
                         _Error = "Existen problemas al actualizar BD. Contáctese con el Administrador del Sistema." & vbCrLf & ex.Message
                     Finally
-                        ' Disposing the command leaves cm.Connection assigned, so it can still be
-                        ' handed to CerrarConexion.
-                        cm.Dispose()
+                        ' The connection is closed before Dispose, which clears cm.Connection.
                         cn.CerrarConexion(cm.Connection)
+                        cm.Dispose()
                     End Try
                 Else   ' no es exitosa la conexico a la BD
                     _Error = cn.getError
@@ -307,6 +308,7 @@ Public Class Provincias
     '  PROCEDIMIENTO QUE ELIMINA UNA PROVINCIA DEL MANTENEDOR DE Provincias
     '*****************************************************************************************************
     Public Sub Eliminar()
+        _Error = ""
         If _IDRegion = 0 OrElse _IDProvincia = 0 Then   ' SI no ha sido seleccionada una Provincia
             _Error = "Debe ingresar código de la Provincia (campo numerico de dos digitos enteros)."
         Else
@@ -329,12 +331,14 @@ Public Class Provincias
                     If cm.Parameters("@STR_ERROR").Value <> "OK" Then
                         _Error = cm.Parameters("@STR_ERROR").Value
                     End If
+                Else
+                    _Error = cn.getError
                 End If
             Catch ex As Exception
                 _Error = "Existen problemas al actualizar BD. Contáctese con el Administrador del Sistema." & vbCrLf & ex.Message
             Finally
-                cm.Dispose()
                 cn.CerrarConexion(cm.Connection)
+                cm.Dispose()
             End Try
         End If
     End Sub
@@ -473,6 +477,7 @@ Public Class Provincias
             End If
         Catch ex As Exception
             _Error = "Error al llenar ComboBox." & vbCrLf & ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
     End Sub
     '*****************************************************************************************************

@@ -26,9 +26,8 @@ Public Class Paises
     Private _Conn As OleDb.OleDbConnection = Nothing
 
     ''' <summary>
-    ''' Fill appends to the existing table, and Dispose does not empty it. Repeated BuscarMasivo calls
-    ''' on one instance therefore pile up rows unless it is cleared first.
-    ''' Buscar, Llenar_cboPais and Llenar_cboPaisWForms clear it for that reason.
+    ''' Fill appends to the existing table, and Dispose does not empty it, so Buscar and
+    ''' BuscarMasivo clear it before each search.
     ''' </summary>
     Public dsDataset As New DataSet
 #End Region
@@ -155,11 +154,13 @@ Public Class Paises
         Dim daPais As OleDb.OleDbDataAdapter
         Dim _cnx As Conection.Conexion = Nothing
 
+        _Error = ""
         Try
             _cnx = New Conection.Conexion
             _cnx.Str_Conexion = _strConexion
             _Conn = _cnx.AbrirConexion
             daPais = New OleDb.OleDbDataAdapter("admi_Buscar_Paises  @IdPais='', @Orden='" & Replace(_BOrden, "'", "''") & "', @Forma='" & Replace(_BForma, "'", "''") & "', @Buscar='" & Replace(_BBuscarTXT, "'", "''") & "'", _Conn)
+            dsDataset.Clear()
             daPais.Fill(dsDataset)
 
             If dsDataset.Tables(0).Rows.Count > 0 Then
@@ -260,6 +261,7 @@ Public Class Paises
     End Sub
 
     Public Sub Eliminar()
+        _Error = ""
         If _IDPais = "" Then
             _Error = "Debe ingresar código del País."
             Exit Sub

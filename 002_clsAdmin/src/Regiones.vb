@@ -185,6 +185,7 @@ Public Class Regiones
             da.SelectCommand.Parameters.Add("@Buscar", OleDbType.VarChar).Value = If(_BBuscarTXT, "")
             da.SelectCommand.Parameters.Add("@Nombre", OleDbType.VarChar).Value = If(_Nombre, "")
             da.SelectCommand.Parameters.Add("@Capital", OleDbType.VarChar).Value = If(_Capital, "")
+            dsDataSet.Clear()
             da.Fill(dsDataSet)
             If dsDataSet.Tables(0).Rows.Count > 0 Then
                 _Existe = True

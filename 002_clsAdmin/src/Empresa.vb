@@ -496,11 +496,13 @@ Public Class Empresa
     End Sub
 
     Public Sub BuscarMasivo()
+        _Error = ""
         Try
             Dim Conex As New Conection.Conexion
             Conex.Str_Conexion = _strConexion
             _Conn = Conex.AbrirConexion
             Dim Da As New System.Data.OleDb.OleDbDataAdapter("admi_Buscar_Empresa  @IdEmpresa='', @Orden='" & Replace(_BOrden, "'", "''") & "', @Forma='" & Replace(_BForma, "'", "''") & "', @Buscar='" & Replace(_BBuscarTXT, "'", "''") & "'", _Conn)
+            dsDataset.Clear()
             Da.Fill(dsDataset)
             If dsDataset.Tables(0).Rows.Count > 0 Then
                 _Existe = True
@@ -840,6 +842,7 @@ Public Class Empresa
             Da.Dispose()
         Catch ex As Exception
             _Error = "Error al llenar ComboBox." & vbCrLf & ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
 
         End Try
     End Sub
@@ -925,6 +928,7 @@ Public Class Empresa
         _Conn = Conex.AbrirConexion
         Dim Da As New System.Data.OleDb.OleDbDataAdapter("admi_Buscar_Empresa_Usuario_Cbo_V2 @IdUsuario='" & Replace(Usuario, "'", "''") & "', @Vigencia='" & Replace(Vigencia, "'", "''") & "', @IDSistema='" & Replace(Sistema, "'", "''") & "'", _Conn)
         Try
+            dsDataset.Clear()
             Da.Fill(dsDataset)
             If dsDataset.Tables(0).Rows.Count > 0 Then
                 _Existe = True

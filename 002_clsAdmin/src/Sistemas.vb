@@ -254,6 +254,7 @@ Public Class Sistemas
         End If
     End Sub
     Public Sub BuscarMasivo()
+        _Error = ""
         Try
             Dim objConection As New Conection.Conexion
             objConection.Str_Conexion = _strConexion
@@ -362,6 +363,7 @@ Public Class Sistemas
     End Function
 
     Public Sub Eliminar()
+        _Error = ""
         Try
             ' An empty code is reported through _Error with the same prefix as database failures.
             ' It does not reach the database.
@@ -485,6 +487,7 @@ Public Class Sistemas
             End If
         Catch ex As Exception
             _Error = "Error al llenar ComboBox." & vbCrLf & ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
     End Sub
     Public Sub Llenar_cboSistemaWForms_MasUno(ByRef cbo As ComboBox, ByRef ds As DataSet, ByVal Codigo As String, ByVal Descripcion As String)
@@ -510,6 +513,7 @@ Public Class Sistemas
             End If
         Catch ex As Exception
             _Error = "Error al llenar ComboBox." & vbCrLf & ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
     End Sub
     Public Sub Llenar_cboSistemas(ByVal cbo As DropDownList)

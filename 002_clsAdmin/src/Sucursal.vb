@@ -92,6 +92,7 @@ Public Class Sucursal
         End Set
     End Property
     Public Sub BuscarMasivo()
+        _Error = ""
         Try
             Dim conexion As New Conection.Conexion
             conexion.Str_Conexion = _strConexion
@@ -110,6 +111,7 @@ Public Class Sucursal
             ComandoSQL.SelectCommand.Parameters.AddWithValue("@Orden", If(_BOrden, ""))
             ComandoSQL.SelectCommand.Parameters.AddWithValue("@Forma", If(_BForma, ""))
             ComandoSQL.SelectCommand.Parameters.AddWithValue("@Buscar", If(_BBuscarTXT, ""))
+            Me.dsSucursal.Clear()
             ComandoSQL.Fill(Me.dsSucursal)
             ' Tables(0) throws if Fill produced no table. That lands in the Catch, which sets
             ' Existe to False.
@@ -131,6 +133,7 @@ Public Class Sucursal
         End Try
     End Sub
     Public Sub BuscarMasivo_V2()
+        _Error = ""
         Try
             Dim conexion As New Conection.Conexion
             conexion.Str_Conexion =  _strConexion
@@ -146,6 +149,7 @@ Public Class Sucursal
             ComandoSQL.SelectCommand.Parameters.AddWithValue("@Orden", If(_BOrden, ""))
             ComandoSQL.SelectCommand.Parameters.AddWithValue("@Forma", If(_BForma, ""))
             ComandoSQL.SelectCommand.Parameters.AddWithValue("@Buscar", If(_BBuscarTXT, ""))
+            Me.dsSucursal.Clear()
             ComandoSQL.Fill(Me.dsSucursal)
             If Me.dsSucursal.Tables(0).Rows.Count > 0 Then
                 _Existe = True
@@ -157,6 +161,8 @@ Public Class Sucursal
             Me.dsSucursal.Dispose()
         Catch ex As Exception
             If _Conn IsNot Nothing Then _Conn.Close()
+            _Existe = False
+            Me.dsSucursal.Clear()
             _Error = ex.Message
         End Try
     End Sub

@@ -303,6 +303,7 @@ Public Class USuarios
         '**** Parámetros: Las propiedades de búsqueda ya seteadas
         '**** Retorno   : Mensaje de Error en la Propiedad _Error
 
+        _Error = ""
         Try
             Dim objConexion As New Conection.Conexion
             objConexion.Str_Conexion = _strConexion
@@ -326,6 +327,7 @@ Public Class USuarios
 
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
     End Sub
 
@@ -466,6 +468,7 @@ Public Class USuarios
         '**** Parámetros: La propiedad _Codigo ya seteada
         '**** Retorno   : Mensaje de Error en la Propiedad _Error
 
+        _Error = ""
         Try
             If _Codigo = "" Then
                 Throw New Exception("Debe ingresar código del Usuario.")
@@ -499,6 +502,7 @@ Public Class USuarios
             dataAdapter.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
     End Sub
 

@@ -144,12 +144,14 @@ Public Class MantIndicador
     ''' </summary>
     Public Sub BuscarMasivo()
 
+        _Error = ""
         Dim appConn As New Conexion
         Try
             appConn.Str_Conexion = _strConexion
 
             _Conn = appConn.AbrirConexion
             Dim Adp As New OleDbDataAdapter("admi_Buscar_Indicadores  @fecha='" & Replace(_Fecha, "'", "''") & "'", _Conn)
+            dsManIndicador.Clear()
             Adp.Fill(dsManIndicador)
 
             If dsManIndicador.Tables(0).Rows.Count > 0 Then
@@ -256,6 +258,7 @@ Public Class MantIndicador
     End Sub
 
     Public Sub Eliminar()
+        _Error = ""
         If _Fecha = "" Then
             _Error = "Debe ingresar código del Perfil (campo numerico de dos digitos enteros)."
         Else
@@ -279,6 +282,8 @@ Public Class MantIndicador
                     If Cmd.Parameters("@STR_ERROR").Value <> "OK" Then
                         _Error = Cmd.Parameters("@STR_ERROR").Value
                     End If
+                Else
+                    _Error = appConn.getError
                 End If
             Catch ex As Exception
                 _Error = "Existen problemas al actualizar BD. Contáctese con el Administrador del Sistema." & vbCrLf & ex.Message

@@ -17,7 +17,7 @@ Public Class OpcUser
     Private _opcOtro03 As String
 
     ''' <summary>
-    ''' Only Grabar resets this. Acciones_Opcion, Buscar_Opciones_Usuario and Eliminar leave an
+    ''' Only Grabar and Eliminar reset this. Acciones_Opcion and Buscar_Opciones_Usuario leave an
     ''' earlier message in place.
     ''' </summary>
     Private _Error As String = Nothing
@@ -179,8 +179,7 @@ Public Class OpcUser
 #Region "Distintos Metodos"
     ''' <summary>
     ''' Loads the eight flags for one user, system and program from the first returned row. With no
-    ''' row, every flag becomes "N", so everything is denied. On an exception, the flags keep their
-    ''' previous values.
+    ''' row, or on an exception, every flag becomes "N", so everything is denied.
     ''' </summary>
     Public Sub Acciones_Opcion(ByVal Usuario As String, ByVal Sistema As String, ByVal Programa As String)
         Dim _cnx As New Conection.Conexion
@@ -196,8 +195,8 @@ Public Class OpcUser
             dsOpcUsuario.Clear()
             daUser.Fill(dsOpcUsuario)
             If dsOpcUsuario.Tables(0).Rows.Count > 0 Then
-                ' Each column value is converted to String. A DBNull column throws, which leaves
-                ' the earlier flags already replaced and the message in msgError.
+                ' Each column value is converted to String. A DBNull column throws, which denies
+                ' every action and leaves the message in msgError.
                 Me._opcGrabar = dsOpcUsuario.Tables(0).Rows(0).Item("Grabar")
                 Me._opcEliminar = dsOpcUsuario.Tables(0).Rows(0).Item("Eliminar")
                 Me._opcBuscar = dsOpcUsuario.Tables(0).Rows(0).Item("Buscar")
@@ -217,6 +216,14 @@ Public Class OpcUser
                 Me._opcOtro03 = "N"
             End If
         Catch ex As Exception
+            Me._opcGrabar = "N"
+            Me._opcEliminar = "N"
+            Me._opcBuscar = "N"
+            Me._opcImprimir = "N"
+            Me._opcCancelar = "N"
+            Me._opcOtro01 = "N"
+            Me._opcOtro02 = "N"
+            Me._opcOtro03 = "N"
             _Error = ex.Message
         Finally
             daUser.Dispose()
@@ -332,6 +339,7 @@ Public Class OpcUser
     ''' Keyed only by user and system, with no option id.
     ''' </summary>
     Public Sub Eliminar(ByVal idUsuario As String, ByVal idSistema As String)
+        _Error = ""
         Try
             Dim ope_DelUsuaro As New Conection.Conexion
 

@@ -359,6 +359,7 @@ Public Class OpcPerfil
 
     Public Sub Eliminar(ByVal idPerfil As Integer, ByVal idSistema As String)
 
+        _Error = ""
         Try
             Dim appConn As New Conexion
 

@@ -118,7 +118,7 @@ Public Class ClsMantenedorIndicadores
 
             If dsIndicadores.Tables(0).Rows.Count > 0 Then
                 ' Each column must hold text. A DBNull cannot convert to String and lands in the
-                ' Catch, which leaves the remaining flags as they were.
+                ' Catch, which denies every action.
                 _opcGrabar = dsIndicadores.Tables(0).Rows(0)("Grabar")
                 _opcEliminar = dsIndicadores.Tables(0).Rows(0)("Eliminar")
                 _opcBuscar = dsIndicadores.Tables(0).Rows(0)("Buscar")
@@ -131,6 +131,10 @@ Public Class ClsMantenedorIndicadores
             End If
 
         Catch ex As Exception
+            _opcGrabar = "N"
+            _opcEliminar = "N"
+            _opcBuscar = "N"
+            _opcCancelar = "N"
             _Error = ex.Message
         Finally
             adapter.Dispose()

@@ -13,4 +13,11 @@ Public Class clsAdminTests
         Assert.Equal("Debe ingresar código del País.", p.msgError)
         Assert.False(p.Existe)
     End Sub
+
+    <Fact>
+    Public Sub MantIndicador_EliminarWithoutDateSetsMsgError()
+        Dim m As New clsAdmin.MantIndicador With {.strConexion = "Provider=SQLOLEDB;Data Source=127.0.0.1", .fecha = ""}
+        m.Eliminar()
+        Assert.Equal("Debe ingresar código del Perfil (campo numerico de dos digitos enteros).", m.msgError)
+    End Sub
 End Class

@@ -20,4 +20,11 @@ Public Class clsAdminTests
         m.Eliminar()
         Assert.Equal("Debe ingresar código del Perfil (campo numerico de dos digitos enteros).", m.msgError)
     End Sub
+
+    <Fact>
+    Public Sub Provincias_EliminarWithRegionButNoProvinceSendsNothing()
+        Dim p As New clsAdmin.Provincias With {.strConexion = "Provider=SQLOLEDB;Data Source=127.0.0.1", .IDRegion = 13}
+        p.Eliminar()
+        Assert.Equal("Debe ingresar código de la Provincia (campo numerico de dos digitos enteros).", p.msgError)
+    End Sub
 End Class

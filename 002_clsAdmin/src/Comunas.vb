@@ -413,7 +413,6 @@ Public Class Comunas
 
             _IDRegion = Region
             _IDProvincia = Provincia
-            dsDataSet.Clear()
             BuscarMasivo()
 
             ' If the search left no table, Tables(0) throws and the Catch replaces _Error.
@@ -432,7 +431,7 @@ Public Class Comunas
 
     End Sub
     ''' <summary>
-    ''' The box items and dsDataSet are cleared before the search, so repeated calls do not add
+    ''' The box items are cleared and BuscarMasivo clears dsDataSet, so repeated calls do not add
     ''' rows again.
     ''' </summary>
     Public Sub Llenar_cboComunaWinForms(ByRef cbo As Windows.Forms.ComboBox, _
@@ -446,7 +445,6 @@ Public Class Comunas
             _IDRegion = Region
             _IDProvincia = Provincia
             cbo.Items.Clear()
-            dsDataSet.Clear()
             BuscarMasivo()
             If dsDataSet.Tables(0).Rows.Count > 0 Then
                 For i As Integer = 0 To dsDataSet.Tables(0).Rows.Count - 1

@@ -308,7 +308,6 @@ Public Class Paises
             _BForma = "A"
             _BBuscarTXT = ""
 
-            dsDataset.Clear()
             BuscarMasivo()
             cbo.DataSource = dsDataset.Tables(0)
             cbo.DataTextField = "PAIS_DESCRIPCION"

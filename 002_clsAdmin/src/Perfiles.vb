@@ -360,7 +360,6 @@ Public Class Perfiles
             _BOrden = "A"
             _BForma = "A"
             _BBuscarTXT = ""
-            dsPerfil.Clear()
             Me.BuscarMasivo()
             cbo.DataSource = dsPerfil.Tables(0)
             cbo.DataTextField = "PERF_DESCRIPCION"

@@ -356,9 +356,8 @@ Public Class Provincias
             _Nombre = ""
             _Capital = ""
             _IDRegion = Region
-            dsDataSet.Clear()
             Me.BuscarMasivo()
-            ' dsDataSet is cleared first, so rows from an earlier search of this object are
+            ' BuscarMasivo clears dsDataSet first, so rows from an earlier search of this object are
             ' not bound.
             cbo.DataSource = dsDataSet.Tables(0)
             cbo.DataTextField = "PROV_DESCRIPCION"

@@ -319,7 +319,6 @@ Public Class Regiones
             _BBuscarTXT = ""
             _Nombre = ""
             _Capital = ""
-            dsDataSet.Clear()
             BuscarMasivo()
             cbo.DataSource = Me.dsDataSet.Tables(0)
             cbo.DataTextField = "REGI_DESCRIPCION"

@@ -176,9 +176,8 @@ Public Class Sucursal
             ' The company stays in IDEmpresa for later calls. The WinForms fill methods take no
             ' company argument and rely on it being set already.
             Me._IDEmpresa = Empresa
-            ' dsSucursal is cleared first, so rows from an earlier search on this instance are
-            ' not bound again along with the new ones.
-            Me.dsSucursal.Clear()
+            ' Buscarmasivo clears dsSucursal first, so rows from an earlier search on this instance
+            ' are not bound again along with the new ones.
             Buscarmasivo()
 
             cbo.DataSource = Me.dsSucursal.Tables(0)

@@ -142,7 +142,7 @@ Public Class Paises
         Catch ex As Exception
             _Error = ex.Message
         Finally
-            If _cnx IsNot Nothing AndAlso _Conn IsNot Nothing Then _cnx.CerrarConexion(_Conn)
+            If _cnx IsNot Nothing Then _cnx.CerrarConexion(_Conn)
         End Try
     End Sub
 
@@ -175,7 +175,7 @@ Public Class Paises
         Catch ex As Exception
             _Error = ex.Message
         Finally
-            If _cnx IsNot Nothing AndAlso _Conn IsNot Nothing Then _cnx.CerrarConexion(_Conn)
+            If _cnx IsNot Nothing Then _cnx.CerrarConexion(_Conn)
         End Try
     End Sub
 #End Region
@@ -403,7 +403,7 @@ Public Class Paises
         Catch ex As Exception
             _Error = "Error al llenar ComboBox." & vbCrLf & ex.Message
         Finally
-            If _cnx IsNot Nothing AndAlso _Conn IsNot Nothing Then _cnx.CerrarConexion(_Conn)
+            If _cnx IsNot Nothing Then _cnx.CerrarConexion(_Conn)
         End Try
     End Sub
 #End Region

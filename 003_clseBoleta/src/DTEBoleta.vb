@@ -1077,7 +1077,7 @@ Public Class DTEBoleta
             _dsCAF.Dispose()
         Catch ex As Exception
             Folio = 0
-            If _Conn IsNot Nothing AndAlso _Conn.State <> ConnectionState.Closed Then Conex.CerrarConexion(_Conn)
+            Conex.CerrarConexion(_Conn)
             msgString = ex.Message()
             If InStr(msgString, "DTEBoleta") > 0 Then
                 msgString = msgString.Replace("DTEBoleta", "DTEBoleta.Buscar_Folio")
@@ -1118,7 +1118,7 @@ Public Class DTEBoleta
             _dsBoleta.Dispose()
         Catch ex As Exception
             Folio = 0
-            If _Conn IsNot Nothing AndAlso _Conn.State <> ConnectionState.Closed Then Conex.CerrarConexion(_Conn)
+            Conex.CerrarConexion(_Conn)
             msgString = ex.Message()
             If InStr(msgString, "DTEBoleta") > 0 Then
                 msgString = msgString.Replace("DTEBoleta", "DTEBoleta.Existe_Boleta")
@@ -1159,7 +1159,7 @@ Public Class DTEBoleta
             dsTemporal.Dispose()
         Catch ex As Exception
             msgString = ex.Message()
-            If _Conn IsNot Nothing AndAlso _Conn.State <> ConnectionState.Closed Then Conex.CerrarConexion(_Conn)
+            Conex.CerrarConexion(_Conn)
 
             If InStr(msgString, "DTEBoleta") > 0 Then
                 ' The failure message carries the whole XML that was being saved.

@@ -1121,9 +1121,7 @@ Public Class DTEBoletaMovil
             _dsCAF.Dispose()
 
         Catch ex As Exception
-            If _Conn IsNot Nothing AndAlso _Conn.State <> ConnectionState.Closed Then
-                conex.CerrarConexion(_Conn)
-            End If
+            conex.CerrarConexion(_Conn)
             Folio = 0
             Dim _Err As String = ex.Message
             If InStr(_Err, "DTEBoleta") > 0 Then

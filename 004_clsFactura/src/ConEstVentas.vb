@@ -731,7 +731,7 @@ Public Class ConEstVentas
                     ' An exception replaces any message gathered earlier in this call.
                     _Error = exception.Message
                 Finally
-                    If conexion IsNot Nothing AndAlso _Conn IsNot Nothing Then conexion.CerrarConexion(_Conn)
+                    If conexion IsNot Nothing Then conexion.CerrarConexion(_Conn)
                 End Try
             End If
         End If
@@ -802,7 +802,7 @@ Public Class ConEstVentas
             Catch exception As System.Exception
                 _Error = exception.Message
             Finally
-                If conexion IsNot Nothing AndAlso _Conn IsNot Nothing Then conexion.CerrarConexion(_Conn)
+                If conexion IsNot Nothing Then conexion.CerrarConexion(_Conn)
             End Try
         End If
     End Sub

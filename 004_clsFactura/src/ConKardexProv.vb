@@ -280,7 +280,7 @@ Public Class ConKardexProv
             Me.dsKardexProv.Dispose()
         Catch ex As Exception
             _Error = ex.Message
-            If SistemaDAO IsNot Nothing AndAlso _Conn IsNot Nothing AndAlso _Conn.State <> ConnectionState.Closed Then SistemaDAO.CerrarConexion(_Conn)
+            If SistemaDAO IsNot Nothing Then SistemaDAO.CerrarConexion(_Conn)
             If MasivoDAO IsNot Nothing Then MasivoDAO.Dispose()
         End Try
     End Sub

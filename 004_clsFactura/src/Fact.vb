@@ -227,7 +227,7 @@ Public Class ListaPrecio
         Catch ex As Exception
             _Error = ex.Message
         Finally
-            If _Conn IsNot Nothing Then cone.CerrarConexion(_Conn)
+            cone.CerrarConexion(_Conn)
         End Try
 
     End Sub
@@ -253,7 +253,7 @@ Public Class ListaPrecio
         Catch ex As Exception
             _Error = ex.Message
         Finally
-            If _Conn IsNot Nothing Then cone.CerrarConexion(_Conn)
+            cone.CerrarConexion(_Conn)
         End Try
 
     End Sub
@@ -699,7 +699,7 @@ Public Class Login
         Catch ex As Exception
             _Error = ex.Message
         Finally
-            If _Conn IsNot Nothing Then cone.CerrarConexion(_Conn)
+            cone.CerrarConexion(_Conn)
         End Try
     End Sub
 

@@ -93,7 +93,7 @@ Public Class FACTOR_COMBUSTIBLE
                 ' Both catch blocks rethrow only the message, so the original stack trace is lost.
                 Throw New Exception(ex.Message)
             Finally
-                If cnn IsNot Nothing AndAlso _Conn IsNot Nothing Then cnn.CerrarConexion(_Conn)
+                If cnn IsNot Nothing Then cnn.CerrarConexion(_Conn)
                 If dsA IsNot Nothing Then dsA.Dispose()
             End Try
 

@@ -356,7 +356,7 @@ Public Class ProCancelacionProv
             dsProCancelacionProv.Dispose()
         Catch ex As Exception
             _Error = ex.Message
-            If conn IsNot Nothing AndAlso _Conn IsNot Nothing Then conn.CerrarConexion(_Conn)
+            If conn IsNot Nothing Then conn.CerrarConexion(_Conn)
         End Try
 
     End Sub
@@ -408,7 +408,7 @@ Public Class ProCancelacionProv
             dsProCancelacionProv.Dispose()
         Catch ex As Exception
             _Error = ex.Message
-            If conn IsNot Nothing AndAlso _Conn IsNot Nothing Then conn.CerrarConexion(_Conn)
+            If conn IsNot Nothing Then conn.CerrarConexion(_Conn)
         End Try
 
     End Sub
@@ -450,7 +450,7 @@ Public Class ProCancelacionProv
             End If
 
         Catch ex As Exception
-            If conn IsNot Nothing AndAlso _Conn IsNot Nothing Then conn.CerrarConexion(_Conn)
+            If conn IsNot Nothing Then conn.CerrarConexion(_Conn)
             ' The message carries an HTML line break because it is shown as markup.
             _Error = "Existen problemas al actualizar BD. Contáctese con el Administrador del Sistema.<BR>" & ex.Message
         End Try

@@ -87,7 +87,7 @@ Public Class Utm
         End Set
     End Property
     Public Sub Buscar()
-        Dim _Adaptador As OleDbDataAdapter
+        Dim _Adaptador As OleDbDataAdapter = Nothing
         Dim _sSQL As String
         Dim _Conexion As Conexion
         ' Fill appends to existing tables, so clearing first keeps rows from an earlier search
@@ -121,10 +121,12 @@ Public Class Utm
         Catch ex As Exception
             If _Conn IsNot Nothing Then _Conn.Close()
             _Error = ex.Message
+            If _Adaptador IsNot Nothing Then _Adaptador.Dispose()
             MsgBox(_Error, MsgBoxStyle.Critical, "ERROR")
         End Try
     End Sub
     Public Sub Eliminar()
+        Me._Error = ""
         If _Anno = 0 Then
             _Error = "Debe ingresar el año."
             Exit Sub

@@ -93,14 +93,17 @@ Public Class CargoAbonoWeb
     Public Sub Buscar(Optional ByVal Vigencia As String = "")
         ' Fill appends rows, so the previous search's rows are cleared first.
         dsCargoAbono.Clear()
+        Dim Conn As Conection.Conexion = Nothing
+        Dim da As OleDbDataAdapter = Nothing
+        _Conn = Nothing
         Try
-            Dim Conn As New Conection.Conexion
+            Conn = New Conection.Conexion
             Conn.Str_Conexion = _strConexion
 
             _Conn = Conn.AbrirConexion
             ' Quotes are doubled so the text stays inside the single-quoted literal; it's becomes
             ' 'it''s'. Codigo is an Integer and is written unquoted.
-            Dim da As New OleDbDataAdapter("EVRETIX_Buscar_CARGOABONO_POS  @Codigo=" & _Codigo & ", @Descripcion='" & Replace(_BBuscarTXT, "'", "''") & "'", _Conn)
+            da = New OleDbDataAdapter("EVRETIX_Buscar_CARGOABONO_POS  @Codigo=" & _Codigo & ", @Descripcion='" & Replace(_BBuscarTXT, "'", "''") & "'", _Conn)
             da.Fill(dsCargoAbono)
 
             ' This expects the procedure to return at least one result set. With none, Tables(0)
@@ -119,8 +122,6 @@ Public Class CargoAbonoWeb
                 _Existe = False
             End If
 
-            Conn.CerrarConexion(_Conn)
-            da.Dispose()
             ' Disposing a DataSet does not clear its tables, so callers and Llenar_ComboBoxWin
             ' still read the rows.
             dsCargoAbono.Dispose()
@@ -128,6 +129,9 @@ Public Class CargoAbonoWeb
             ' Callers get a plain Exception holding only the message. The original type and stack
             ' trace are lost.
             Throw New Exception(ex.Message)
+        Finally
+            If da IsNot Nothing Then da.Dispose()
+            If Conn IsNot Nothing Then Conn.CerrarConexion(_Conn)
         End Try
     End Sub
 

@@ -73,6 +73,7 @@ Public Class CentroCosto
             Catch ex As Exception
                 ' The fallback builds just the two bound columns so the combo can still show a
                 ' placeholder. Here CECO_ID is a String, so SelectedValue is "0", not a number.
+                ds.Tables.Clear()
                 ds.Tables.Add()
                 ds.Tables(0).Columns.Add("CECO_DESCRIPCION", GetType(String))
                 ds.Tables(0).Columns.Add("CECO_ID", GetType(String))

@@ -121,6 +121,7 @@ Public Class ChequesWeb
             da.Dispose()
             _dsCheques.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
     End Sub
@@ -157,6 +158,7 @@ Public Class ChequesWeb
             da.Dispose()
             _dsCheques.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
     End Sub
@@ -189,6 +191,7 @@ Public Class ChequesWeb
             da.Dispose()
             _dsCheques.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
     End Sub
@@ -223,6 +226,7 @@ Public Class ChequesWeb
             da.Dispose()
             _dsCheques.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
     End Sub
@@ -278,6 +282,7 @@ Public Class ChequesWeb
             da.Dispose()
             _dsCorr.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
     End Sub
@@ -309,6 +314,7 @@ Public Class ChequesWeb
             da.Dispose()
             _dsCheques.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
     End Sub

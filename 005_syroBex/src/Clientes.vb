@@ -128,19 +128,22 @@ Public Class Clientes
             Dim cnx As New Conexion
             cnx.Str_Conexion = _strConexion
             _Conn = cnx.AbrirConexion()
-            ' Single quotes are doubled so the text stays one SQL string literal: ab'c is sent as
-            ' 'ab''c'. How the name is matched is up to the procedure.
-            Dim AdpPedidos As New OleDbDataAdapter("Fact_Buscar_Cliente @RazSocial='" & Replace(_BBuscarTXT, "'", "''") & "'", _Conn)
-            dsClientes.Clear()
-            AdpPedidos.Fill(dsClientes)
-            If dsClientes.Tables(0).Rows.Count > 0 Then
-                _Existe = True
-            Else
-                _Existe = False
-            End If
-            cnx.CerrarConexion(_Conn)
-            AdpPedidos.Dispose()
-            dsClientes.Dispose()
+            Try
+                ' Single quotes are doubled so the text stays one SQL string literal: ab'c is sent as
+                ' 'ab''c'. How the name is matched is up to the procedure.
+                Dim AdpPedidos As New OleDbDataAdapter("Fact_Buscar_Cliente @RazSocial='" & Replace(_BBuscarTXT, "'", "''") & "'", _Conn)
+                dsClientes.Clear()
+                AdpPedidos.Fill(dsClientes)
+                If dsClientes.Tables(0).Rows.Count > 0 Then
+                    _Existe = True
+                Else
+                    _Existe = False
+                End If
+                AdpPedidos.Dispose()
+                dsClientes.Dispose()
+            Finally
+                cnx.CerrarConexion(_Conn)
+            End Try
         Catch ex As Exception
             Throw New Exception(ex.Message)
         End Try
@@ -438,18 +441,21 @@ Public Class ClientesEvretix
             Dim cnx As New Conexion
             cnx.Str_Conexion = _strConexion
             _Conn = cnx.AbrirConexion()
-            ' Quotes in the search text are doubled as in Clientes.BuscarMasivo.
-            Dim AdpPedidos As New OleDbDataAdapter("EVRETIX_Buscar_Cliente_POS @RazSocial='" & Replace(_BBuscarTXT, "'", "''") & "'", _Conn)
-            dsClientes.Clear()
-            AdpPedidos.Fill(dsClientes)
-            If dsClientes.Tables(0).Rows.Count > 0 Then
-                _Existe = True
-            Else
-                _Existe = False
-            End If
-            cnx.CerrarConexion(_Conn)
-            AdpPedidos.Dispose()
-            dsClientes.Dispose()
+            Try
+                ' Quotes in the search text are doubled as in Clientes.BuscarMasivo.
+                Dim AdpPedidos As New OleDbDataAdapter("EVRETIX_Buscar_Cliente_POS @RazSocial='" & Replace(_BBuscarTXT, "'", "''") & "'", _Conn)
+                dsClientes.Clear()
+                AdpPedidos.Fill(dsClientes)
+                If dsClientes.Tables(0).Rows.Count > 0 Then
+                    _Existe = True
+                Else
+                    _Existe = False
+                End If
+                AdpPedidos.Dispose()
+                dsClientes.Dispose()
+            Finally
+                cnx.CerrarConexion(_Conn)
+            End Try
         Catch ex As Exception
             Throw New Exception(ex.Message)
         End Try

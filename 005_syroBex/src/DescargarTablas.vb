@@ -488,7 +488,7 @@ Public Class DescargarTablas
             End If
 
         Catch ex As Exception
-            Throw New Exception("Error al actualizar Vendedores: " & ex.Message)
+            Throw New Exception("Error al actualizar Centro de Costo: " & ex.Message)
         End Try
     End Sub
 

@@ -40,6 +40,7 @@ Public Class DisenoForm
     Public Sub Buscar(Optional ByVal Vigencia As String = "")
 
         Dim strSQL As String
+        Dim dp As OleDbDataAdapter = Nothing
         dsBotonera.Clear()
 
         Try
@@ -50,7 +51,7 @@ Public Class DisenoForm
             strSQL = "EVRETIX_Buscar_Botonera_POS"
 
             'Adaptador con .SelectCommand
-            Dim dp As New OleDbDataAdapter(strSQL, _Conn)
+            dp = New OleDbDataAdapter(strSQL, _Conn)
             dp.Fill(dsBotonera)
 
             If dsBotonera.Tables(0).Rows.Count > 0 Then
@@ -67,6 +68,8 @@ Public Class DisenoForm
             dsBotonera.Dispose()
 
         Catch ex As Exception
+            If dp IsNot Nothing Then dp.Dispose()
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
 

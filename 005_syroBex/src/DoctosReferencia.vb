@@ -60,14 +60,16 @@ Public Class DoctosReferencia
 #End Region
 
     ''' <summary>
-    ''' Errors are stored in _Error rather than thrown. If the query fails and ds had no table, the
-    ''' callers' Tables(0) access then throws.
+    ''' Errors are stored in _Error rather than thrown. The fill routines raise the stored error
+    ''' instead of binding the DataSet.
     ''' </summary>
     Public Sub BuscarDatos(ByRef ds As DataSet)
         Dim strSQL As String
 
         dsEstados.Clear()
         _Error = ""
+        _Conn = Nothing
+        Dim dp As OleDbDataAdapter = Nothing
 
         Try
             Dim cx As New Conection.Conexion
@@ -77,7 +79,7 @@ Public Class DoctosReferencia
             strSQL = strSQL & " @Orden='" & Replace(_BOrden, "'", "''") & "'"
             strSQL = strSQL & ", @Forma='" & Replace(_BForma, "'", "''") & "'"
             'Adaptador con .SelectCommand
-            Dim dp As New OleDbDataAdapter(strSQL, _Conn)
+            dp = New OleDbDataAdapter(strSQL, _Conn)
             ' Clearing before Fill stops repeated calls from appending duplicate rows to an
             ' existing table.
             ds.Clear()
@@ -94,6 +96,8 @@ Public Class DoctosReferencia
             ds.Dispose()
         Catch ex As Exception
             _Error = ex.Message
+            If _Conn IsNot Nothing Then _Conn.Dispose()
+            If dp IsNot Nothing Then dp.Dispose()
         End Try
     End Sub
 
@@ -109,6 +113,7 @@ Public Class DoctosReferencia
             _BForma = "A"
             _BBuscarTXT = ""
             BuscarDatos(dsDoc)
+            If Not String.IsNullOrEmpty(_Error) Then Throw New Exception(_Error)
 
             ' The blank entry goes at the end with code 0, so 0 means "no reference". It is added
             ' to the caller's DataSet as well, and the next call clears it again.
@@ -144,6 +149,7 @@ Public Class DoctosReferencia
             _BForma = "A"
             _BBuscarTXT = ""
             BuscarDatos(dsDoc)
+            If Not String.IsNullOrEmpty(_Error) Then Throw New Exception(_Error)
 
             If AgregaVacio Then
                 drw = dsDoc.Tables(0).NewRow

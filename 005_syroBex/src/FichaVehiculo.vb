@@ -138,9 +138,9 @@ Public Class FichaVehiculo
     End Sub
 
     Public Sub Grabar()
+        Dim cnn As New Conection.Conexion
         Try
             dsDataSet.Clear()
-            Dim cnn As New Conection.Conexion
             cnn.Str_Conexion = _strConexion
             _Conn = cnn.AbrirConexion()
             Dim DtoXMl As String = Conection.Serializar.SerializeObjeto(Of dtoFichaVehiculo)(_DTO)
@@ -155,11 +155,12 @@ Public Class FichaVehiculo
             Else
                 _Existe = False
             End If
-            cnn.CerrarConexion(_Conn)
             DataAdapter.Dispose()
             dsDataSet.Dispose()
         Catch ex As Exception
             Throw New Exception("Existen problemas al actualizar BD. Contáctese con el Administrador del Sistema.<BR>" & ex.Message)
+        Finally
+            cnn.CerrarConexion(_Conn)
         End Try
     End Sub
 

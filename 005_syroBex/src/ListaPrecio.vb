@@ -144,6 +144,7 @@ Public Class ListaPrecio
             daDatos.Dispose()
             dsLPrecio.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             _Error = ex.Message
         End Try
     End Sub
@@ -177,6 +178,7 @@ Public Class ListaPrecio
             daDatos.Dispose()
             dsLPrecio.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             _Error = ex.Message
         End Try
     End Sub
@@ -195,6 +197,7 @@ Public Class ListaPrecio
             _BBuscarTXT = ""
 
             Buscarmasivo()
+            If _Error <> "" Then Throw New Exception(_Error)
             ' ds becomes the same object as dsLPrecio, so the blank row added below also appears
             ' in dsLPrecio.
             ds = dsLPrecio
@@ -231,6 +234,7 @@ Public Class ListaPrecio
             _BBuscarTXT = ""
 
             BuscarmasivoGral()
+            If _Error <> "" Then Throw New Exception(_Error)
             ds = dsLPrecio
             If AgregaVacio Then
                 Dim _Fila As DataRow
@@ -280,6 +284,7 @@ Public Class ListaPrecio
             daDatos.Dispose()
             dsLPrecio.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
     End Sub
@@ -309,6 +314,7 @@ Public Class ListaPrecio
             daDatos.Dispose()
             dsLPrecio.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
     End Sub
@@ -340,6 +346,7 @@ Public Class ListaPrecio
             daDatos.Dispose()
             dsAgProdLP.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
     End Sub

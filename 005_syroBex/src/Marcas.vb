@@ -243,11 +243,16 @@ Public Class Marcas
                     cbo.ValueMember = "MARC_ID"
                 End If
                 If AgregaVacio = True Then
-                    cbo.Items.Insert(0, "-- vacio --")
-                    cbo.Items(0).Value = ""
+                    Dim filaVacia As DataRow = ds.Tables(0).NewRow()
+                    filaVacia("MARC_DESCRIPCION") = "-- vacio --"
+                    ds.Tables(0).Rows.InsertAt(filaVacia, 0)
+                    cbo.DataSource = ds.Tables(0)
+                    cbo.DisplayMember = "MARC_DESCRIPCION"
+                    cbo.ValueMember = "MARC_ID"
                 End If
             Catch ex As Exception
                 _Error = "Error al llenar ComboBox." & vbCrLf & ex.Message
+                Throw New Exception(_Error)
             Finally
                 cnn.CerrarConexion(_Conn)
             End Try
@@ -281,11 +286,16 @@ Public Class Marcas
                     cbo.ValueMember = "MARC_ID"
                 End If
                 If AgregaVacio = True Then
-                    cbo.Items.Insert(0, "-- vacio --")
-                    cbo.Items(0).Value = ""
+                    Dim filaVacia As DataRow = ds.Tables(0).NewRow()
+                    filaVacia("MARC_DESCRIPCION") = "-- vacio --"
+                    ds.Tables(0).Rows.InsertAt(filaVacia, 0)
+                    cbo.DataSource = ds.Tables(0)
+                    cbo.DisplayMember = "MARC_DESCRIPCION"
+                    cbo.ValueMember = "MARC_ID"
                 End If
             Catch ex As Exception
                 _Error = "Error al llenar ComboBox." & vbCrLf & ex.Message
+                Throw New Exception(_Error)
             Finally
                 cnn.CerrarConexion(_Conn)
             End Try

@@ -104,6 +104,8 @@ Public Class Modelos
                     Me._DTO.ID = 0
                     Me._DTO.Descripcion = ""
                     Me._DTO.Vigencia = "N"
+                    Me._DTO.Foto = Nothing
+                    Me._DTO.Ruta = ""
                     Me._Existe = False
                 End If
                 da.Dispose()
@@ -268,7 +270,7 @@ Public Class Modelos
                                         & "', @Buscar='" & Replace(Me._BBuscarTXT, "'", "''") & "', @Vigencia='" & Replace(Me._BVigencia, "'", "''") & "'"
                 Dim da As New OleDb.OleDbDataAdapter(sSQL, Me._Conn)
                 da.Fill(ds)
-                If ds.Tables(0).Rows.Count > 0 Then
+                If ds.Tables(0).Rows.Count > 0 OrElse AgregaVacio = True Then
                     cbo.DataSource = ds.Tables(0)
                     cbo.DisplayMember = "MODE_DESCRIPCION"
                     cbo.ValueMember = "MODE_ID"
@@ -282,9 +284,8 @@ Public Class Modelos
                     ds.Tables(0).Rows.InsertAt(dr, 0)
                 End If
             Catch ex As Exception
-                ' Errors here are kept in _Error instead of thrown, so the form carries on with
-                ' whatever the combo holds.
                 Me._Error = "Error al llenar ComboBox." & vbNewLine & ex.Message
+                Throw New System.Exception(Me._Error)
             Finally
                 cn1.CerrarConexion(Me._Conn)
             End Try

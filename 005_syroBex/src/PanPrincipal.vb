@@ -112,7 +112,7 @@ Public Class panPrincipal
     End Sub
 
     Public Sub Buscar_Indicadores(ByVal _Agno As Integer, ByVal _Codigo As String)
-        Dim objcon As Conection.Conexion
+        Dim objcon As Conection.Conexion = Nothing
         Try
             objcon = New Conection.Conexion
             dsIndicador.Clear()
@@ -128,12 +128,13 @@ Public Class panPrincipal
             Else
                 _Existe = False
             End If
-            objcon.CerrarConexion(_Conn)
 
             daDatos.Dispose()
             dsIndicador.Dispose()
         Catch ex As Exception
             Throw New Exception("panPrincipal.Buscar" & ControlChars.CrLf & ex.Message)
+        Finally
+            If objcon IsNot Nothing Then objcon.CerrarConexion(_Conn)
         End Try
     End Sub
     ''' <summary>

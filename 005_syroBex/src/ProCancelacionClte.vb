@@ -61,6 +61,7 @@ Public Class ProCancelacionClte
             dsProCancelacionClte.Dispose()
 
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
     End Sub
@@ -97,6 +98,7 @@ Public Class ProCancelacionClte
             End If
 
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception("Existen problemas al actualizar BD. Contáctese con el Administrador del Sistema.<BR>" & ex.Message)
         End Try
     End Sub

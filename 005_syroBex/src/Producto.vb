@@ -115,6 +115,7 @@ Public Class Producto
             daDatos.Dispose()
             dsProducto.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
     End Sub
@@ -145,6 +146,7 @@ Public Class Producto
             dsProducto.Dispose()
 
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
     End Sub

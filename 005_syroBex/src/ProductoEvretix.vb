@@ -124,6 +124,7 @@ Public Class ProductoEvretix
             da.Dispose()
             dsProducto.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
     End Sub
@@ -154,6 +155,7 @@ Public Class ProductoEvretix
             da.Dispose()
             dsProducto.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
     End Sub
@@ -176,6 +178,7 @@ Public Class ProductoEvretix
             da.Dispose()
             dsProducto.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
     End Sub
@@ -198,6 +201,7 @@ Public Class ProductoEvretix
             da.Dispose()
             dsProducto.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
     End Sub
@@ -220,6 +224,7 @@ Public Class ProductoEvretix
             da.Dispose()
             dsProducto.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
 

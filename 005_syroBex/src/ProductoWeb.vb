@@ -152,8 +152,9 @@ Public Class ProductoWeb
                     cbo.ValueMember = ("UNIM_ID_UNIDAD_MEDIDA")
                 End If
             Catch ex As Exception
-                ' A load failure is not rethrown here. Its text is only kept in _Error.
+                ' A load failure keeps its text in _Error and is rethrown with it.
                 Me._Error = "Error al llenar ComboBox." & vbCrLf & ex.Message
+                Throw New Exception(Me._Error)
             Finally
                 ' This throws only when closing reports False. The message is then _Error, which
                 ' holds text only if the load also failed.
@@ -198,6 +199,7 @@ Public Class ProductoWeb
                 End If
             Catch ex As Exception
                 Me._Error = "Error al llenar ComboBox." & vbCrLf & ex.Message
+                Throw New Exception(Me._Error)
             Finally
                 If koneccion.CerrarConexion(Me._Conn) = False Then Throw New Exception(Me._Error)
             End Try
@@ -238,6 +240,7 @@ Public Class ProductoWeb
                 End If
             Catch ex As Exception
                 Me._Error = "Error al llenar ComboBox." & vbCrLf & ex.Message
+                Throw New Exception(Me._Error)
             Finally
                 If koneccion.CerrarConexion(Me._Conn) = False Then Throw New Exception(Me._Error)
             End Try
@@ -288,6 +291,7 @@ Public Class ProductoWeb
             da.Dispose()
             dsProducto.Dispose()
         Catch ex As Exception
+            If Me._Conn IsNot Nothing Then Me._Conn.Close()
             Throw New Exception(ex.Message)
         End Try
     End Sub
@@ -335,6 +339,7 @@ Public Class ProductoWeb
             da.Dispose()
             dsProducto.Dispose()
         Catch ex As Exception
+            If Me._Conn IsNot Nothing Then Me._Conn.Close()
             Throw New Exception(ex.Message)
         End Try
     End Sub
@@ -410,6 +415,7 @@ Public Class ProductoWeb
             da.Dispose()
             dsUnidMedida.Dispose()
         Catch ex As Exception
+            If Me._Conn IsNot Nothing Then Me._Conn.Close()
             Throw New Exception(ex.Message)
         End Try
     End Sub
@@ -439,6 +445,7 @@ Public Class ProductoWeb
             da.Dispose()
             dsUnidMedida.Dispose()
         Catch ex As Exception
+            If Me._Conn IsNot Nothing Then Me._Conn.Close()
             Throw New Exception(ex.Message)
         End Try
     End Sub
@@ -508,6 +515,7 @@ Public Class ProductoWeb
             da.Dispose()
             dsProducto.Dispose()
         Catch ex As Exception
+            If Me._Conn IsNot Nothing Then Me._Conn.Close()
             Throw New Exception(ex.Message)
         End Try
     End Sub

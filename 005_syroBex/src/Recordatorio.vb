@@ -95,6 +95,7 @@ Public Class Recordatorio
             da.Dispose()
             Me._dsAlarma.Dispose()
         Catch ex As Exception
+            If Me._Conn IsNot Nothing Then Me._Conn.Close()
             Throw New Exception(ex.Message)
         End Try
 
@@ -121,6 +122,7 @@ Public Class Recordatorio
             da.Dispose()
             Me._dsAlarma.Dispose()
         Catch ex As Exception
+            If Me._Conn IsNot Nothing Then Me._Conn.Close()
             Throw New Exception(ex.Message)
         End Try
     End Sub

@@ -128,6 +128,7 @@ Public Class RegMovto
             DataAdapter.Dispose()
             dsConsulta.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception(ex.Message)
 
         End Try
@@ -149,6 +150,7 @@ Public Class RegMovto
             DataAdapter.Dispose()
             dsConsulta.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception(ex.Message)
 
         End Try

@@ -137,6 +137,8 @@ Public Class TallerVehiculo
                     DTO.TAVE_TELEFONO = ""
                     DTO.TAVE_TIPO_TALLER = ""
                     DTO.COMU_ID = 0
+                    DTO.PROV_ID_PROVINCIA = 0
+                    DTO.REGI_ID_REGION = 0
                     DTO.IUD_ID = 0
                     _Existe = False
                 End If
@@ -209,8 +211,7 @@ Public Class TallerVehiculo
 
 #Region "COMBO TallerVehiculo"
     ''' <summary>
-    ''' Fills cbo from the workshop search. A failure here is stored in _Error and not thrown, so
-    ''' the caller gets an empty list rather than an exception.
+    ''' Fills cbo from the workshop search. A failure here is stored in _Error and thrown.
     ''' </summary>
     Public Sub Llenar_cboTallerVehiculo(ByRef cbo As ComboBox, ByRef ds As DataSet, Optional ByVal AgregaVacio As Boolean = False)
         Dim conexion As New Conection.Conexion
@@ -264,6 +265,7 @@ Public Class TallerVehiculo
             Catch ex As Exception
                 _Error = "Error al llenar ComboBox." & vbCrLf & _
                     ex.Message
+                Throw New Exception(_Error)
             Finally
                 conexion.CerrarConexion(_Conn)
             End Try

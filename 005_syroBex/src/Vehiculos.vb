@@ -315,8 +315,7 @@ Public Class Vehiculos
 
 #Region "COMBO Vehiculos WForms"
     ''' <summary>
-    ''' Lists the vehicles for the brand in _DTO.MARC_ID. A failure is stored in _Error and not
-    ''' thrown.
+    ''' Lists the vehicles for the brand in _DTO.MARC_ID. A failure is stored in _Error and thrown.
     ''' </summary>
     Public Sub Llenar_cboVehiculosWForms(ByRef cbo As ComboBox, ByRef ds As DataSet, Optional ByVal AgregaVacio As Boolean = False)
         Dim conexion As New Conection.Conexion
@@ -346,19 +345,21 @@ Public Class Vehiculos
                     .AddWithValue("@Vigencia", TextoParametro(_BVigencia))
                 End With
                 dbDataAdapter.Fill(ds)
+                If AgregaVacio Then
+                    Dim filaVacia As DataRow = ds.Tables(0).NewRow()
+                    filaVacia("VETI_DESCRIPCION") = "-- vacio --"
+                    ds.Tables(0).Rows.InsertAt(filaVacia, 0)
+                End If
                 If ds.Tables(0).Rows.Count > 0 Then
                     cbo.DataSource = ds.Tables(0)
                     cbo.DisplayMember = "VETI_DESCRIPCION"
                     cbo.ValueMember = "VETI_ID"
                 End If
-                If AgregaVacio Then
-                    cbo.Items.Insert(0, "-- vacio --")
-                    cbo.Items(0).Value = ""
-                End If
 
             Catch ex As Exception
                 _Error = "Error al llenar ComboBox." & vbCrLf & _
                     ex.Message
+                Throw New Exception(_Error)
             Finally
                 conexion.CerrarConexion(_Conn)
             End Try
@@ -396,19 +397,21 @@ Public Class Vehiculos
                     .AddWithValue("@Vigencia", TextoParametro(_BVigencia))
                 End With
                 dbDataAdapter.Fill(ds)
+                If AgregaVacio Then
+                    Dim filaVacia As DataRow = ds.Tables(0).NewRow()
+                    filaVacia("VEHI_PATENTE") = "-- vacio --"
+                    ds.Tables(0).Rows.InsertAt(filaVacia, 0)
+                End If
                 If ds.Tables(0).Rows.Count > 0 Then
                     cbo.DataSource = ds.Tables(0)
                     cbo.DisplayMember = "VEHI_PATENTE"
                     cbo.ValueMember = "VEHI_ID"
                 End If
-                If AgregaVacio Then
-                    cbo.Items.Insert(0, "-- vacio --")
-                    cbo.Items(0).Value = ""
-                End If
 
             Catch ex As Exception
                 _Error = "Error al llenar ComboBox." & vbCrLf & _
                     ex.Message
+                Throw New Exception(_Error)
             Finally
                 conexion.CerrarConexion(_Conn)
             End Try

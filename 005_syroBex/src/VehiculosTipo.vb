@@ -312,14 +312,19 @@ Public Class VehiculosTipo
                 End If
 
                 If AgregaVacio = True Then
-                    cbo.Items.Insert(0, "-- vacio --")
-                    cbo.Items(0).Value = ""
+                    If cbo.DataSource Is Nothing Then
+                        cbo.Items.Insert(0, "-- vacio --")
+                    Else
+                        Dim drVacio As DataRow = ds.Tables(0).NewRow()
+                        drVacio("VETI_DESCRIPCION") = "-- vacio --"
+                        ds.Tables(0).Rows.InsertAt(drVacio, 0)
+                    End If
                 End If
 
             Catch ex As Exception
-                ' Failures here are stored in _Error and not thrown, so the caller gets an empty
-                ' or partly filled combo and no exception.
+                ' Failures here are stored in _Error and thrown to the caller.
                 _Error = "Error al llenar ComboBox." & vbCrLf & ex.Message
+                Throw New Exception(_Error)
             Finally
                 Cn.CerrarConexion(_Conn)
             End Try
@@ -357,12 +362,18 @@ Public Class VehiculosTipo
                 End If
 
                 If AgregaVacio = True Then
-                    cbo.Items.Insert(0, "-- vacio --")
-                    cbo.Items(0).Value = ""
+                    If cbo.DataSource Is Nothing Then
+                        cbo.Items.Insert(0, "-- vacio --")
+                    Else
+                        Dim drVacio As DataRow = ds.Tables(0).NewRow()
+                        drVacio("VETI_DESCRIPCION") = "-- vacio --"
+                        ds.Tables(0).Rows.InsertAt(drVacio, 0)
+                    End If
                 End If
 
             Catch ex As Exception
                 _Error = "Error al llenar ComboBox." & vbCrLf & ex.Message
+                Throw New Exception(_Error)
             Finally
                 Cn.CerrarConexion(_Conn)
             End Try

@@ -122,13 +122,13 @@ Public Class BolPDF_Carta
 
         Dim ostremisorpdf As New MemoryStream
         _writer = PdfWriter.GetInstance(_doc, ostremisorpdf)
-        ' From here on, the field holds the full template file path instead of the folder.
-        _DirPlantilla = Trim(_DirPlantilla)
-        If Mid(_DirPlantilla, Len(_DirPlantilla) - 1, 1) <> "\" Then
-            _DirPlantilla &= "\"
+        ' The full template file path is built in a local, so the field keeps the folder.
+        Dim _RutaPlantilla As String = Trim(_DirPlantilla)
+        If _RutaPlantilla <> "" AndAlso Right(_RutaPlantilla, 1) <> "\" Then
+            _RutaPlantilla &= "\"
         End If
         ' Each document type needs its own template file, e.g. Plantilla_39.pdf for type 39.
-        _DirPlantilla &= "Plantilla_" & _TipoDTE & ".pdf"
+        _RutaPlantilla &= "Plantilla_" & _TipoDTE & ".pdf"
 
         ' --------------------------------
         '
@@ -136,7 +136,8 @@ Public Class BolPDF_Carta
         '
         ' --------------------------------
 
-        Dim _reader As New PdfReader(_DirPlantilla)
+        Dim _reader As New PdfReader(_RutaPlantilla)
+        Try
         ' The output page takes its size from the first page of the template.
         Dim _rect As Rectangle = _reader.GetPageSize(1)
 
@@ -216,6 +217,7 @@ Public Class BolPDF_Carta
             Dim DIBarra As Drawing.Image = DrawingImage(barra128.CreateDrawingImage(Drawing.Color.Black, Drawing.Color.White))
             Dim osBarra As New MemoryStream
             DIBarra.Save(osBarra, ImageFormat.Png)
+            DIBarra.Dispose()
             Dim ImagenBarra128 As Image = iTextSharp.text.Image.GetInstance(osBarra.GetBuffer)
             ImagenBarra128.SetAbsolutePosition(270, 680)
             ImagenBarra128.ScalePercent(80, 30)
@@ -444,8 +446,8 @@ Public Class BolPDF_Carta
                     Exento += _clsDocumentoDTE.SetDTE.DTE(0).Documento.Detalle(X).MontoItem
                 Else
                     Total += _clsDocumentoDTE.SetDTE.DTE(0).Documento.Detalle(X).MontoItem
+                    Afecto += _clsDocumentoDTE.SetDTE.DTE(0).Documento.Detalle(X).MontoItem
                 End If
-                Afecto += _clsDocumentoDTE.SetDTE.DTE(0).Documento.Detalle(X).MontoItem
             End If
 
 
@@ -561,6 +563,9 @@ Public Class BolPDF_Carta
         _doc.Close()
         ostremisorpdf.Close()
         PDFArray = ostremisorpdf.ToArray()
+        Finally
+            _reader.Close()
+        End Try
 
     End Sub
 
@@ -585,6 +590,7 @@ Public Class BolPDF_Carta
         Dim xPos As Single
         Dim yPos As Single
         Dim numberOfPages As Integer = 0
+        Dim fs As FileStream = Nothing
 
         Try
             ' Lectura y carga de pdf original
@@ -594,7 +600,8 @@ Public Class BolPDF_Carta
             psize = r.GetPageSizeWithRotation(1)
 
             ' Lectura pdf original
-            s = New PdfStamper(r, New FileStream(strRutaFicheroDestino, FileMode.Create))
+            fs = New FileStream(strRutaFicheroDestino, FileMode.Create)
+            s = New PdfStamper(r, fs)
 
             ' Carga de imagen
             img = Image.GetInstance(strRutaImagen)
@@ -632,6 +639,8 @@ Public Class BolPDF_Carta
             r.Close()
 
         Catch ex As Exception
+            If fs IsNot Nothing Then fs.Close()
+            If r IsNot Nothing Then r.Close()
             Throw ex
         End Try
     End Sub

@@ -127,20 +127,21 @@ Public Class BolPDF_Carta_Clever
         Dim stream As New System.IO.MemoryStream
         Dim writer As PdfWriter = PdfWriter.GetInstance(documento, stream)
 
-        _DirPlantilla = Trim(_DirPlantilla)
+        Dim RutaPlantilla As String = Trim(_DirPlantilla)
 
-        If Mid(_DirPlantilla, Len(_DirPlantilla) - 1, 1) <> "\" Then
+        If Not RutaPlantilla.EndsWith("\") Then
             Dim dato As String
             dato = ("\")
-            _DirPlantilla = _DirPlantilla & dato
+            RutaPlantilla = RutaPlantilla & dato
         End If
 
-        ' For example, type 39 loads "Plantilla_39.pdf" from the template directory.
-        _DirPlantilla = _DirPlantilla & "Plantilla_" & result & ".pdf"
+        ' For example, type 39 loads "Plantilla_39.pdf" from the template directory; the field
+        ' keeps the directory for the next call.
+        RutaPlantilla = RutaPlantilla & "Plantilla_" & result & ".pdf"
 
         ' The template's first page size becomes the document's page size. It has to be set before
         ' Open, because the first page takes its size at that point.
-        Dim _reader As PdfReader = New PdfReader(_DirPlantilla)
+        Dim _reader As PdfReader = New PdfReader(RutaPlantilla)
         Dim _size As iTextSharp.text.Rectangle = _reader.GetPageSize(1)
         documento.SetPageSize(New iTextSharp.text.Rectangle(_size.Width, _size.Height))
         documento.Open()
@@ -198,6 +199,7 @@ Public Class BolPDF_Carta_Clever
             Dim imgQr128 As System.Drawing.Image = DrawingImage(codeQr128.CreateDrawingImage(System.Drawing.Color.Black, System.Drawing.Color.White))
             Dim ms128 As New MemoryStream
             imgQr128.Save(ms128, System.Drawing.Imaging.ImageFormat.Png)
+            imgQr128.Dispose()
             Dim instQr128 As iTextSharp.text.Image = iTextSharp.text.Image.GetInstance(ms128.GetBuffer())
             instQr128.SetAbsolutePosition(270, 680)
 
@@ -541,6 +543,7 @@ Public Class BolPDF_Carta_Clever
 
         writer.Flush()
         documento.Close()
+        _reader.Close()
         stream.Close()
 
         ' Document.Close finishes writing the PDF into the stream. MemoryStream.ToArray still
@@ -559,6 +562,7 @@ Public Class BolPDF_Carta_Clever
 
         Dim objLector As iTextSharp.text.pdf.PdfReader = Nothing
         Dim objEscritor As iTextSharp.text.pdf.PdfStamper = Nothing
+        Dim fsDestino As FileStream = Nothing
 
         Dim imgMarcaAgua As iTextSharp.text.Image = Nothing
         Dim contenidoPaginas As iTextSharp.text.pdf.PdfContentByte = Nothing
@@ -571,7 +575,8 @@ Public Class BolPDF_Carta_Clever
 
             objLector = New iTextSharp.text.pdf.PdfReader(strRutaFicheroOriginal)
             rectanguloPagina = objLector.GetPageSizeWithRotation(1)
-            objEscritor = New iTextSharp.text.pdf.PdfStamper(objLector, New FileStream(strRutaFicheroDestino, FileMode.Create))
+            fsDestino = New FileStream(strRutaFicheroDestino, FileMode.Create)
+            objEscritor = New iTextSharp.text.pdf.PdfStamper(objLector, fsDestino)
 
             imgMarcaAgua = iTextSharp.text.Image.GetInstance(strRutaImagen)
             imgMarcaAgua.ScalePercent(50)
@@ -590,11 +595,15 @@ Public Class BolPDF_Carta_Clever
                 contenidoPaginas.AddImage(imgMarcaAgua)
             Next i
 
-            objEscritor.Close()
-            objLector.Close()
-
         Catch objError As Exception
             Throw objError
+        Finally
+            Try
+                If objEscritor IsNot Nothing Then objEscritor.Close()
+            Finally
+                If fsDestino IsNot Nothing Then fsDestino.Close()
+                If objLector IsNot Nothing Then objLector.Close()
+            End Try
         End Try
     End Sub
 

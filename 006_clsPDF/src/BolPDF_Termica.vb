@@ -491,7 +491,7 @@ Public Class BolPDF_Termica
             Doc.Add(TablaGrande)
             _Writer.Flush()
             Doc.Close()
-            PDFArray = Docstream.GetBuffer()
+            PDFArray = Docstream.ToArray()
             Docstream.Close()
             _Writer = Nothing
             Doc = Nothing

@@ -75,6 +75,14 @@ Public Class clsPDFTests
     End Sub
 
     <Fact>
+    Public Sub BolPDF_ReturnsThePdfWithoutTrailingBytes()
+        Dim pdf As Byte() = Nothing
+        ' The boleta's PDF (BolPDF_Termica) as 021 writes it to its .pdf file: the document ends at %%EOF.
+        Call New clsPDF.BolPDF().GeneraPDF(Boleta(), pdf, "", False, 0, 1)
+        Assert.EndsWith("%%EOF", Encoding.ASCII.GetString(pdf).TrimEnd())
+    End Sub
+
+    <Fact>
     Public Sub Genara_QR_MakesAPdfWhoseQrCodeReadsBack()
         Dim qr As New clsPDF.Genara_QR
         qr.Text_CodigoQR = "FOLIO 1234 TOTAL 11900"

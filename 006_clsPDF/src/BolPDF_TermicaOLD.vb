@@ -216,8 +216,8 @@ Public Class BolPDF_TermicaOLD
         For Each _Item In _Boleta.SetDTE.DTE(0).Documento.Detalle
             If Not IsNothing(_Item) Then
 
-                ' Each item needs at least one CdgItem. Only the first code is printed.
-                _PdfTable.AddCell(Celda(_Item.CdgItem(0).VlrCodigo, FontNormal, 1, 0))
+                ' Only the first code is printed, and an item without one leaves the code blank.
+                _PdfTable.AddCell(Celda(If(IsNothing(_Item.CdgItem) OrElse _Item.CdgItem.Length = 0, "", _Item.CdgItem(0).VlrCodigo), FontNormal, 1, 0))
                 _PdfTable.AddCell(Celda(_Item.NmbItem & vbCr & _
                                          "   " & Formato(_Item.QtyItem, "###0.00", 7) & " " & XFormato(_Item.UnmdItem, 4) & " x " & _
                                          Formato(_Item.PrcItem, "###0", 10), FontNormal, 3, 0))
@@ -369,7 +369,7 @@ Public Class BolPDF_TermicaOLD
 
         ' Close writes the end of the PDF, so the bytes are read only after it.
         Documento.Close()
-        PDFArray = _Mstream.GetBuffer()
+        PDFArray = _Mstream.ToArray()
         _Mstream.Close()
         writer = Nothing
         Documento = Nothing
@@ -398,7 +398,7 @@ Public Class BolPDF_TermicaOLD
         If Not IsNumeric(fData) Then fData = 0
         If fData Is Nothing Then fData = 0
         fData = Format$(CDec(fData), Estilo)
-        fData = Space(largo - Len(fData)) & fData
+        If Len(fData) < largo Then fData = Space(largo - Len(fData)) & fData
         Return fData
     End Function
 

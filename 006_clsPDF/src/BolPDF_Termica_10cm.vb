@@ -226,9 +226,9 @@ Public Class BolPDF_Termica_10cm
         Dim _TotalExento As Decimal = 0
         For Each Detalle As BOLETADefTypeDocumentoDetalle In objEnv_Boleta.SetDTE.DTE(0).Documento.Detalle
             If Not IsNothing(Detalle) Then
-                ' Each detail line must carry at least one item code, and only the first code is
-                ' printed. Null entries in Detalle are skipped.
-                Tabla.AddCell(Celda(Detalle.CdgItem(0).VlrCodigo, Ftabla, 1, Element.ALIGN_LEFT))
+                ' Only the first item code is printed, and a line without one leaves the code
+                ' blank. Null entries in Detalle are skipped.
+                Tabla.AddCell(Celda(If(IsNothing(Detalle.CdgItem) OrElse Detalle.CdgItem.Length = 0, "", Detalle.CdgItem(0).VlrCodigo), Ftabla, 1, Element.ALIGN_LEFT))
                 Tabla.AddCell(Celda(Detalle.NmbItem, Ftabla, 1, Element.ALIGN_LEFT))
                 ' Quantity is padded to 7 characters and the unit to 2, e.g. 1.5 and "KG" give "
                 ' 1.50 KG".
@@ -398,13 +398,13 @@ Public Class BolPDF_Termica_10cm
     ''' <summary>
     ''' Non-numeric input prints as zero. The result is left-padded to largo, e.g. 1234.5 with
     ''' "#,##0.00" and 10 gives "  1,234.50". Separators follow the current culture. A result longer
-    ''' than largo makes Space fail.
+    ''' than largo is returned unpadded.
     ''' </summary>
     Private Function Formato(fData As Object, Estilo As String, largo As Integer)
         If Not IsNumeric(fData) Then fData = 0
         If fData Is Nothing Then fData = 0
         fData = Format(CDec(fData), Estilo)
-        fData = Space(largo - Len(fData)) & fData
+        If Len(fData) < largo Then fData = Space(largo - Len(fData)) & fData
         Return fData
     End Function
 

@@ -191,10 +191,10 @@ Public Class BolPDF_Termica_Obdelio
             If Not IsNothing(Detalle) Then
                 pdfDoc.AddCell(Celda(Detalle.NmbItem, subE, 1, 0))
 
-                ' Assumes each item has at least one code. Quantity is right-aligned to 7
+                ' An item without a code leaves it blank. Quantity is right-aligned to 7
                 ' characters, e.g. 2.5 gives "   2.50". The unit is cut or padded to 4, e.g. "UN"
                 ' gives "UN  ".
-                pdfDoc.AddCell(Celda(Detalle.CdgItem(0).VlrCodigo & "   " & _
+                pdfDoc.AddCell(Celda(If(IsNothing(Detalle.CdgItem) OrElse Detalle.CdgItem.Length = 0, "", Detalle.CdgItem(0).VlrCodigo) & "   " & _
                                      Formato(Detalle.QtyItem, "###0.00", 7) & " " & _
                                      XFormato(Detalle.UnmdItem, 4) & " x " & Formato(Detalle.PrcItem, "###0", 10), _
                                      subE, 3, 0))
@@ -309,7 +309,7 @@ Public Class BolPDF_Termica_Obdelio
         pdfWrite.Flush()
         ' Close finishes the PDF, so the stream is read only after it.
         nDoc.Close()
-        PDFArray = memoryStream.GetBuffer
+        PDFArray = memoryStream.ToArray
         memoryStream.Close()
         pdfWrite = Nothing : nDoc = Nothing
     End Sub
@@ -339,7 +339,7 @@ Public Class BolPDF_Termica_Obdelio
         If Not IsNumeric(fData) Then fData = 0  ' es distinto de numerico deja cero
         If fData Is Nothing Then fData = 0      ' es nothing deja cero
         fData = Format(CType(fData, Decimal), Estilo) ' lo formatea
-        fData = Space(largo - Len(fData)) & fData ' ajusta el largo
+        If Len(fData) < largo Then fData = Space(largo - Len(fData)) & fData ' ajusta el largo
         Return fData 'devuelve resultado
     End Function
     ''' <summary>

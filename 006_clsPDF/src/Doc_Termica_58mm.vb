@@ -112,6 +112,7 @@ Public Class Doc_Termica_58mm
         tamanoPapel = New PaperSize("imp", anchoPapel, 2000)
         printer.DefaultPageSettings.PaperSize = tamanoPapel
 
+        RemoveHandler printer.PrintPage, AddressOf print_PrintPage
         AddHandler printer.PrintPage, AddressOf print_PrintPage
         printer.Print()
         ' The cedible copy is a separate, second print job after the normal copies, and it always
@@ -191,10 +192,11 @@ Public Class Doc_Termica_58mm
         '|******************************* EMISOR ***********************************************|
         '|**************************************************************************************|
         If File.Exists(_Logo) Then
-            Dim msgr As Image = Image.FromFile(_Logo)
-            ' The logo shares the top band with the header box. alto then advances by the box
-            ' height only, not by the logo's 60.
-            e.Graphics.DrawImage(msgr, 0, alto, 120, 60)
+            Using msgr As Image = Image.FromFile(_Logo)
+                ' The logo shares the top band with the header box. alto then advances by the box
+                ' height only, not by the logo's 60.
+                e.Graphics.DrawImage(msgr, 0, alto, 120, 60)
+            End Using
         End If
 
         alto = alto + (altoNecesario + 2)
@@ -215,7 +217,7 @@ Public Class Doc_Termica_58mm
             '|**************************************************************************************|
 
             EDito = .RznSoc
-            altoNecesario = calcularAltoNecesario(EDito, Fuente, e, 372)
+            altoNecesario = calcularAltoNecesario(EDito, FuenteTituloImpuesto, e, 372)
             e.Graphics.DrawString(EDito, FuenteTituloImpuesto, System.Drawing.Brushes.Black, New System.Drawing.Rectangle(15, alto, 372, altoNecesario), sf)
             alto = alto + (altoNecesario + 2)
 
@@ -490,15 +492,16 @@ Public Class Doc_Termica_58mm
                 End If
 
                 ' Only movements of type D are summed, so recargos add nothing. A percentage
-                ' applies to Afecto only: Afecto 10,000 with ValorDR 15 adds Math.Round(1,500) =
-                ' 1,500. An amount-type entry adds ValorDR as it stands.
+                ' applies to Afecto, or to Exento when flagged as exempt: Afecto 10,000 with
+                ' ValorDR 15 adds Math.Round(1,500) = 1,500. An amount-type entry adds ValorDR as it
+                ' stands.
                 For d As Integer = 0 To Doc.Item.DscRcgGlobal.Length - 1
                     If Doc.Item.DscRcgGlobal(d).TpoMov = DTEDefTypeDocumentoDscRcgGlobalTpoMov.D Then ' Descuentos
                         If Doc.Item.DscRcgGlobal(d).TpoValor = DineroPorcentajeType.Item Then 'Porcentaje
                             If Doc.Item.DscRcgGlobal(d).IndExeDRSpecified Then
                                 ' Descuentos globales con indicador de Exento
                                 If Doc.Item.DscRcgGlobal(d).IndExeDR = DTEDefTypeDocumentoDscRcgGlobalIndExeDR.Item1 Then
-                                    DescGlobalMonto += Math.Round((Afecto * Doc.Item.DscRcgGlobal(d).ValorDR) / 100)
+                                    DescGlobalMonto += Math.Round((Exento * Doc.Item.DscRcgGlobal(d).ValorDR) / 100)
                                 Else
                                     DescGlobalMonto += Math.Round((Afecto * Doc.Item.DscRcgGlobal(d).ValorDR) / 100)
                                 End If
@@ -694,14 +697,14 @@ Public Class Doc_Termica_58mm
 
     ''' <summary>
     ''' Formats the value as Decimal and left-pads it with spaces to largo characters. A non-numeric
-    ''' value or Nothing becomes 0. largo must be at least the formatted length; otherwise Space
-    ''' gets a negative count and throws ArgumentException.
+    ''' value or Nothing becomes 0. When the formatted text is already longer than largo, it is
+    ''' returned without padding.
     ''' </summary>
     Private Function Formato(ByVal fData As Object, ByVal Estilo As String, ByVal largo As Integer)
         If Not IsNumeric(fData) Then fData = 0
         If fData Is Nothing Then fData = 0
         fData = Format(CDec(fData), Estilo)
-        fData = Space((largo - Len(fData))) & fData
+        fData = Space(Math.Max(0, largo - Len(fData))) & fData
 
         Return fData
     End Function

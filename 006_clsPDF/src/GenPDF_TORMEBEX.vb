@@ -74,16 +74,16 @@ Public Class GenPDF_TORMEBEX
         Dim writer As PdfWriter = PdfWriter.GetInstance(myDocumento, msPdf)
 
         '** Drectorios de la configuración
-        _DirPlantilla = Trim(_DirPlantilla)
-        If Mid(_DirPlantilla, Len(_DirPlantilla) - 1, 1) <> "\" Then _DirPlantilla += "\"
-        ' From here on the field holds the full template path, e.g. folder\Plantilla_33.pdf for an
-        ' invoice. Set DirPlantilla again before each call on the same instance. Each document
+        Dim RutaPlantilla As String = Trim(_DirPlantilla)
+        If Right(RutaPlantilla, 1) <> "\" Then RutaPlantilla += "\"
+        ' The full template path is built in a local, e.g. folder\Plantilla_33.pdf for an
+        ' invoice, so the field keeps the folder. Each document
         ' type needs its own template file.
-        _DirPlantilla += "Plantilla_" & IdDoc & ".pdf"
+        RutaPlantilla += "Plantilla_" & IdDoc & ".pdf"
 
 
         '* PLANTILLA DE DATOS 
-        Dim reader As PdfReader = New PdfReader(_DirPlantilla)
+        Dim reader As PdfReader = New PdfReader(RutaPlantilla)
         ' The output page takes the size of the template's first page. The template page is
         ' stamped first, so all later text and tables lie on top of it.
         Dim size As Rectangle = reader.GetPageSize(1)
@@ -215,7 +215,7 @@ Public Class GenPDF_TORMEBEX
             cb.ShowTextAligned(PdfContentByte.ALIGN_LEFT, _clsDocumentoDTE.Item.Encabezado.Receptor.RznSocRecep, 95, 645, 0)
             cb.ShowTextAligned(PdfContentByte.ALIGN_LEFT, _clsDocumentoDTE.Item.Encabezado.Receptor.RUTRecep, 105, 635, 0)
             cb.ShowTextAligned(PdfContentByte.ALIGN_LEFT, _clsDocumentoDTE.Item.Encabezado.Receptor.DirRecep, 103, 624, 0)
-            cb.ShowTextAligned(PdfContentByte.ALIGN_LEFT, _clsDocumentoDTE.Item.Encabezado.Receptor.CiudadRecep, 130, 513, 0)
+            cb.ShowTextAligned(PdfContentByte.ALIGN_LEFT, _clsDocumentoDTE.Item.Encabezado.Receptor.CiudadRecep, 130, 613, 0)
             cb.ShowTextAligned(PdfContentByte.ALIGN_LEFT, _clsDocumentoDTE.Item.Encabezado.Receptor.CmnaRecep, 85, 602, 0)
         Else
             ' For type 45 only the business name is printed.
@@ -354,6 +354,8 @@ Public Class GenPDF_TORMEBEX
             miPdfPCell.BorderColorBottom = BaseColor.WHITE
             miPdfPCell.BorderWidthBottom = 0
             miTablaDetalle.AddCell(miPdfPCell)
+            TotalItemes += CDec(_clsDocumentoDTE.Item.Detalle(c).MontoItem)
+            TotalNeto += CDec(_clsDocumentoDTE.Item.Detalle(c).MontoItem)
 
         Next
 
@@ -585,7 +587,7 @@ Public Class GenPDF_TORMEBEX
                     colocaIVA += Convert.ToDecimal(_clsDocumentoDTE.Item.encabezado.Totales.MntNeto)
                     cb.ShowTextAligned(PdfContentByte.ALIGN_RIGHT, Format(Convert.ToDecimal(_clsDocumentoDTE.Item.Encabezado.Totales.MntNeto), "#,##0"), 586, 85, 0)
                 Else
-                    cb.ShowTextAligned(PdfContentByte.ALIGN_RIGHT, Convert.ToDecimal("0").ToString, 582, 170, 0)
+                    cb.ShowTextAligned(PdfContentByte.ALIGN_RIGHT, Convert.ToDecimal("0").ToString, 586, 85, 0)
                 End If
                 cb.ShowTextAligned(PdfContentByte.ALIGN_LEFT, Format(v_IVA, f_IVA), 435, 160, 0)
                 cb.ShowTextAligned(PdfContentByte.ALIGN_LEFT, "IVA RETENIDO ", 452, 160, 0)
@@ -703,6 +705,7 @@ Public Class GenPDF_TORMEBEX
         ' MemoryStream.ToArray still returns the buffer after the stream is closed.
         writer.Flush()
         myDocumento.Close()
+        reader.Close()
         msPdf.Close()
 
         PDFArray = msPdf.ToArray
@@ -725,10 +728,12 @@ Public Class GenPDF_TORMEBEX
         Dim pagesize As iTextSharp.text.Rectangle = Nothing
         Dim x, y As Single
         Dim nPageCount As Integer = 0
+        Dim fs As FileStream = Nothing
         Try
             reader = New iTextSharp.text.pdf.PdfReader(strRutaFicheroOriginal)
             pagesize = reader.GetPageSizeWithRotation(1)
-            stamper = New iTextSharp.text.pdf.PdfStamper(reader, New FileStream(strRutaFicheroDestino, FileMode.Create))
+            fs = New FileStream(strRutaFicheroDestino, FileMode.Create)
+            stamper = New iTextSharp.text.pdf.PdfStamper(reader, fs)
             image = iTextSharp.text.Image.GetInstance(strRutaImagen)
             image.ScalePercent(50.0F)
             x = (pagesize.Width - image.ScaledWidth) / 2
@@ -745,6 +750,12 @@ Public Class GenPDF_TORMEBEX
             stamper.Close()
             reader.Close()
         Catch ex As Exception
+            Try
+                If stamper IsNot Nothing Then stamper.Close()
+            Catch
+            End Try
+            If fs IsNot Nothing Then fs.Close()
+            If reader IsNot Nothing Then reader.Close()
             Throw ex
         End Try
     End Sub

@@ -228,8 +228,7 @@ Public Class AceptacionReclamo
 
     ''' <summary>
     ''' Registers the event in AccionDoc for the document given by Rut, DV, TpoDocto and Folio.
-    ''' On any exception it returns the empty respuestaTo created above, not Nothing, so callers
-    ''' cannot tell a failure apart by null.
+    ''' Any exception is rethrown with its message, so callers never receive an empty answer.
     ''' </summary>
     Public Function RegistrarEvento() As wsAceptacionReclamo.respuestaTo
         Dim resp As New wsAceptacionReclamo.respuestaTo
@@ -258,7 +257,7 @@ Public Class AceptacionReclamo
 
             Return resp
         Catch ex As Exception
-            Return resp
+            Throw New Exception(ex.Message)
         End Try
     End Function
 
@@ -292,8 +291,8 @@ Public Class AceptacionReclamo
     End Function
 
     ''' <summary>
-    ''' Returns "" on any exception, the same value as an empty answer from SII. The value is
-    ''' also kept in _fechaRecepcion.
+    ''' Any exception is rethrown with its message, so a failure is not taken for the empty
+    ''' answer SII gives a document it never received. The value is also kept in _fechaRecepcion.
     ''' </summary>
     Public Function Fecha_Resepcion() As String
         Try
@@ -314,7 +313,7 @@ Public Class AceptacionReclamo
 
             Return _fechaRecepcion
         Catch ex As Exception
-            Return ""
+            Throw New Exception(ex.Message)
         End Try
     End Function
 
@@ -369,6 +368,7 @@ Public Class AceptacionReclamo
             dtAdapter.Dispose()
             dsDocumento.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
 
@@ -488,6 +488,7 @@ Public Class AceptacionReclamo
             dtAdapter.Dispose()
             dsEnvios.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
     End Sub
@@ -626,11 +627,12 @@ Public Class AceptacionReclamo
                                                                  dtRow("DTEE_Folio"), dtRow("DTEE_Fecha_Emision"), _fechaRecepcion, Format(Val(Me._rut), "#,##0") & "-" & Me._dv,
                                                                          dtRow("DTEE_Nombre_Receptor"), Format(dtRow("DTEE_Monto_Total"), "#,##0"), _WEBPDFDTE + Encrip.Dato_Encriptado, histeventos)
 
-                            ' The Boolean result is not acted on; a failed send leaves no log
-                            ' entry, and the events are already stored, so a later run will
-                            ' not send them again.
+                            ' A failed send is logged; the events are already stored, so a
+                            ' later run will not send them again.
                             If email.Send(_Salida_From, _CorreoRechazo, "", "Reclamo de Documento por parte del Receptor.", histeventos, "", True) Then
                                 'Ok,Se envio con éxito.
+                            Else
+                                GuardarLog(FechaProc, "No se pudo enviar el correo de reclamo. RUT: " & Me._rut & "-" & Me._dv & " Tipo Docto: " & Me._tpoDocto & " Folio: " & Me._folio)
                             End If
                         End If
 
@@ -716,6 +718,7 @@ Public Class AceptacionReclamo
             dtAdapter.Dispose()
             dsDocumentoClientes.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
     End Sub
@@ -833,6 +836,7 @@ Public Class AceptacionReclamo
             dtAdapter.Dispose()
             dsLeerEmailsProv.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception("Error Busqueda de parametros: " & ex.Message)
         End Try
 
@@ -865,6 +869,7 @@ Public Class AceptacionReclamo
             Return o_Param
 
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception("Error Busqueda de parametros: " & ex.Message)
         End Try
 
@@ -964,6 +969,7 @@ Public Class AceptacionReclamo
             dtAdapter.Dispose()
             dsDocumentoPROV.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
     End Sub
@@ -988,6 +994,7 @@ Public Class AceptacionReclamo
             dtAdapter.Dispose()
             dsDocumento.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
 

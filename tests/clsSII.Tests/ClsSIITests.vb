@@ -89,6 +89,16 @@ Public Class ClsSIITests
     End Sub
 
     <Fact>
+    Public Sub AceptacionReclamo_informa_que_no_pudo_autentificarse_en_vez_de_una_respuesta_vacia()
+        Dim u = M.Urls()
+        Dim acepta As New clsSII.AceptacionReclamo With {.UrlSemilla = u.URL_Semilla, .UrlToken = u.URL_Token, .Certificado = Path.Combine(M.Carpeta, "no_existe.pfx"),
+            .ClaveCert = Material.ClaveEncriptada(), .UrlAceptacionReclamo = M.Sii.Url & "WSREGISTRORECLAMODTE/registroreclamodteservice",
+            .Rut = "76123456", .DV = "0", .TpoDocto = "33", .Folio = "7", .AccionDoc = "ACD"}
+        Assert.Throws(Of Exception)(Function() acepta.RegistrarEvento())
+        Assert.Throws(Of Exception)(Function() acepta.Fecha_Resepcion())
+    End Sub
+
+    <Fact>
     Public Sub ClteConfig_lee_lo_que_graba()
         Dim archivo = Application.StartupPath & "\ClteConfigServices.bin"
         Try

@@ -94,9 +94,8 @@ Public Class BuscarEmpresa
                 DTO_Empresa.EMPR_Clave_Certificado = dsParametros.Tables(0).Rows(0).Item("EMPR_Clave_Certificado").ToString
                 DTO_Empresa.EMPR_Rut_Envia = dsParametros.Tables(0).Rows(0).Item("EMPR_Rut_Envia").ToString
                 DTO_Empresa.EMPR_Nombre_Certificado = dsParametros.Tables(0).Rows(0).Item("EMPR_Certificado").ToString
-                ' Unlike the ToString reads, CStr throws on a DBNull subscription value instead of
-                ' yielding an empty string.
-                DTO_Empresa.EMPR_Suscripcion_SII = CStr(dsParametros.Tables(0).Rows(0).Item("EMPR_Suscripcion_SII"))
+                ' Like the other reads, a DBNull subscription value yields an empty string.
+                DTO_Empresa.EMPR_Suscripcion_SII = dsParametros.Tables(0).Rows(0).Item("EMPR_Suscripcion_SII").ToString
                 _Certificado = dsParametros.Tables(0).Rows(0).Item("EMPR_Certificado").ToString
             Else
                 ' DTO_Empresa and Certificado are not reset here, so they keep whatever an earlier
@@ -108,6 +107,7 @@ Public Class BuscarEmpresa
             dsParametros.Dispose()
 
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             ' Callers get a plain Exception with only the original message; the original type is
             ' not passed on.
             Throw New Exception(ex.Message)

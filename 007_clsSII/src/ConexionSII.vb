@@ -117,10 +117,11 @@ Public Class ConexionSII
         sig.SignedInfo.AddReference(refe)
 
         Dim kif As New KeyInfo
+        Dim cxt As X509Certificate2 = Nothing
         Try
             ' MachineKeySet keeps the private key in the machine key store rather than the user
             ' profile. Load errors are rethrown with the certificate path added.
-            Dim cxt As X509Certificate2 = New X509Certificate2(Certificado, pwd, X509KeyStorageFlags.MachineKeySet)
+            cxt = New X509Certificate2(Certificado, pwd, X509KeyStorageFlags.MachineKeySet)
             SignedXml.SigningKey = cxt.PrivateKey
             kif.AddClause(New RSAKeyValue(cxt.PrivateKey))
             kif.AddClause(New KeyInfoX509Data(cxt))
@@ -148,6 +149,7 @@ Public Class ConexionSII
         ' The signature element belongs to another document, so it must be imported before Doc can
         ' take it.
         Doc.DocumentElement.AppendChild(Doc.ImportNode(xmlDigitalSignature, True))
+        cxt.Reset()
 
 
     End Sub

@@ -232,6 +232,9 @@ Public Class Config
             Dim vObj As String = sr.ReadToEnd()
 
             _CnfgServ = Serializar.DesSerializeObjeto(Of ConfigServices)(vObj)
+
+            sr.Close()
+            sr.Dispose()
         Else
             ' Unlike the constructor, a missing file here is an error and no defaults are built;
             ' the instance loaded earlier stays in place.
@@ -317,6 +320,9 @@ Public Class ConfigInformix
             Dim vObj As String = sr.ReadToEnd()
 
             _CnfgInf = Serializar.DesSerializeObjeto(Of ConfInformix)(vObj)
+
+            sr.Close()
+            sr.Dispose()
         Else
             Throw New Exception("Falta configuración directorio del archivo " & nameConfigServices & ".")
         End If

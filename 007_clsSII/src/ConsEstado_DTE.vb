@@ -184,8 +184,6 @@ Public Class ConsEstado_DTE
 
                     End If
 
-                    num_intentos += 1
-
                 End Try
 
             Next

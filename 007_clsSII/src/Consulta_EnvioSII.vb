@@ -475,6 +475,7 @@ Public Class Consulta_EnvioSII
             Da.Dispose()
             dsDocumentos.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
     End Sub

@@ -55,10 +55,10 @@ Public Class DescargaSincronizado
         ' Cleared before the lookup, so an earlier result is never returned when this call finds
         ' nothing or throws.
         _TablaXML = ""
+        Dim objCn As Conexion = Nothing
+        Dim objrs As DataSet = Nothing
+        Dim ObjDa As OleDb.OleDbDataAdapter = Nothing
         Try
-            Dim objCn As Conexion
-            Dim objrs As DataSet
-            Dim ObjDa As OleDb.OleDbDataAdapter
             objCn = New Conexion
             objCn.Str_Conexion = _strConexion
             _Conn = objCn.AbrirConexion
@@ -79,16 +79,15 @@ Public Class DescargaSincronizado
             End If
 
 
-            objCn.CerrarConexion(_Conn)
-            ObjDa.Dispose()
-            objrs.Dispose()
-
         Catch ex As Exception
             ' If the lookup throws, Existe keeps the value it had from an earlier call or from the
             ' caller.
             Throw New Exception(ex.Message)
 
-
+        Finally
+            If objCn IsNot Nothing Then objCn.CerrarConexion(_Conn)
+            If ObjDa IsNot Nothing Then ObjDa.Dispose()
+            If objrs IsNot Nothing Then objrs.Dispose()
         End Try
 
     End Sub

@@ -127,10 +127,13 @@ Public Class Enviar_Libro_ECV
             ' dsLibro is a field reused across calls. Without Clear, Fill would add new rows after
             ' the old ones and those books would be sent again.
             dsLibro.Clear()
-            daLibro.Fill(dsLibro)
-            ' The connection closes before any network work. The loop reads from the disconnected
-            ' DataSet.
-            objConn.CerrarConexion(_Conn)
+            Try
+                daLibro.Fill(dsLibro)
+            Finally
+                ' The connection closes before any network work. The loop reads from the disconnected
+                ' DataSet.
+                objConn.CerrarConexion(_Conn)
+            End Try
 
             Dim drLibro As DataRow
 

@@ -129,8 +129,11 @@ Public Class Enviar_Libro_LCE
             ' dsLibro is a field reused across calls. Without Clear, Fill would add new rows after
             ' the old ones and those ledgers would be sent again.
             dsLibro.Clear()
-            daLibro.Fill(dsLibro)
-            objConn.CerrarConexion(_Conn)
+            Try
+                daLibro.Fill(dsLibro)
+            Finally
+                objConn.CerrarConexion(_Conn)
+            End Try
 
             Dim drLibro As DataRow
 

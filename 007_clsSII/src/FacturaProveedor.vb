@@ -555,6 +555,8 @@ Public Class FacturaProveedor
         _Giro = ""
         _Telefono = ""
         _detalle.Clear()
+        _detalleImpto.Clear()
+        _Afecto = 0
         _BOrden = "A"
         _BForma = "A"
         _Existe = False
@@ -588,8 +590,8 @@ Public Class FacturaProveedor
     End Sub
 
     ''' <summary>
-    ''' Stores the given amounts and percentages so that Grabar sends them. TotImpto enters the
-    ''' total only as this argument, and _MontoImpto is not updated in this branch. For example,
+    ''' Stores the given amounts and percentages so that Grabar sends them. TotImpto is kept as
+    ''' _MontoImpto in this branch and enters the total. For example,
     ''' 10000 affected, 2000 exempt, 5%, 19% and a TotImpto of 0 give 13205.
     ''' </summary>
     Public Sub Calcular_DTE(ByVal MontoAfecto As Double, ByVal MontoExento As Double, ByVal PorcentajeDescto As Double, ByVal PorcentajeIVA As Double, ByVal TotImpto As Double, ByVal PorImpto As Double)
@@ -610,7 +612,8 @@ Public Class FacturaProveedor
             _TotalDescto = _MtoDesctoAfecto + _MtoDesctoExento
             _Neto = _SubTotal - _MtoDesctoAfecto - MontoExento
             _MontoIVA = Math.Round((_Neto * _PorIva) / 100 + 0.0001, 0)
-            _TotalDocto = (_Neto + _Exento) - _MtoDesctoExento + _MontoIVA + TotImpto
+            _MontoImpto = TotImpto
+            _TotalDocto = (_Neto + _Exento) - _MtoDesctoExento + _MontoIVA + _MontoImpto
         End If
     End Sub
 
@@ -649,6 +652,7 @@ Public Class FacturaProveedor
             Catch ex As Exception
                 ' Database errors are not rethrown; they reach the caller only through msgError,
                 ' after an HTML line break.
+                If Not _Conn Is Nothing Then _Conn.Close()
                 _Error = "Existen problemas al actualizar BD. Contáctese con el Administrador del Sistema.<BR>" & ex.Message
             End Try
         End If
@@ -696,7 +700,7 @@ Public Class FacturaProveedor
         If _RutReceptor.RUT = 0 Then
             _Error += "- Debe ingresar el Rut del Emisor." & vbCrLf
         End If
-        If IsNothing(_FechaEmision) Then
+        If _FechaEmision = Date.MinValue Then
             _Error += "- Debe ingresar la fecha de emisión del documento." & vbCrLf
         End If
         If IsNothing(_FechaVcto) Then
@@ -932,6 +936,7 @@ Public Class FacturaProveedor
                                                 "@TipoDocto=" & _TipoDocto & ",@NroDocto=" & _NroDocto, _
                                                 _Conn)
 
+                dsDocto.Clear()
                 Ad.Fill(dsDocto)
                 If dsDocto.Tables(0).Rows.Count > 0 Then
                     ' A document whose DTEP_Estado is 1 is treated as not found, and the fields
@@ -1011,6 +1016,7 @@ Public Class FacturaProveedor
                 sConn.CerrarConexion(_Conn)
                 dsDocto.Dispose()
             Catch ex As Exception
+                If Not _Conn Is Nothing Then _Conn.Close()
                 _Error = ex.Message
             End Try
         End If

@@ -629,8 +629,11 @@ Public Class FacturaProveedorCorreos
         _Telefono = ""
 
 
-        ' Removes the line items added through AgregarDetalle.
+        ' Removes the line items added through AgregarDetalle and the tax entries added through
+        ' AgregarDetalleImpuesto.
         _detalle.Clear()
+        _detalleImpto.Clear()
+        _Afecto = 0
 
         ' Returns the search options to their default "A" and drops any message left by an earlier
         ' Grabar.
@@ -648,6 +651,7 @@ Public Class FacturaProveedorCorreos
     ''' entries as one XML string.
     ''' </summary>
     Public Sub Grabar()
+        Dim da As OleDb.OleDbDataAdapter = Nothing
 
         Try
             Dim dsExiste As New DataSet
@@ -658,8 +662,6 @@ Public Class FacturaProveedorCorreos
             ' Uses the connection string set through strConexion, which must be assigned before
             ' calling.
             _Conn = cnn.AbrirConexion
-
-            Dim da As OleDb.OleDbDataAdapter
 
             Dim sXML As String = ""
             ' The document is reloaded on every call, so elements from an earlier Grabar do not
@@ -690,6 +692,8 @@ Public Class FacturaProveedorCorreos
             ' Clear, so a message from an earlier failed call remains after a later successful
             ' one.
             _Error = "Existen problemas al actualizar BD. Contáctese con el Administrador del Sistema.<BR>" & ex.Message
+            If da IsNot Nothing Then da.Dispose()
+            If _Conn IsNot Nothing Then _Conn.Close()
         End Try
 
     End Sub

@@ -68,6 +68,7 @@ Public Class FirmarDTE
             dsFirmarDTE.Dispose()
 
         Catch ex As Exception
+            If Not _Conn Is Nothing Then _Conn.Close()
             ' Only the message is kept; type and stack trace are lost.
             Throw New Exception(ex.Message)
         End Try

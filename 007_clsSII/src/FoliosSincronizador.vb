@@ -105,6 +105,7 @@ Public Class FoliosSincronizador
             myDs.Dispose()
 
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
     End Sub

@@ -13,7 +13,7 @@ Imports xsdEnvioDTE_v10
 ''' </summary>
 Public Class GenPDF_Proveedores
 
-    Dim _DirPlantilla As String = "PlantillaCompra.pdf"
+    Dim _DirPlantilla As String = ""
     Dim v_IVA As Double
     Dim f_IVA As String
     Sub New()
@@ -117,14 +117,15 @@ Public Class GenPDF_Proveedores
 
         RootPath = Trim(RootPath)
 
-        ' The configured value is treated as a directory: a separator is ensured and the fixed
-        ' file name is always appended.
-        If Not Mid(RootPath, Len(RootPath) - 1, 1) = "\" Then
+        ' The configured value is treated as a directory: a separator is ensured when it is not
+        ' empty and the fixed file name is always appended.
+        If Len(RootPath) > 0 AndAlso Not Right(RootPath, 1) = "\" Then
             RootPath &= "\"
         End If
         RootPath &= "PlantillaCompra.pdf"
 
         _pdfReader = New PdfReader(RootPath)
+        Try
 
         ' Only the first template page is used, and it is drawn once. Anything that Document.Add
         ' pushes onto a later page lands on a blank page.
@@ -320,7 +321,7 @@ Public Class GenPDF_Proveedores
                 _Texto2 = "ELECTRONICA"
             Case 111
                 _Texto1 = "NOTA DE DEBITO DE"
-                _Texto2 = "ELECTRONICA"
+                _Texto2 = "EXPORTACION ELECTRONICA"
             Case 112
                 _Texto1 = "NOTA DE CREDITO DE"
                 _Texto2 = "EXPORTACION ELECTRONICA"
@@ -549,9 +550,8 @@ Public Class GenPDF_Proveedores
             _CellPDF.BorderWidthBottom = 0
             _PdfCeldas.AddCell(_CellPDF)
 
-            ' Only lines that carry IndExe enter the totals. IndExe 1 adds to NetoAfecto, any
-            ' other value to Mnt_Impuesto, and Detalle_4 is the sum of both. Lines without IndExe
-            ' are shown but add nothing to the subtotal.
+            ' IndExe 1 adds to NetoAfecto, any other value to Mnt_Impuesto, and Detalle_4 is the
+            ' sum of both. Lines without IndExe add to Mnt_Impuesto and to the subtotal.
             If Not IsNothing(_clsDocumentoDTE.Item.Detalle(Hasta).IndExe) Then
                 If _clsDocumentoDTE.Item.Detalle(Hasta).IndExe = 1 Then
                     NetoAfecto += _clsDocumentoDTE.Item.Detalle(Hasta).MontoItem
@@ -589,7 +589,15 @@ Public Class GenPDF_Proveedores
                         End If
                     Else
                         If _clsDocumentoDTE.Item.DscRcgGlobal(Fct).TpoMov.ToString = "R" Then
-                            SumD += _clsDocumentoDTE.Item.DscRcgGlobal(Fct).ValorDR
+                            If _clsDocumentoDTE.Item.DscRcgGlobal(Fct).TpoValor = xsdDTE_V10.DineroPorcentajeType.Item Then
+                                If _clsDocumentoDTE.Item.DscRcgGlobal(Fct).IndExeDR = 1 Then
+                                    SumD += Math.Round(((NetoAfecto * _clsDocumentoDTE.Item.DscRcgGlobal(Fct).ValorDR) / 100))
+                                Else
+                                    SumD += Math.Round(((Mnt_Impuesto * _clsDocumentoDTE.Item.DscRcgGlobal(Fct).ValorDR) / 100))
+                                End If
+                            Else
+                                SumD += _clsDocumentoDTE.Item.DscRcgGlobal(Fct).ValorDR
+                            End If
                         End If
                     End If
                 Next
@@ -728,15 +736,15 @@ Public Class GenPDF_Proveedores
 
         If TipoDoc = 33 Or TipoDoc = 34 Then
             I_ImpReten = ""
-            ' Only the last retained tax amount is kept, because each pass overwrites I_ImpReten.
-            ' It is stored as an unformatted culture string.
+            ' Each pass adds to I_ImpReten, so it holds the sum of the retained tax amounts. It is
+            ' stored as an unformatted culture string.
             If Not IsNothing(_clsDocumentoDTE.Item.Encabezado.Totales.ImptoReten) Then
                 For NumImp = 0 To (_clsDocumentoDTE.Item.Encabezado.Totales.ImptoReten.Length - 1)
-                    I_ImpReten = CStr(Convert.ToDecimal(_clsDocumentoDTE.Item.Encabezado.Totales.ImptoReten(NumImp).MontoImp))
+                    I_ImpReten = CStr(If(I_ImpReten = "", 0D, Convert.ToDecimal(I_ImpReten)) + Convert.ToDecimal(_clsDocumentoDTE.Item.Encabezado.Totales.ImptoReten(NumImp).MontoImp))
                 Next
             End If
             _cb.SetFontAndSize(_CourierBoldFont, 8)
-            _cb.ShowTextAligned(PdfContentByte.ALIGN_LEFT, NotaPedido, 465, 636, 0)
+            _cb.ShowTextAligned(PdfContentByte.ALIGN_LEFT, NotaPedido, 465 + _CourierBoldFont.GetWidthPoint(OrdenCompra & "   ", 8), 635, 0)
             _cb.SetFontAndSize(_CourierBoldFont, 8)
             _cb.ShowTextAligned(PdfContentByte.ALIGN_LEFT, OrdenCompra, 465, 635, 0)
             _cb.SetFontAndSize(_CourierBoldFont, 8)
@@ -804,7 +812,7 @@ Public Class GenPDF_Proveedores
                 End If
                 _cb.ShowTextAligned(PdfContentByte.ALIGN_LEFT, "TOTAL", 450, 45, 0)
                 If Not IsNothing(_clsDocumentoDTE.Item.encabezado.Totales.MntTotal) Then
-                    _cb.ShowTextAligned(PdfContentByte.ALIGN_RIGHT, Format(Convert.ToDecimal(_clsDocumentoDTE.Item.Encabezado.Totales.MntTotal), "#,##0"), 556, 50, 0)
+                    _cb.ShowTextAligned(PdfContentByte.ALIGN_RIGHT, Format(Convert.ToDecimal(_clsDocumentoDTE.Item.Encabezado.Totales.MntTotal), "#,##0"), 556, 45, 0)
                 End If
             End If
         End If
@@ -818,11 +826,11 @@ Public Class GenPDF_Proveedores
         If TipoDoc = 56 Or TipoDoc = 61 Then
             _cb.SetFontAndSize(_CourierFont, 8)
             Retenedor = ""
-            ' As with type 33, only the last retained tax entry survives the loop. An empty
-            ' Retenedor selects the plain layout below.
+            ' As with type 33, the retained tax entries are summed. An empty Retenedor selects the
+            ' plain layout below.
             If Not IsNothing(_clsDocumentoDTE.Item.Encabezado.Totales.ImptoReten) Then
                 For HastaDr = 0 To (_clsDocumentoDTE.Item.Encabezado.Totales.ImptoReten.Length - 1)
-                    Retenedor = CStr(Convert.ToDecimal(_clsDocumentoDTE.Item.Encabezado.Totales.ImptoReten(HastaDr).MontoImp))
+                    Retenedor = CStr(If(Retenedor = "", 0D, Convert.ToDecimal(Retenedor)) + Convert.ToDecimal(_clsDocumentoDTE.Item.Encabezado.Totales.ImptoReten(HastaDr).MontoImp))
                 Next
             End If
             _cb.SetFontAndSize(_arialFont, 8)
@@ -844,7 +852,7 @@ Public Class GenPDF_Proveedores
                 End If
                 If Not IsNothing(_clsDocumentoDTE.Item.encabezado.Totales.IVANoRet) Then
                     TotInt = Convert.ToInt32(TotInt + Convert.ToDecimal(_clsDocumentoDTE.Item.encabezado.Totales.IVANoRet))
-                    _cb.ShowTextAligned(PdfContentByte.ALIGN_LEFT, "IVA NO RETENIDO ", 452, 140, 0)
+                    _cb.ShowTextAligned(PdfContentByte.ALIGN_LEFT, "IVA NO RETENIDO ", 452, 130, 0)
                     _cb.ShowTextAligned(PdfContentByte.ALIGN_RIGHT, Format(Convert.ToDecimal(_clsDocumentoDTE.Item.encabezado.Totales.IVANoRet), "#,##0"), 570, 75, 0)
                     _cb.ShowTextAligned(PdfContentByte.ALIGN_LEFT, "Sub-Total", 452, 120, 0)
                     _cb.ShowTextAligned(PdfContentByte.ALIGN_RIGHT, Format(Convert.ToDecimal(TotInt), "#,##0"), 582, 120, 0)
@@ -863,7 +871,7 @@ Public Class GenPDF_Proveedores
                 If Not IsNothing(_clsDocumentoDTE.Item.encabezado.Totales.MntTotal) Then
                     _cb.ShowTextAligned(PdfContentByte.ALIGN_RIGHT, Format(Convert.ToDecimal(_clsDocumentoDTE.Item.encabezado.Totales.MntTotal), "#,##0"), 570, 45, 0)
                 Else
-                    _cb.ShowTextAligned(PdfContentByte.ALIGN_RIGHT, CStr(Convert.ToDecimal("0")), 581, 90, 0)
+                    _cb.ShowTextAligned(PdfContentByte.ALIGN_RIGHT, CStr(Convert.ToDecimal("0")), 570, 45, 0)
                 End If
             Else
                 _cb.ShowTextAligned(PdfContentByte.ALIGN_LEFT, "NETO", 450, 90, 0)
@@ -907,8 +915,11 @@ Public Class GenPDF_Proveedores
         _DocPDF.Close()
 
         ' obtener el documento en una area de memoria
-        PDFArray = _Stream.GetBuffer()
+        PDFArray = _Stream.ToArray()
         _PdfWriter.Close()
+        Finally
+            _pdfReader.Close()
+        End Try
     End Sub
     ''' <summary>
     ''' Builds a borderless table cell. Colspan is set only above 1. The fixed height of 8 keeps

@@ -10,7 +10,7 @@ Imports iTextSharp.text.pdf
 ''' points. The write-only properties must be set before GeneraPDF runs.
 ''' </summary>
 Public Class GenPDF_Proveedores_STD
-    Private _DirPlantilla As String = "PlantillaCompra.pdf"
+    Private _DirPlantilla As String = ""
     Private v_IVA As Double = 19
     ''' <summary>
     ''' The backslash makes the percent sign literal, so Format(19, "##\%") gives "19%". A bare %
@@ -119,16 +119,17 @@ Public Class GenPDF_Proveedores_STD
         Dim _memory As New MemoryStream
         Dim _ArStream As Byte()
         Dim iWriter As PdfWriter = PdfWriter.GetInstance(iDoc, _memory)
-        _DirPlantilla = Trim(_DirPlantilla)
+        Dim rutaPlantilla As String = Trim(_DirPlantilla)
 
         ' _DirPlantilla is treated as a folder here, and the template file name is always
         ' appended.
-        If Not Mid(_DirPlantilla, Len(_DirPlantilla) - 1, 1) = "\" Then _DirPlantilla += "\"
-        _DirPlantilla += "PlantillaCompra.pdf"
+        If Len(rutaPlantilla) > 0 AndAlso Not Right(rutaPlantilla, 1) = "\" Then rutaPlantilla += "\"
+        rutaPlantilla += "PlantillaCompra.pdf"
 
         ' The output page takes its size from the template's first page. SetPageSize must run
         ' before Open so that the first page already has that size.
-        Dim lector3 As New PdfReader(_DirPlantilla)
+        Dim lector3 As New PdfReader(rutaPlantilla)
+        Try
         Dim tam As Rectangle = lector3.GetPageSize(1)
         iDoc.SetPageSize(New Rectangle(tam.Width, tam.Height))
         iDoc.Open()
@@ -352,7 +353,7 @@ Public Class GenPDF_Proveedores_STD
                 s_Documento2 = "ELECTRONICA"
             Case 111
                 s_Documento = "NOTA DE DEBITO DE"
-                s_Documento2 = "ELECTRONICA"
+                s_Documento2 = "EXPORTACION ELECTRONICA"
             Case 112
                 s_Documento = "NOTA DE CREDITO DE"
                 s_Documento2 = "EXPORTACION ELECTRONICA"
@@ -461,7 +462,7 @@ Public Class GenPDF_Proveedores_STD
                     c1 = New PdfPCell(New Phrase(_clsDocumentoDTE.Item.Detalle(x_folio).NmbItem, FuentePDF8L))
                 End If
             Else
-                If Not _clsDocumentoDTE.Item.Detalle(x_folio).DescItem Is Nothing Then
+                If Not _clsDocumentoDTE.Item.Detalle(x_folio).DscItem Is Nothing Then
                     c1 = New PdfPCell(New Phrase(_clsDocumentoDTE.Item.Detalle(x_folio).DscItem, FuentePDF8L))
                 Else
                     c1 = New PdfPCell(New Phrase("", FuentePDF8L))
@@ -521,11 +522,10 @@ Public Class GenPDF_Proveedores_STD
             c1.BorderWidthBottom = 0
             pdfTemp4.AddCell(c1)
 
-            ' Only lines that carry IndExe count toward the totals. IndExe 1 adds to Exento, any
-            ' other value adds to grabado, and both add to otros. A line without IndExe adds to
-            ' none of them, and otros is what prints as the subtotal. Example: a line of 10,000
-            ' with IndExe 0 and one of 2,000 with IndExe 1 give grabado 10,000, Exento 2,000 and
-            ' otros 12,000.
+            ' IndExe 1 adds to Exento, any other value adds to grabado, and both add to otros.
+            ' IndExe is an enum, never Nothing, so a line without IndExe adds to grabado. otros is
+            ' what prints as the subtotal. Example: a line of 10,000 with IndExe 0 and one of 2,000
+            ' with IndExe 1 give grabado 10,000, Exento 2,000 and otros 12,000.
             If Not IsNothing(_clsDocumentoDTE.Item.Detalle(x_folio).IndExe) Then
                 If _clsDocumentoDTE.Item.Detalle(x_folio).IndExe = 1 Then
                     Exento += _clsDocumentoDTE.Item.Detalle(x_folio).MontoItem
@@ -551,6 +551,10 @@ Public Class GenPDF_Proveedores_STD
         Do Until iGoodPPT = ColumnText.NO_MORE_TEXT
             colTexto.SetSimpleColumn(10, 80, 380, iDoc.PageSize.Height, 20, Element.ALIGN_LEFT)
             iGoodPPT = colTexto.Go()
+            If ColumnText.HasMoreText(iGoodPPT) Then
+                iDoc.NewPage()
+                cb.AddTemplate(page3, 0, 0)
+            End If
         Loop
 
         Dim tDesc As Decimal = 0
@@ -583,7 +587,15 @@ Public Class GenPDF_Proveedores_STD
                     Else
                         ' Option Compare Text makes this string comparison ignore case.
                         If _clsDocumentoDTE.Item.DscRcgGlobal(i).TpoMov.ToString = "R" Then
-                            tRecar = tRecar + _clsDocumentoDTE.Item.DscRcgGlobal(i).ValorDR
+                            If _clsDocumentoDTE.Item.DscRcgGlobal(i).TpoValor = xsdDTE_V10.DineroPorcentajeType.Item Then
+                                If _clsDocumentoDTE.Item.DscRcgGlobal(i).IndExeDR = 1 Then
+                                    tRecar = tRecar + Math.Round((Exento * _clsDocumentoDTE.Item.DscRcgGlobal(i).ValorDR) / 100)
+                                Else
+                                    tRecar = tRecar + Math.Round((grabado * _clsDocumentoDTE.Item.DscRcgGlobal(i).ValorDR) / 100)
+                                End If
+                            Else
+                                tRecar = tRecar + _clsDocumentoDTE.Item.DscRcgGlobal(i).ValorDR
+                            End If
                         End If
                     End If
 
@@ -702,12 +714,14 @@ Public Class GenPDF_Proveedores_STD
             Dim i_Det As Integer
 
 
-            ' Each pass overwrites w_OtrosImptos, so only the last ImptoReten amount survives. It
-            ' is printed without number formatting.
+            ' The ImptoReten amounts are summed into w_OtrosImptos, which is printed without
+            ' number formatting.
             If Not IsNothing(_clsDocumentoDTE.Item.Encabezado.Totales.ImptoReten) Then
+                Dim d_OtrosImptos As Decimal = 0
                 For i_Det = 0 To _clsDocumentoDTE.Item.Encabezado.Totales.ImptoReten.Length - 1
-                    w_OtrosImptos = Convert.ToDecimal(_clsDocumentoDTE.Item.Encabezado.Totales.ImptoReten(i_Det).MontoImp)
+                    d_OtrosImptos += Convert.ToDecimal(_clsDocumentoDTE.Item.Encabezado.Totales.ImptoReten(i_Det).MontoImp)
                 Next i_Det
+                w_OtrosImptos = d_OtrosImptos
             End If
 
 
@@ -715,7 +729,7 @@ Public Class GenPDF_Proveedores_STD
             cb.SetFontAndSize(BASE_FONT_B, 8)
 
 
-            cb.ShowTextAligned(PdfContentByte.ALIGN_LEFT, nombre_contacto, 465, 636, 0)
+            cb.ShowTextAligned(PdfContentByte.ALIGN_LEFT, nombre_contacto, 465 + BASE_FONT_B.GetWidthPoint(Id_O_compra & "   ", 8), 635, 0)
 
             cb.SetFontAndSize(BASE_FONT_B, 8)
             cb.ShowTextAligned(PdfContentByte.ALIGN_LEFT, Id_O_compra, 465, 635, 0)
@@ -790,7 +804,7 @@ Public Class GenPDF_Proveedores_STD
 
                 cb.ShowTextAligned(PdfContentByte.ALIGN_LEFT, "TOTAL", 450, 45, 0)
 
-                If Not IsNothing(_clsDocumentoDTE.Item.encabezado.Totales.MntTotal) Then cb.ShowTextAligned(PdfContentByte.ALIGN_RIGHT, Format(Convert.ToDecimal(_clsDocumentoDTE.Item.Encabezado.Totales.MntTotal), "#,##0"), 556, 50, 0)
+                If Not IsNothing(_clsDocumentoDTE.Item.encabezado.Totales.MntTotal) Then cb.ShowTextAligned(PdfContentByte.ALIGN_RIGHT, Format(Convert.ToDecimal(_clsDocumentoDTE.Item.Encabezado.Totales.MntTotal), "#,##0"), 556, 45, 0)
 
             End If
 
@@ -811,7 +825,7 @@ Public Class GenPDF_Proveedores_STD
             If Not IsNothing(_clsDocumentoDTE.Item.Encabezado.Totales.ImptoReten) Then
                 Dim i_Det As Integer
                 For i_Det = 0 To _clsDocumentoDTE.Item.Encabezado.Totales.ImptoReten.Length - 1
-                    w_NetoTotal = Convert.ToDecimal(_clsDocumentoDTE.Item.Encabezado.Totales.ImptoReten(i_Det).MontoImp)
+                    w_NetoTotal = If(w_NetoTotal = "", 0D, Convert.ToDecimal(w_NetoTotal)) + Convert.ToDecimal(_clsDocumentoDTE.Item.Encabezado.Totales.ImptoReten(i_Det).MontoImp)
                 Next i_Det
             End If
 
@@ -843,7 +857,7 @@ Public Class GenPDF_Proveedores_STD
 
                 If Not IsNothing(_clsDocumentoDTE.Item.encabezado.Totales.IVANoRet) Then
                     TT = TT + Convert.ToDecimal(_clsDocumentoDTE.Item.encabezado.Totales.IVANoRet)
-                    cb.ShowTextAligned(PdfContentByte.ALIGN_LEFT, "IVA NO RETENIDO ", 452, 140, 0)
+                    cb.ShowTextAligned(PdfContentByte.ALIGN_LEFT, "IVA NO RETENIDO ", 452, 130, 0)
                     cb.ShowTextAligned(PdfContentByte.ALIGN_RIGHT, Format(Convert.ToDecimal(_clsDocumentoDTE.Item.encabezado.Totales.IVANoRet), "#,##0"), 570, 75, 0)
                     cb.ShowTextAligned(PdfContentByte.ALIGN_LEFT, "Sub-Total", 452, 120, 0)
                     cb.ShowTextAligned(PdfContentByte.ALIGN_RIGHT, Format(Convert.ToDecimal(TT), "#,##0"), 582, 120, 0)
@@ -863,7 +877,7 @@ Public Class GenPDF_Proveedores_STD
                 If Not IsNothing(_clsDocumentoDTE.Item.encabezado.Totales.MntTotal) Then
                     cb.ShowTextAligned(PdfContentByte.ALIGN_RIGHT, Format(Convert.ToDecimal(_clsDocumentoDTE.Item.encabezado.Totales.MntTotal), "#,##0"), 570, 45, 0)
                 Else
-                    cb.ShowTextAligned(PdfContentByte.ALIGN_RIGHT, Convert.ToDecimal("0"), 581, 90, 0)
+                    cb.ShowTextAligned(PdfContentByte.ALIGN_RIGHT, Convert.ToDecimal("0"), 570, 45, 0)
                 End If
 
 
@@ -916,8 +930,11 @@ Public Class GenPDF_Proveedores_STD
         ' Closing the document writes the remaining content and the trailer into _memory, so the
         ' buffer is read only after this call.
         iDoc.Close()
-        PDFArray = _memory.GetBuffer()
+        PDFArray = _memory.ToArray()
         iWriter.Close()
+        Finally
+            lector3.Close()
+        End Try
 
     End Sub
 

@@ -11,7 +11,7 @@ Imports iTextSharp.text.html
 Imports System.IO
 
 Public Class GenPDF_Proveedores_Obdelio
-    Private _DirPlantilla As String = "PlantillaCompra.pdf"
+    Private _DirPlantilla As String = ""
     Private v_IVA As Double = 19.0, f_IVA As String = "##\%"
     Private _f_recepcion As String = ""
     Private _codigoProveedor As String = ""
@@ -125,16 +125,17 @@ Public Class GenPDF_Proveedores_Obdelio
         Dim MSDocumento As New MemoryStream()        'Para el documento Final
         Dim Writer As PdfWriter = PdfWriter.GetInstance(copyDocument, MSDocumento)   'Se inicializa para escribir en el documento
 
-        ' The path is rebuilt in the field itself, so the result carries over to the next call on
+        ' The path is built in a local copy, so the field keeps the folder for the next call on
         ' the same instance.
-        _DirPlantilla = Trim(_DirPlantilla)
-        If Mid(_DirPlantilla, Len(_DirPlantilla) - 1, 1) <> "\" Then _DirPlantilla = _DirPlantilla & "\"
+        Dim sRutaPlantilla As String = Trim(_DirPlantilla)
+        If sRutaPlantilla <> "" AndAlso Right(sRutaPlantilla, 1) <> "\" Then sRutaPlantilla = sRutaPlantilla & "\"
         ' The fixed file name is always appended, so DirPlantilla is read as the folder that holds
         ' the template.
-        _DirPlantilla = _DirPlantilla & "PlantillaCompra.pdf"
+        sRutaPlantilla = sRutaPlantilla & "PlantillaCompra.pdf"
 
         '------------------------------------------------
-        Reader = New PdfReader(_DirPlantilla)
+        Reader = New PdfReader(sRutaPlantilla)
+        Try
         '-----------------------------------------------    
         psize = Reader.GetPageSize(1)
         ' The output page takes the size of the template's first page.
@@ -351,7 +352,7 @@ Public Class GenPDF_Proveedores_Obdelio
                 segundaLinea = "ELECTRONICA"
             Case 111
                 tipoDocumetno = "NOTA DE DEBITO DE"
-                segundaLinea = "ELECTRONICA"
+                segundaLinea = "EXPORTACION ELECTRONICA"
             Case 112
                 tipoDocumetno = "NOTA DE CREDITO DE"
                 segundaLinea = "EXPORTACION ELECTRONICA"
@@ -582,9 +583,17 @@ Public Class GenPDF_Proveedores_Obdelio
                             MontoDesc = MontoDesc + _clsDocumentoDTE.Item.DscRcgGlobal(i).ValorDR 'MONTO
                         End If
                     Else
-                        ' Surcharges add ValorDR as given, without looking at TpoValor.
+                        ' Surcharges follow the same percentage and amount rules as discounts.
                         If _clsDocumentoDTE.Item.DscRcgGlobal(i).TpoMov.ToString = "R" Then
-                            MontoRecDesc = MontoRecDesc + _clsDocumentoDTE.Item.DscRcgGlobal(i).ValorDR
+                            If _clsDocumentoDTE.Item.DscRcgGlobal(i).TpoValor = xsdDTE_V10.DineroPorcentajeType.Item Then 'PORCENTAJE
+                                If _clsDocumentoDTE.Item.DscRcgGlobal(i).IndExeDR = 1 Then 'BENEFICIO
+                                    MontoRecDesc = MontoRecDesc + Math.Round((MontoExenos * _clsDocumentoDTE.Item.DscRcgGlobal(i).ValorDR) / 100)
+                                Else 'AFECTO
+                                    MontoRecDesc = MontoRecDesc + Math.Round((Valor_IVA * _clsDocumentoDTE.Item.DscRcgGlobal(i).ValorDR) / 100)
+                                End If
+                            Else  'valor ABSOLUTO
+                                MontoRecDesc = MontoRecDesc + _clsDocumentoDTE.Item.DscRcgGlobal(i).ValorDR
+                            End If
                         End If
                     End If
                 Next
@@ -707,10 +716,10 @@ Public Class GenPDF_Proveedores_Obdelio
         If sTipoDoc = 33 Or sTipoDoc = 34 Then
             Dim IvaRet As String = ""
             If Not IsNothing(_clsDocumentoDTE.Item.Encabezado.Totales.ImptoReten) Then
-                ' Each pass overwrites IvaRet, so only the last retained-tax amount is kept. It is
+                ' Each pass adds to IvaRet, so it holds the sum of the retained-tax amounts. It is
                 ' stored as text in the current culture and printed unformatted next to OTROS IMP.
                 For y As Integer = 0 To _clsDocumentoDTE.Item.Encabezado.Totales.ImptoReten.Length - 1
-                    IvaRet = Convert.ToDecimal(_clsDocumentoDTE.Item.Encabezado.Totales.ImptoReten(y).MontoImp)
+                    IvaRet = If(IvaRet = "", 0D, Convert.ToDecimal(IvaRet)) + Convert.ToDecimal(_clsDocumentoDTE.Item.Encabezado.Totales.ImptoReten(y).MontoImp)
                 Next y
             End If
             If Not IsNothing(_clsDocumentoDTE.Item.encabezado.RUTSolicita) Then
@@ -786,7 +795,7 @@ Public Class GenPDF_Proveedores_Obdelio
                 End If
                 cb11.ShowTextAligned(PdfContentByte.ALIGN_LEFT, "TOTAL", 450, 45, 0)
                 If Not IsNothing(_clsDocumentoDTE.Item.encabezado.Totales.MntTotal) Then
-                    cb11.ShowTextAligned(PdfContentByte.ALIGN_RIGHT, Format(Convert.ToDecimal(_clsDocumentoDTE.Item.Encabezado.Totales.MntTotal), "#,##0"), 556, 50, 0)
+                    cb11.ShowTextAligned(PdfContentByte.ALIGN_RIGHT, Format(Convert.ToDecimal(_clsDocumentoDTE.Item.Encabezado.Totales.MntTotal), "#,##0"), 556, 45, 0)
                 End If
             End If
         End If
@@ -800,9 +809,9 @@ Public Class GenPDF_Proveedores_Obdelio
             Dim MontoNetoNC As String = ""
 
             If Not IsNothing(_clsDocumentoDTE.Item.Encabezado.Totales.ImptoReten) Then
-                ' Each pass overwrites total, so only the last MontoImp is kept.
+                ' Each pass adds to total, so it holds the sum of every MontoImp.
                 For y As Integer = 0 To _clsDocumentoDTE.Item.Encabezado.Totales.ImptoReten.Length - 1
-                    total = Convert.ToDecimal(_clsDocumentoDTE.Item.Encabezado.Totales.ImptoReten(y).MontoImp)
+                    total = If(total = "", 0D, Convert.ToDecimal(total)) + Convert.ToDecimal(_clsDocumentoDTE.Item.Encabezado.Totales.ImptoReten(y).MontoImp)
                 Next y
             End If
             cb11.SetFontAndSize(TBF14, 8)
@@ -833,7 +842,7 @@ Public Class GenPDF_Proveedores_Obdelio
 
                 If Not IsNothing(_clsDocumentoDTE.Item.encabezado.Totales.IVANoRet) Then
                     DescuentoNoGlobal = DescuentoNoGlobal + Convert.ToDecimal(_clsDocumentoDTE.Item.encabezado.Totales.IVANoRet)
-                    cb11.ShowTextAligned(PdfContentByte.ALIGN_LEFT, "IVA NO RETENIDO ", 452, 140, 0)
+                    cb11.ShowTextAligned(PdfContentByte.ALIGN_LEFT, "IVA NO RETENIDO ", 452, 130, 0)
                     cb11.ShowTextAligned(PdfContentByte.ALIGN_RIGHT, Format(Convert.ToDecimal(_clsDocumentoDTE.Item.encabezado.Totales.IVANoRet), "#,##0"), 570, 75, 0)
 
                     cb11.ShowTextAligned(PdfContentByte.ALIGN_LEFT, "Sub-Total", 452, 120, 0)
@@ -856,7 +865,7 @@ Public Class GenPDF_Proveedores_Obdelio
                 If Not IsNothing(_clsDocumentoDTE.Item.encabezado.Totales.MntTotal) Then
                     cb11.ShowTextAligned(PdfContentByte.ALIGN_RIGHT, Format(Convert.ToDecimal(_clsDocumentoDTE.Item.encabezado.Totales.MntTotal), "#,##0"), 570, 45, 0)
                 Else
-                    cb11.ShowTextAligned(PdfContentByte.ALIGN_RIGHT, Convert.ToDecimal("0"), 581, 90, 0)
+                    cb11.ShowTextAligned(PdfContentByte.ALIGN_RIGHT, Convert.ToDecimal("0"), 570, 45, 0)
                 End If
             Else
                 cb11.ShowTextAligned(PdfContentByte.ALIGN_LEFT, "NETO", 450, 90, 0)
@@ -912,6 +921,9 @@ Public Class GenPDF_Proveedores_Obdelio
         copyDocument.Close()
         PDFArray = MSDocumento.ToArray()
         Writer.Close()
+        Finally
+            Reader.Close()
+        End Try
     End Sub
 
     ''' <summary>

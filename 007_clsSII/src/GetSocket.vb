@@ -24,7 +24,11 @@ Public Class GetSocket
 
             Dim tempSocket = New Socket(ipe.AddressFamily, SocketType.Stream, ProtocolType.Tcp)
 
-            tempSocket.Connect(ipe)
+            Try
+                tempSocket.Connect(ipe)
+            Catch ex As SocketException
+                tempSocket.Close()
+            End Try
 
             If tempSocket.Connected Then
                 s = tempSocket
@@ -77,7 +81,6 @@ Public Class GetSocket
             Else
                 Dim Mensaje As String
 
-                Mensaje = "Envio Rechazado por el SII." & Chr(13) & Chr(10)
                 Select Case RecepcionSII.Status
                     Case "1" : Mensaje = " Status --> 1 - " & "El Sender no tiene permiso para enviar."
                     Case "2" : Mensaje = " Status --> 2 " & "= Error en tamaño del archivo (muy grande o muy chico)"
@@ -90,7 +93,7 @@ Public Class GetSocket
                     Case "Otro" : Mensaje = " Status --> Otro" & " = Error Interno."
                     Case Else : Mensaje = " Status --> " & RecepcionSII.Status & " = NO DEFINIDO."
                 End Select
-                Mensaje = Mensaje & Chr(13) & Chr(10) & Chr(13) & Chr(10) & RespuestaSII
+                Mensaje = "Envio Rechazado por el SII." & Chr(13) & Chr(10) & Mensaje & Chr(13) & Chr(10) & Chr(13) & Chr(10) & RespuestaSII
                 Throw New Exception(Mensaje)
 
 
@@ -110,8 +113,9 @@ Public Class GetSocket
         Dim boundary As String = "----------------------------" & DateTime.Now.Ticks.ToString("x")
         Dim HttpSeparator As String = String.Format("--{0}", boundary) & vbCrLf
         Dim HttpSeparatorEnd As String = HttpSeparator & "--" & vbCrLf
-        ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls
+        ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
         Dim wr As HttpWebRequest = HttpWebRequest.Create(url)
+        wr.AutomaticDecompression = DecompressionMethods.GZip Or DecompressionMethods.Deflate
         wr.Method = "POST"
         wr.Accept = "image/gif, image/x-xbitm   ap, image/jpeg, image/pjpeg, application/vnd.ms-powerpoint, application/ms-excel,application/msword, */*"
         wr.ContentType = "multipart/form-data; boundary=" & boundary
@@ -148,13 +152,15 @@ Public Class GetSocket
         Dim Nombre As String = "ENV_" & Format(Now, "yyyyMMddhhmmssffff") & ".XML"
 
         Texto &= HttpSeparator
-        Texto &= String.Format("Content-Disposition: form-data; name=""archivo""; filename=""{0}""" & vbCrLf & "text/xml" & vbCrLf & vbCrLf, Nombre)
+        Texto &= String.Format("Content-Disposition: form-data; name=""archivo""; filename=""{0}""" & vbCrLf & "Content-Type: text/xml" & vbCrLf & vbCrLf, Nombre)
         Texto &= file & vbCrLf & vbCrLf
         Texto &= HttpSeparatorEnd
         Dim isoEncoding As Encoding = Encoding.GetEncoding("ISO-8859-1")
         Dim content As Byte() = isoEncoding.GetBytes(Texto.ToString)
         wr.ContentLength = content.Length
-        wr.GetRequestStream().Write(content, 0, content.Length)
+        Using reqStream As Stream = wr.GetRequestStream()
+            reqStream.Write(content, 0, content.Length)
+        End Using
         ' Send request & get a response.
         Dim hwrResponse As HttpWebResponse = Nothing
         Try
@@ -188,8 +194,9 @@ Public Class GetSocket
         Dim boundary As String = "----------------------------" & DateTime.Now.Ticks.ToString("x")
         Dim HttpSeparator As String = String.Format("--{0}", boundary) & vbCrLf
         Dim HttpSeparatorEnd As String = HttpSeparator & "--" & vbCrLf
-        ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls
+        ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
         Dim wr As HttpWebRequest = HttpWebRequest.Create(url)
+        wr.AutomaticDecompression = DecompressionMethods.GZip Or DecompressionMethods.Deflate
         wr.Method = "POST"
         wr.Accept = "image/gif, image/x-xbitmap, image/jpeg, image/pjpeg, application/vnd.ms-powerpoint, application/ms-excel,application/msword, */*"
         wr.ContentType = "multipart/form-data; boundary=" & boundary
@@ -233,7 +240,9 @@ Public Class GetSocket
         Dim isoEncoding As Encoding = Encoding.GetEncoding("ISO-8859-1")
         Dim content As Byte() = isoEncoding.GetBytes(Texto.ToString)
         wr.ContentLength = content.Length
-        wr.GetRequestStream().Write(content, 0, content.Length)
+        Using reqStream As Stream = wr.GetRequestStream()
+            reqStream.Write(content, 0, content.Length)
+        End Using
 
         Dim hwrResponse As HttpWebResponse = Nothing
         Try

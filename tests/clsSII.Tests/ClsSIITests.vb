@@ -45,7 +45,7 @@ Public Class ClsSIITests
         Dim u = M.Urls()
         Dim alterado = M.EnvioDTEFirmado().Replace("<Folio>7</Folio>", "<Folio>8</Folio>")
         Dim ex = Assert.Throws(Of Exception)(Function() clsSII.GetSocket.EnviarDocumento(u.URL_Upload, u.URL_Upload_PTO, Token(), Material.RutEnvia, Material.RutEmisor, alterado))
-        Assert.StartsWith(" Status --> 8", ex.Message)
+        Assert.StartsWith("Envio Rechazado por el SII." & vbCrLf & " Status --> 8", ex.Message)
     End Sub
 
     <Fact>

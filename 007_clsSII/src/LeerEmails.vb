@@ -392,6 +392,7 @@ Public Class LeerEmails
             Return NroEnvio
 
         Catch ex As Exception
+            If Not _Conn Is Nothing Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
 
@@ -678,6 +679,7 @@ Public Class LeerEmails
             dsLeerEmails.Dispose()
 
         Catch ex As Exception
+            If Not _Conn Is Nothing Then _Conn.Close()
             Throw New Exception("Error Busqueda de parametros: " & ex.Message)
         End Try
 
@@ -810,9 +812,9 @@ Public Class LeerEmails
             End If
         Catch ex As Exception
             Throw New Exception(ex.Message)
+        Finally
+            If client.IsConnected Then client.Disconnect()
         End Try
-
-        If client.IsConnected Then client.Disconnect()
 
     End Sub
 
@@ -931,9 +933,9 @@ Public Class LeerEmails
         Catch ex As Exception
             GuardarLog(_FechProc, _ArchivoLog, ex.Message)
             Throw New Exception(ex.Message)
+        Finally
+            If client.Connected Then client.Disconnect()
         End Try
-
-        If client.Connected Then client.Disconnect()
 
     End Sub
 
@@ -1084,8 +1086,8 @@ Public Class LeerEmails
                                     Dim tipoDte_1 As Integer = Val(Revision.TIPODTE.ToString.Replace("Item", ""))
                                     Dim estado_1 As String = Revision.ESTADO
                                     Dim documentosObservados_2 As New ArrayList
-                                    documentosObservados_2.Add(folio_1)
                                     documentosObservados_2.Add(tipoDte_1)
+                                    documentosObservados_2.Add(folio_1)
                                     documentosObservados_2.Add(estado_1)
 
                                     documentosObservados.Add(documentosObservados_2)
@@ -1140,8 +1142,8 @@ Public Class LeerEmails
                                 Dim tipoDte_1 As Integer = Val(Revision.TIPODTE.ToString.Replace("Item", ""))
                                 Dim estado_1 As String = Revision.ESTADO
                                 Dim documentosObservados_2 As ArrayList = New ArrayList
-                                documentosObservados_2.Add(folio_1)
                                 documentosObservados_2.Add(tipoDte_1)
+                                documentosObservados_2.Add(folio_1)
                                 documentosObservados_2.Add(estado_1)
 
                                 documentosObservados.Add(documentosObservados_2)
@@ -1358,6 +1360,7 @@ Public Class LeerEmails
             dsCorreoErrores.Dispose()
 
         Catch ex As Exception
+            If Not _Conn Is Nothing Then _Conn.Close()
             Throw New Exception("Error Busqueda de parametros: " & ex.Message)
         End Try
     End Sub
@@ -1387,6 +1390,7 @@ Public Class LeerEmails
             Return nombdto
 
         Catch ex As Exception
+            If Not _Conn Is Nothing Then _Conn.Close()
             Throw New Exception("Error Busqueda de parametros: " & ex.Message)
         End Try
     End Function

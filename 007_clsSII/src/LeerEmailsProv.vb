@@ -489,6 +489,8 @@ Public Class LeerEmailsProv
 
             dsLeerEmailsProv.Clear()
             da.Fill(dsLeerEmailsProv)
+            Conn.CerrarConexion(_Conn)
+            da.Dispose()
             If dsLeerEmailsProv.Tables(0).Rows.Count > 0 Then
                 Return True
             Else
@@ -496,6 +498,7 @@ Public Class LeerEmailsProv
             End If
 
         Catch ex As System.Exception
+            If Not _Conn Is Nothing Then _Conn.Close()
             Throw New System.Exception(ex.Message)
         End Try
     End Function
@@ -537,6 +540,7 @@ Public Class LeerEmailsProv
             da.Dispose()
             dsLeerEmailsProv.Dispose()
         Catch ex As System.Exception
+            If Not _Conn Is Nothing Then _Conn.Close()
             Throw New System.Exception("Error Busqueda de parametros: " & ex.Message)
         End Try
     End Sub
@@ -570,6 +574,7 @@ Public Class LeerEmailsProv
             dsFact.Dispose()
 
         Catch ex As System.Exception
+            If Not _Conn Is Nothing Then _Conn.Close()
             Throw New System.Exception(ex.Message)
         End Try
     End Sub
@@ -687,6 +692,7 @@ Public Class LeerEmailsProv
                                 _LOG += ex.Message & vbCrLf
                                 Me.GuardarLog("Enviado por: " & message.From.ToString() & " con fecha " & message.Date.ToString & " se proceso el  archivo " & filename & " - ERROR" & vbCrLf & _
                                               vbTab & vbTab & vbTab & ex.Message & vbCrLf & vbCrLf & xml & vbCrLf)
+                                Continue For
                             End Try
 
                             'No quiero tener lo correos en el servidor entonces
@@ -702,6 +708,10 @@ Public Class LeerEmailsProv
         Catch ex As Exception
             Me.GuardarLog("****************************** ABORTO CICLO ( TRY 1) " & Format(Now, "dd/MM/yyyy HH:mm:ss ******************************") & vbCrLf)
             Me.GuardarLog(ex.Message)
+            Try
+                If vlCliente.IsConnected Then vlCliente.Disconnect()
+            Catch
+            End Try
             Throw New System.Exception(ex.Message)
         End Try
 
@@ -798,6 +808,10 @@ Public Class LeerEmailsProv
 
         Catch ex As Exception
             W_Log.Write(ex.Message)
+            Try
+                If pop3Client.Connected Then pop3Client.Disconnect()
+            Catch
+            End Try
             Throw New System.Exception(ex.Message)
         End Try
 
@@ -818,7 +832,7 @@ Public Class LeerEmailsProv
                 'Los adjuntos que no cumplen con el patrón de búsqueda los marcamos como Mensajes Enviados
                 'y no procesados
                 If filename.Split(".").Length > 1 Then
-                    If Mid(Trim(filename.Split(".")(1)), 1, 3) = "xml" Then
+                    If Mid(Trim(filename.Split(".")(filename.Split(".").Length - 1)), 1, 3) = "xml" Then
                         Me.ProcesarArchivo()
                         procesoExitoso = True
                     Else
@@ -1099,6 +1113,7 @@ Public Class LeerEmailsProv
                         LeerDTEReci.EstadoRecepEnv = RespuestaDTEResultadoRecepcionEnvioEstadoRecepEnv.Item1
                         LeerDTEReci.RecepEnvGlosa = MSG_ERROR
                     End If
+                End If
 
                     ' 5. Creamos un Array con TODOS los resultados de validación del DTE
                     If vlRecepEnv.Resultado.Items Is Nothing Then
@@ -1149,7 +1164,6 @@ Public Class LeerEmailsProv
 
                     End If
                     procesoExitoso = True
-                End If
             End If
         Catch ex As Exception
             Throw New System.Exception(ex.Message)
@@ -1227,7 +1241,7 @@ Public Class LeerEmailsProv
                 Try
                     If Me.Buscar_Referencia_Numerica(vd_DTE, "801") = "" Then
                         If Not Me.Autorizado(CInt(Val(vd_DTE.Item.Encabezado.Emisor.RUTEmisor.split("-")(0)))) Then
-                            vd_EstadoRecepDTE = RespuestaDTEResultadoRecepcionEnvioRecepcionDTEEstadoRecepDTE.Item3
+                            vd_EstadoRecepDTE = RespuestaDTEResultadoRecepcionEnvioRecepcionDTEEstadoRecepDTE.Item99
                             vd_RecepDTEGlosa = "DTE Rechazado - Falta de indentificación de orden de compra"
 
                             Dim enviomail As clsValviria.Send_eMail = New clsValviria.Send_eMail
@@ -1250,7 +1264,9 @@ Public Class LeerEmailsProv
                         End If
                     End If
                 Catch ex As Exception
+                    vd_EstadoRecepDTE = RespuestaDTEResultadoRecepcionEnvioRecepcionDTEEstadoRecepDTE.Item99
                     vd_RecepDTEGlosa = ex.Message
+                    Return False
                 End Try
             End If
         End If
@@ -1338,6 +1354,7 @@ Public Class LeerEmailsProv
             dsgdexpress.Dispose()
 
         Catch ex As System.Exception
+            If Not _Conn Is Nothing Then _Conn.Close()
             Throw New System.Exception(ex.Message)
         End Try
     End Sub
@@ -1574,6 +1591,7 @@ Public Class LeerEmailsProv
             dsLeerEmailsProv.Dispose()
             Return _EmailTercero
         Catch ex As System.Exception
+            If Not _Conn Is Nothing Then _Conn.Close()
             Throw New System.Exception(ex.Message)
         End Try
 
@@ -1608,6 +1626,7 @@ Public Class LeerEmailsProv
             dsgdexpress.Dispose()
 
         Catch ex As System.Exception
+            If Not _Conn Is Nothing Then _Conn.Close()
             Throw New System.Exception(ex.Message)
         End Try
 
@@ -1654,6 +1673,7 @@ Public Class LeerEmailsProv
             Return parametro
 
         Catch ex As System.Exception
+            If Not _Conn Is Nothing Then _Conn.Close()
             Throw New System.Exception("Error Busqueda de parametros: " & ex.Message)
         End Try
     End Function
@@ -1680,6 +1700,7 @@ Public Class LeerEmailsProv
             End If
 
         Catch ex As System.Exception
+            If Not _Conn Is Nothing Then _Conn.Close()
             Throw New System.Exception("Error Busqueda de parametros: " & ex.Message)
         End Try
     End Function
@@ -1708,6 +1729,7 @@ Public Class LeerEmailsProv
             Return Descripcion
 
         Catch ex As System.Exception
+            If Not _Conn Is Nothing Then _Conn.Close()
             Throw New System.Exception("Error Busqueda de parametros: " & ex.Message)
         End Try
     End Function

@@ -148,9 +148,9 @@ Public Class ClsSIITests
                 lector.Leer_Correos_IMAP()
             End Using
             ' The attachment passed its schema and was read as an EnvioDTE; the next step asks the
-            ' database about the issuer (Mono has no OLE DB), and the mail is then deleted.
+            ' database about the issuer (Mono has no OLE DB), and the mail stays for the next round.
             Assert.Equal("Proveedor <facturas@proveedor.example>-clsSII.LeerEmailsProv.ProcesarArchivo: OleDb is not implemented." & vbCrLf, lector.LOG)
-            Assert.Empty(imap.Mensajes)
+            Assert.Single(imap.Mensajes)
         End Using
     End Sub
 

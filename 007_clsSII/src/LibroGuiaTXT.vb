@@ -103,7 +103,7 @@ Public Class LibroGuiaTXT
 
     Public ReadOnly Property TipoDocto() As Integer
         Get
-            Return _TpoDTE
+            Return CInt(Val(_TpoDTE))
         End Get
     End Property
 
@@ -156,6 +156,7 @@ Public Class LibroGuiaTXT
             dsParametros.Dispose()
 
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             Throw New Exception(ex.Message)
         End Try
 
@@ -297,7 +298,7 @@ Public Class LibroGuiaTXT
                                     " tipo de Operacion: " & "GUIA" &
                                     " tipo de libro: " & _clsLibroGuia.EnvioLibro.Caratula.TipoLibro.ToString &
                                     " tipo de envio: " & _clsLibroGuia.EnvioLibro.Caratula.TipoEnvio.ToString &
-                                    " numero de segmento: " & IIf(_clsLibroGuia.EnvioLibro.Caratula.NroSegmento Is Nothing, "", Convert.ToString(_clsLibroGuia.EnvioLibro.Caratula.NroSegmento)) & ". Continuamos con el siguiente archivo\n")
+                                    " numero de segmento: " & IIf(_clsLibroGuia.EnvioLibro.Caratula.NroSegmento Is Nothing, "", Convert.ToString(_clsLibroGuia.EnvioLibro.Caratula.NroSegmento)) & ". Continuamos con el siguiente archivo" & vbLf)
             End If
 
         Catch ex As Exception
@@ -603,6 +604,7 @@ Public Class LibroGuiaTXT
             dsLibros.Dispose()
 
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             ' Only the message is rethrown.
             Throw New Exception(ex.Message)
         End Try

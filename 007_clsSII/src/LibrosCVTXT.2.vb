@@ -64,8 +64,8 @@ Partial Public Class LibrosCVTXT
             t2.Load(cmd_encabezado.ExecuteReader)
 
             sSQL = New StringBuilder
-            ' Other-tax totals by document type, tax code and rate. The sum has no null-to-zero
-            ' guard.
+            ' Other-tax totals by document type, tax code and rate. The sum of blank amounts is
+            ' null, and is taken as 0 below.
             sSQL.AppendLine("select [Tipo_Docto]                         as TpoDoc ")
             sSQL.AppendLine(",1                                          as TpoImp ")
             sSQL.AppendLine(",[Codigo_Otro_Impuesto]                     as CodImp")
@@ -113,7 +113,7 @@ Partial Public Class LibrosCVTXT
             Libro.EnvioLibro.Caratula.PeriodoTributario = sPeriodo
             ' The envelope ID combines the period with the current time down to ten-thousandths of
             ' a second.
-            Libro.EnvioLibro.ID = "LCV_" & t2.Rows(0)("Periodo") & "_" & Format(Now, "yyyyMMddhhmmssffff")
+            Libro.EnvioLibro.ID = "LCV_" & t2.Rows(0)("Periodo") & "_" & Format(Now, "yyyyMMddHHmmssffff")
             Libro.EnvioLibro.Caratula.TipoOperacion = Nothing
 
             Dim L As New xsdLibroCV_v10.LibroCompraVenta
@@ -207,7 +207,7 @@ Partial Public Class LibrosCVTXT
                                 End With
                                 Libro.EnvioLibro.ResumenPeriodo(iNroSet - 1).TotOtrosImp(iNroFact - 1) = New xsdLibroCV_v10.LibroCompraVentaEnvioLibroTotalesPeriodoTotOtrosImp
                                 Libro.EnvioLibro.ResumenPeriodo(iNroSet - 1).TotOtrosImp(iNroFact - 1).CodImp = [Enum].Parse(GetType(xsdLibroCV_v10.ImptoType), "Item" & a("CodImp").ToString, True)
-                                Libro.EnvioLibro.ResumenPeriodo(iNroSet - 1).TotOtrosImp(iNroFact - 1).TotMntImp = a("TotMntImp")
+                                Libro.EnvioLibro.ResumenPeriodo(iNroSet - 1).TotOtrosImp(iNroFact - 1).TotMntImp = If(IsDBNull(a("TotMntImp")), 0, a("TotMntImp"))
                             End If
                         End If
                     End If
@@ -349,14 +349,19 @@ Partial Public Class LibrosCVTXT
 
                     For x = 0 To Libro.EnvioLibro.ResumenPeriodo.Length - 1
                         If t("Tipo_Docto") = Val(Libro.EnvioLibro.ResumenPeriodo(x).TpoDoc.ToString.Replace("Item", "")) Then
-                            ' This relies on the summary loop having created TotIVANoRec for this
-                            ' document type, which happens only when the type's non-recoverable
-                            ' VAT subtotal is nonzero and has a code. Every row's count goes to
-                            ' the first entry, whatever its code.
-                            If (Libro.EnvioLibro.ResumenPeriodo(x).TotIVANoRec(0).TotOpIVANoRec = Nothing) Then
-                                Libro.EnvioLibro.ResumenPeriodo(x).TotIVANoRec(0).TotOpIVANoRec = 1
-                            Else
-                                Libro.EnvioLibro.ResumenPeriodo(x).TotIVANoRec(0).TotOpIVANoRec += 1
+                            ' The summary loop creates TotIVANoRec only when the type's
+                            ' non-recoverable VAT subtotal is nonzero and has a code. Each row's
+                            ' count goes to the entry with the same code, if one exists.
+                            If Libro.EnvioLibro.ResumenPeriodo(x).TotIVANoRec IsNot Nothing Then
+                                For Each r As xsdLibroCV_v10.LibroCompraVentaEnvioLibroTotalesPeriodoTotIVANoRec In Libro.EnvioLibro.ResumenPeriodo(x).TotIVANoRec
+                                    If r.CodIVANoRec.ToString() = Libro.EnvioLibro.Detalle(iNroDet - 1).IVANoRec(0).CodIVANoRec.ToString() Then
+                                        If (r.TotOpIVANoRec = Nothing) Then
+                                            r.TotOpIVANoRec = 1
+                                        Else
+                                            r.TotOpIVANoRec += 1
+                                        End If
+                                    End If
+                                Next
                             End If
                         End If
                     Next

@@ -133,7 +133,7 @@ Partial Public Class LibrosCVTXT
             sQueryDteRes.AppendLine("where not [Periodo] is null")
             sQueryDteRes.AppendLine("group by [Tipo_Docto],[Codigo_Otro_Impuesto_1],[Tasa_Otro_Impuesto_1]")
 
-            sQueryDteRes.AppendLine("union")
+            sQueryDteRes.AppendLine("union all")
 
             sQueryDteRes.AppendLine("select [Tipo_Docto]                           as TpoDoc ")
             sQueryDteRes.AppendLine(",1                                            as TpoImp ")
@@ -144,7 +144,7 @@ Partial Public Class LibrosCVTXT
             sQueryDteRes.AppendLine("where not [Periodo] is null")
             sQueryDteRes.AppendLine("group by [Tipo_Docto],[Codigo_Otro_Impuesto_2],[Tasa_Otro_Impuesto_2]")
 
-            sQueryDteRes.AppendLine("union")
+            sQueryDteRes.AppendLine("union all")
 
             sQueryDteRes.AppendLine("select [Tipo_Docto]                           as TpoDoc ")
             sQueryDteRes.AppendLine(",1                                            as TpoImp ")
@@ -155,7 +155,7 @@ Partial Public Class LibrosCVTXT
             sQueryDteRes.AppendLine("where not [Periodo] is null")
             sQueryDteRes.AppendLine("group by [Tipo_Docto],[Codigo_Otro_Impuesto_3],[Tasa_Otro_Impuesto_3]")
 
-            sQueryDteRes.AppendLine("union")
+            sQueryDteRes.AppendLine("union all")
 
             sQueryDteRes.AppendLine("select [Tipo_Docto]                           as TpoDoc ")
             sQueryDteRes.AppendLine(",1                                            as TpoImp ")
@@ -166,7 +166,7 @@ Partial Public Class LibrosCVTXT
             sQueryDteRes.AppendLine("where not [Periodo] is null")
             sQueryDteRes.AppendLine("group by [Tipo_Docto],[Codigo_Otro_Impuesto_4],[Tasa_Otro_Impuesto_4]  ")
 
-            sQueryDteRes.AppendLine("union")
+            sQueryDteRes.AppendLine("union all")
 
             sQueryDteRes.AppendLine("select [Tipo_Docto]                           as TpoDoc ")
             sQueryDteRes.AppendLine(",1                                            as TpoImp ")
@@ -228,7 +228,7 @@ Partial Public Class LibrosCVTXT
             ' ten-thousandths of a second, so repeated runs for the same period get different IDs.
             oLibroCV.EnvioLibro.ID = _
                 "LCV_" & tbDteRes.Rows(0).Item("Periodo") & "_" & _
-              Format(Now, "yyyyMMddhhmmssffff")
+              Format(Now, "yyyyMMddHHmmssffff")
 
 
             ' A purchase ledger, monthly, sent as a complete submission.
@@ -438,7 +438,7 @@ Partial Public Class LibrosCVTXT
                                     oLibroCV.EnvioLibro.ResumenPeriodo( _
                                         cant_facts_periodo - 1).TotOtrosImp(cant_oimp - 1). _
                                         TotMntImp = _
-                                    filaDetImp.Item("TotMntImp")
+                                    If(IsDBNull(filaDetImp.Item("TotMntImp")), 0, filaDetImp.Item("TotMntImp"))
 
                                 End If
 
@@ -721,9 +721,9 @@ Partial Public Class LibrosCVTXT
                     End If
 
                     ' A detail row holds at most one non-recoverable IVA entry, in element 0. Each
-                    ' such row also adds one to TotOpIVANoRec in the first TotIVANoRec entry of
-                    ' every summary of the same type. That entry is created if the summary has
-                    ' none yet.
+                    ' such row also adds one to TotOpIVANoRec in the TotIVANoRec entry with the
+                    ' same code (or the first entry if none matches) of every summary of the same
+                    ' type. A first entry is created if the summary has none yet.
                     If Not fila.Item("Codigo_IVA_No_Recuperable").ToString = "" And _
                         Not fila.Item("Codigo_IVA_No_Recuperable").ToString = "0" Then
                         ReDim oLibroCV.EnvioLibro.Detalle(cant_facts - 1).IVANoRec(1)
@@ -762,16 +762,27 @@ Partial Public Class LibrosCVTXT
 
                                 End If
 
-                                If oLibroCV.EnvioLibro.ResumenPeriodo(resumen_cant).TotIVANoRec(0). _
+                                Dim idx_iva_no_rec As Integer = 0
+                                For k As Integer = 0 To _
+                                    oLibroCV.EnvioLibro.ResumenPeriodo(resumen_cant).TotIVANoRec.Length - 1
+                                    If oLibroCV.EnvioLibro.ResumenPeriodo(resumen_cant).TotIVANoRec(k). _
+                                        CodIVANoRec.ToString = oLibroCV.EnvioLibro.Detalle(cant_facts - 1). _
+                                        IVANoRec(0).CodIVANoRec.ToString Then
+                                        idx_iva_no_rec = k
+                                        Exit For
+                                    End If
+                                Next
+
+                                If oLibroCV.EnvioLibro.ResumenPeriodo(resumen_cant).TotIVANoRec(idx_iva_no_rec). _
                                     TotOpIVANoRec = Nothing Then
 
-                                    oLibroCV.EnvioLibro.ResumenPeriodo(resumen_cant).TotIVANoRec(0). _
+                                    oLibroCV.EnvioLibro.ResumenPeriodo(resumen_cant).TotIVANoRec(idx_iva_no_rec). _
                                         TotOpIVANoRec = 1
                                 Else
 
                                     oLibroCV.EnvioLibro.ResumenPeriodo(resumen_cant).TotIVANoRec( _
-                                        0).TotOpIVANoRec = oLibroCV.EnvioLibro.ResumenPeriodo( _
-                                        resumen_cant).TotIVANoRec(0).TotOpIVANoRec + 1
+                                        idx_iva_no_rec).TotOpIVANoRec = oLibroCV.EnvioLibro.ResumenPeriodo( _
+                                        resumen_cant).TotIVANoRec(idx_iva_no_rec).TotOpIVANoRec + 1
                                 End If
 
 

@@ -155,7 +155,7 @@ Partial Public Class LibrosCVTXT
 
             ' Each build gets a fresh ID made from the period and the current time down to
             ' ten-thousandths of a second.
-            LibroVenta.EnvioLibro.ID = "LCV_" & dtR.Rows(0).Item("Periodo") & "_" & Format(Now(), "yyyyMMddhhmmssffff")
+            LibroVenta.EnvioLibro.ID = "LCV_" & dtR.Rows(0).Item("Periodo") & "_" & Format(Now(), "yyyyMMddHHmmssffff")
 
             LibroVenta.EnvioLibro.Caratula.TipoOperacion = LibroCompraVentaEnvioLibroCaratulaTipoOperacion.VENTA
 
@@ -555,7 +555,8 @@ Partial Public Class LibrosCVTXT
                     End If
 
                     If row("IndSinCosto") <> 0 Then
-                        LibroVenta.EnvioLibro.Detalle(xDet - 1).MntNoFact = row("IndSinCosto")
+                        LibroVenta.EnvioLibro.Detalle(xDet - 1).IndSinCosto = xsdLibroCV_v10.LibroCompraVentaEnvioLibroDetalleIndSinCosto.Item1
+                        LibroVenta.EnvioLibro.Detalle(xDet - 1).IndSinCostoSpecified = True
                     End If
 
                     ' Liquidaciones is created only when the liquidator RUT is present, and each

@@ -169,9 +169,7 @@ Partial Public Class LibrosCVTXT
                 Call GrabarLibros(doc.InnerXml, _txtArchivo)
 
             Else
-                ' VB has no escape sequences, so the trailing \n is two literal characters, not a
-                ' newline.
-                Throw New Exception("Ya existe en la BD un libro como el que está procesando, rut emisor: " & _clsLibroDTE.EnvioLibro.Caratula.RutEmisorLibro.ToString & " periodo: " & _clsLibroDTE.EnvioLibro.Caratula.PeriodoTributario.ToString & " tipo de Operacion: " & _clsLibroDTE.EnvioLibro.Caratula.TipoOperacion.ToString & " tipo de libro: " & _clsLibroDTE.EnvioLibro.Caratula.TipoLibro.ToString & " tipo de envio: " & _clsLibroDTE.EnvioLibro.Caratula.TipoEnvio.ToString & " numero de segmento: " & IIf(_clsLibroDTE.EnvioLibro.Caratula.NroSegmento Is Nothing, "", Convert.ToString(_clsLibroDTE.EnvioLibro.Caratula.NroSegmento)) & ". Continuamos con el siguiente archivo\n")
+                Throw New Exception("Ya existe en la BD un libro como el que está procesando, rut emisor: " & _clsLibroDTE.EnvioLibro.Caratula.RutEmisorLibro.ToString & " periodo: " & _clsLibroDTE.EnvioLibro.Caratula.PeriodoTributario.ToString & " tipo de Operacion: " & _clsLibroDTE.EnvioLibro.Caratula.TipoOperacion.ToString & " tipo de libro: " & _clsLibroDTE.EnvioLibro.Caratula.TipoLibro.ToString & " tipo de envio: " & _clsLibroDTE.EnvioLibro.Caratula.TipoEnvio.ToString & " numero de segmento: " & IIf(_clsLibroDTE.EnvioLibro.Caratula.NroSegmento Is Nothing, "", Convert.ToString(_clsLibroDTE.EnvioLibro.Caratula.NroSegmento)) & ". Continuamos con el siguiente archivo" & vbLf)
             End If
         Catch ex As Exception
             ' The message carries the full original text and stack trace, but callers only get a
@@ -377,9 +375,9 @@ Partial Public Class LibrosCVTXT
                 End If
 
 
-                ' Unlike the VENTA branch, the number is converted straight to the enum, so a code
-                ' with no matching member is not rejected here.
-                _clsLibroDTE.EnvioLibro.ResumenSegmento(n_elemento).TpoDoc = CInt(s_buffer(1))
+                ' As in the VENTA branch, the code text N is parsed as "ItemN", so a code with no
+                ' matching member throws here.
+                _clsLibroDTE.EnvioLibro.ResumenSegmento(n_elemento).TpoDoc = CType([Enum].Parse(GetType(xsdLibroCV_v10.DoctoType), "Item" & s_buffer(1), True), xsdLibroCV_v10.DoctoType)
                 _clsLibroDTE.EnvioLibro.ResumenSegmento(n_elemento).TpoImp = CType([Enum].Parse(GetType(xsdLibroCV_v10.LibroCompraVentaEnvioLibroTotalesSegmentoTpoImp), "Item" & s_buffer(2), True), xsdLibroCV_v10.LibroCompraVentaEnvioLibroTotalesSegmentoTpoImp)
                 ' Without this flag, XmlSerializer leaves TpoImp out of the output.
                 _clsLibroDTE.EnvioLibro.ResumenSegmento(n_elemento).TpoImpSpecified = True

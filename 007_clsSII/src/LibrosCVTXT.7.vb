@@ -54,7 +54,10 @@ Partial Public Class LibrosCVTXT
                 _clsLibroDTE.EnvioLibro.Detalle(I).TasaImpSpecified = True
                 If s_buffer(7) <> "" Then _clsLibroDTE.EnvioLibro.Detalle(I).NumInt = s_buffer(7)
                 If s_buffer(8) <> "" Then _clsLibroDTE.EnvioLibro.Detalle(I).IndServicio = s_buffer(8)
-                If s_buffer(9) <> "" Then _clsLibroDTE.EnvioLibro.Detalle(I).IndSinCosto = s_buffer(9)
+                If s_buffer(9) <> "" Then
+                    _clsLibroDTE.EnvioLibro.Detalle(I).IndSinCosto = LibroCompraVentaEnvioLibroDetalleIndSinCosto.Item1
+                    _clsLibroDTE.EnvioLibro.Detalle(I).IndSinCostoSpecified = True
+                End If
                 _clsLibroDTE.EnvioLibro.Detalle(I).FchDoc = s_buffer(10)
                 _clsLibroDTE.EnvioLibro.Detalle(I).FchDocSpecified = True
 
@@ -109,7 +112,10 @@ Partial Public Class LibrosCVTXT
                     End If
                     _clsLibroDTE.EnvioLibro.Detalle(I).TpoDoc = [Enum].Parse(GetType(DoctoType), "Item" & s_buffer(1), True)
                     _clsLibroDTE.EnvioLibro.Detalle(I).NroDoc = s_buffer(3)
-                    If s_buffer(4) <> "" Then _clsLibroDTE.EnvioLibro.Detalle(I).Anulado = LibroCompraVentaEnvioLibroDetalleAnulado.A
+                    If s_buffer(4) <> "" Then
+                        _clsLibroDTE.EnvioLibro.Detalle(I).Anulado = LibroCompraVentaEnvioLibroDetalleAnulado.A
+                        _clsLibroDTE.EnvioLibro.Detalle(I).AnuladoSpecified = True
+                    End If
                     If s_buffer(5) <> "" Then _clsLibroDTE.EnvioLibro.Detalle(I).Operacion = s_buffer(5)
                     If s_buffer(6) <> "" Then _clsLibroDTE.EnvioLibro.Detalle(I).TpoImp = s_buffer(6)
                     ' A blank rate on a purchase line defaults to 19, so TasaImp is always marked
@@ -227,10 +233,13 @@ Partial Public Class LibrosCVTXT
     ''' </summary>
     Public Sub BuscarLibros(ByVal LibrosDte As LibroCompraVenta)
         dsLibros.Clear()
+        Dim ObjConn As Conection.Conexion = Nothing
+        Dim conAbierta As Boolean = False
         Try
-            Dim ObjConn As New Conection.Conexion
+            ObjConn = New Conection.Conexion
             ObjConn.Str_Conexion = _strConexion
             _Conn = ObjConn.AbrirConexion()
+            conAbierta = True
 
             ' RutEmisorLibro must contain "-", or Split(...)(1) throws. Text values have single
             ' quotes doubled so they stay inside their literals. The enum fields are sent as their
@@ -253,10 +262,12 @@ Partial Public Class LibrosCVTXT
                 _Existe = False
             End If
 
+            conAbierta = False
             ObjConn.CerrarConexion(_Conn)
             objCmd.Dispose()
             dsLibros.Dispose()
         Catch ex As Exception
+            If conAbierta Then ObjConn.CerrarConexion(_Conn)
             ' Only the message is kept; the original exception type and stack trace are lost.
             Throw New System.Exception(ex.Message)
         End Try
@@ -269,10 +280,13 @@ Partial Public Class LibrosCVTXT
     ''' </summary>
     Public Sub BuscarUltimoLibro()
         dsLibros.Clear()
+        Dim ObjConn As Conection.Conexion = Nothing
+        Dim conAbierta As Boolean = False
         Try
-            Dim ObjConn As New Conection.Conexion
+            ObjConn = New Conection.Conexion
             ObjConn.Str_Conexion = _strConexion
             _Conn = ObjConn.AbrirConexion()
+            conAbierta = True
 
             Dim objCmd As New OleDbDataAdapter("Fact_BUSCAR_ULTIMO_LIBRO ", _Conn)
             dsLibros.Clear()
@@ -283,10 +297,12 @@ Partial Public Class LibrosCVTXT
                 _Existe = False
             End If
 
+            conAbierta = False
             ObjConn.CerrarConexion(_Conn)
             objCmd.Dispose()
             dsLibros.Dispose()
         Catch ex As Exception
+            If conAbierta Then ObjConn.CerrarConexion(_Conn)
             Throw New System.Exception(ex.Message)
         End Try
 

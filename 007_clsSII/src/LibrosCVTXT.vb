@@ -81,7 +81,7 @@ Partial Public Class LibrosCVTXT
 
     Public ReadOnly Property TipoDocto() As Integer
         Get
-            Return _TpoDTE
+            Return If(_TpoDTE = "", 0, CInt(_TpoDTE))
         End Get
     End Property
 
@@ -143,6 +143,7 @@ Partial Public Class LibrosCVTXT
 
             Me.dsParametros.Dispose()
         Catch ex As Exception
+            If _Conn IsNot Nothing Then _Conn.Close()
             ' Callers receive a new exception carrying only the original message.
             Throw New Exception(ex.Message)
         End Try

@@ -70,6 +70,8 @@ Public Class CalculoDocto
         Dim TotRecargoExentoTmp As Decimal = 0
         Dim MontoDsctoRecgTmp As Decimal
 
+        v_Calculos.OtrImpto = Nothing
+
 
 
         For i = 0 To v_Calculos.Detalle.Length - 1

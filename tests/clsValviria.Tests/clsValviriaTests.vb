@@ -47,6 +47,22 @@ Public Class CalculoDoctoTests
         Assert.Equal(573D, datos.MontoIVA)
         Assert.Equal(4288D, datos.MontoTotal)
     End Sub
+
+    <Fact>
+    Public Sub RealizarCalculo_TwiceKeepsTheOtherTaxOfOneRun()
+        Dim calculo As New clsValviria.CalculoDocto
+        calculo.TasaIVA = 19
+        Dim vino As clsValviria.XMLCalculoDetalle = Linea(1, 1000, 0, 0)
+        vino.CodigoImpuesto = "25"
+        vino.PctImpuestoFijo = 10
+        calculo.Detalle = {vino}
+        calculo.RealizarCalculo()
+        calculo.RealizarCalculo()
+
+        Dim datos As clsValviria.XMLCalculo = calculo.DatosCalculo
+        Assert.Equal(100D, datos.TotalOtrImpto)
+        Assert.Equal(100D, datos.OtrImpto(0).MntImpto)
+    End Sub
 End Class
 
 Public Class Send_eMailTests

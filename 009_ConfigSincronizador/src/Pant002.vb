@@ -34,7 +34,6 @@ Public Class Pant002
                 Me.txtRUTEnvia.Text = _RUT.Rut_Con_Formato
             End If
 
-            Me.txtRUTEnvia.Text = General.datos.ConfigServices.ClienteXML.RUTEnvia
             Me.txtURLBoletas.Text = General.datos.ConfigServices.ClienteXML.wwwVerificacion
             Me.txtWS.Text = General.datos.ConfigServices.General.WSSincronizador
 
@@ -195,8 +194,8 @@ Public Class Pant002
     ''' names, so a field missing from either one becomes "".
     ''' </summary>
     Public Sub Datos_Certificado(ByVal Ruta As String, ByVal Pass As String)
+        Dim Certificado As Security.Cryptography.X509Certificates.X509Certificate2 = Nothing
         Try
-            Dim Certificado As Security.Cryptography.X509Certificates.X509Certificate2
 
             ' MachineKeySet places the private key in the machine key store instead of the current
             ' user's profile.
@@ -233,6 +232,10 @@ Public Class Pant002
         Catch ex As Exception
             ' Only the message text goes on to the caller. The original exception type does not.
             Throw New Exception(ex.Message)
+        Finally
+            If Certificado IsNot Nothing Then
+                Certificado.Reset()
+            End If
         End Try
     End Sub
 

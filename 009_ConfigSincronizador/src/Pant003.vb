@@ -198,14 +198,20 @@ Public Class Pant003
     End Sub
 
     Private Sub txtNroCopiasBol_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtNroCopiasBol.Validating
-        ' An empty box is stored as zero copies and tinted. Any other text goes through CInt, so a
-        ' value above 2147483647 raises an overflow.
+        ' An empty box is stored as zero copies and tinted. Any other text goes through CInt, and
+        ' text it cannot convert is tinted and not stored.
         If txtNroCopiasBol.Text = "" Then
             txtNroCopiasBol.BackColor = Color.MistyRose
             General.datos.ConfigServices.ClienteXML.NroCopiasBol = CInt("0")
         Else
-            General.datos.ConfigServices.ClienteXML.NroCopiasBol = CInt(txtNroCopiasBol.Text)
-            txtNroCopiasBol.BackColor = Color.White
+            Try
+                General.datos.ConfigServices.ClienteXML.NroCopiasBol = CInt(txtNroCopiasBol.Text)
+                txtNroCopiasBol.BackColor = Color.White
+            Catch ex As InvalidCastException
+                txtNroCopiasBol.BackColor = Color.MistyRose
+            Catch ex As OverflowException
+                txtNroCopiasBol.BackColor = Color.MistyRose
+            End Try
         End If
     End Sub
 
@@ -214,8 +220,14 @@ Public Class Pant003
             txtNroCopiasDoc.BackColor = Color.MistyRose
             General.datos.ConfigServices.ClienteXML.NroCopiasDoc = CInt("0")
         Else
-            General.datos.ConfigServices.ClienteXML.NroCopiasDoc = CInt(txtNroCopiasDoc.Text)
-            txtNroCopiasDoc.BackColor = Color.White
+            Try
+                General.datos.ConfigServices.ClienteXML.NroCopiasDoc = CInt(txtNroCopiasDoc.Text)
+                txtNroCopiasDoc.BackColor = Color.White
+            Catch ex As InvalidCastException
+                txtNroCopiasDoc.BackColor = Color.MistyRose
+            Catch ex As OverflowException
+                txtNroCopiasDoc.BackColor = Color.MistyRose
+            End Try
         End If
     End Sub
 

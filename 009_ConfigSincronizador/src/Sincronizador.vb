@@ -28,7 +28,7 @@ Public Module General
             If Not System.IO.Directory.Exists(str_Directorio) Then
                 For i As Integer = 0 To str_Directorio.Split(CChar("\")).Length - 1
                     str_Temp &= str_Directorio.Split(CChar("\"))(i)
-                    If Not System.IO.Directory.Exists(str_Temp) Then
+                    If (Not str_Directorio.StartsWith("\\") OrElse i > 3) AndAlso Not System.IO.Directory.Exists(str_Temp) Then
                         System.IO.Directory.CreateDirectory(str_Temp)
                     End If
                     str_Temp &= "\"
@@ -51,6 +51,7 @@ Public Module General
         strResultado = objProceso.StandardOutput.ReadLine
         strResultado = objProceso.StandardOutput.ReadLine
         objProceso.WaitForExit()
+        objProceso.Dispose()
         Return strResultado.Substring(23)
     End Function
 

@@ -165,11 +165,11 @@ Public Class SincronizarDTEs
 
                 GuardarLog(FechProc, New String("=", 80))
                 GuardarLog(FechProc, "Proceso de sincronización")
-                GuardarLog(FechProc, "Conexión Local: " & System.Text.RegularExpressions.Regex.Replace(If(_clsSincroniza.strConexion, ""), "(?i)(password|pwd)\s*=[^;]*", "$1=*****"))
-                GuardarLog(FechProc, New String("=", 80))
-
                 _clsSincroniza.strConexion = Config.ConfigServices.General.ConexionLocalGDDTE
                 _clseVerDocto.strConexion = Config.ConfigServices.General.ConexionLocalGDDTE
+
+                GuardarLog(FechProc, "Conexión Local: " & System.Text.RegularExpressions.Regex.Replace(If(_clsSincroniza.strConexion, ""), "(?i)(password|pwd)\s*=[^;]*", "$1=*****"))
+                GuardarLog(FechProc, New String("=", 80))
 
                 _clsSincroniza.Buscar_Otros_Parametros(8)
                 _crypt.Dato_Encriptado = Config.ConfigServices.General.connSincronizado
@@ -203,15 +203,15 @@ Public Class SincronizarDTEs
                 GuardarLog(FechProc, "Cantidad de documentos a procesar:  " & list.Count)
 
                 For i As Integer = 0 To list.Count - 1
-                    ' Files are read as ISO-8859-1; the same bytes are not re-read after this
-                    ' point.
-                    Dim objReader As New System.IO.StreamReader(list.Item(i), System.Text.Encoding.GetEncoding("ISO-8859-1"))
-                    XmlString = objReader.ReadToEnd
-                    XmlString = Replace(XmlString, "'", "''")
-                    objReader.Dispose()
-                    objReader.Close()
-
                     Try
+                        ' Files are read as ISO-8859-1; the same bytes are not re-read after this
+                        ' point.
+                        Dim objReader As New System.IO.StreamReader(list.Item(i), System.Text.Encoding.GetEncoding("ISO-8859-1"))
+                        XmlString = objReader.ReadToEnd
+                        XmlString = Replace(XmlString, "'", "''")
+                        objReader.Dispose()
+                        objReader.Close()
+
                         Try
                             ' Any file whose text contains "EnvioBOLETA" anywhere is parsed as a
                             ' boleta envelope. Only its first DTE is logged.
@@ -356,7 +356,7 @@ Public Class SincronizarDTEs
                 'luego verifica c:\prueba y lo crea y luego c:\prueba1
                 For i = 0 To str_Directorio.Split("\").Length - 1
                     Dir = Dir & str_Directorio.Split("\")(i)
-                    If Not System.IO.Directory.Exists(Dir) Then
+                    If (Not str_Directorio.StartsWith("\\") OrElse i > 3) AndAlso Not System.IO.Directory.Exists(Dir) Then
                         System.IO.Directory.CreateDirectory(Dir)
                     End If
                     Dir = Dir & "\"

@@ -45,6 +45,28 @@ Public Class SincronizarDTEsTests
             Assert.False(Directory.Exists(antigua))
         End Using
     End Sub
+    ''' <summary>A DTE file still held open by its writer stays for the next run; the run goes on with the other files.</summary>
+    <Fact>
+    Public Sub Job_LeavesALockedFileAndSendsTheOthers()
+        Dim dir = Path.Combine(Path.GetTempPath(), "sincdtes" & Guid.NewGuid().ToString("N"))
+        For Each d In {"in", "ok", "no", "logs"}
+            Directory.CreateDirectory(Path.Combine(dir, d))
+        Next
+        File.WriteAllText(Path.Combine(dir, "in", "DTE_33_000000001.XML"), "<DTE xmlns=""http://www.sii.cl/SiiDte"" version=""1.0""><Documento ID=""F1T33""><Encabezado><IdDoc><TipoDTE>33</TipoDTE><Folio>1</Folio></IdDoc></Encabezado></Documento></DTE>")
+        Using servidor As New SincronizarServer.ServidorSincronizar, abierto As New FileStream(Path.Combine(dir, "in", "DTE_33_000000002.XML"), FileMode.Create, FileAccess.Write, FileShare.None)
+            Dim svc As New Global.SincronizarDTEs.SincronizarDTEs
+            Dim cfg = CType(GetType(Global.SincronizarDTEs.SincronizarDTEs).GetField("Config", Privado).GetValue(svc), ClteConfig)
+            cfg.ConfigServices = New ClteConfigServices With {
+                .General = New ClteConfigServicesGeneral With {.RUTEmpresa = "76123456-0", .DIRLogs = Path.Combine(dir, "logs") & "/", .WSSincronizador = servidor.Url, .SolicitarFoliosXML = "S", .NombreTerminal = "CAJA1"},
+                .ClienteXML = New ClteConfigServicesClienteXML With {.DirDTExSincronizar = Path.Combine(dir, "in"), .DirDTESincronizado = Path.Combine(dir, "ok"), .DirDTENoSincronizado = Path.Combine(dir, "no"), .DiasHistorico = "30"}}
+
+            GetType(Global.SincronizarDTEs.SincronizarDTEs).GetMethod("Sincronizar", Privado).Invoke(svc, Nothing)
+
+            Assert.Single(servidor.Documentos)
+            Assert.True(File.Exists(Path.Combine(dir, "ok", Format(Now, "yyyyMMdd"), "DTE_33_000000001.XML")))
+            Assert.True(File.Exists(Path.Combine(dir, "in", "DTE_33_000000002.XML")))
+        End Using
+    End Sub
     ''' <summary>Database mode ("N"): the job reads its documents through clsFactura with ConexionLocalGDDTE, and reaches the database.</summary>
     <Fact>
     Public Sub Job_InDatabaseModeAsksTheDatabaseForItsDocuments()

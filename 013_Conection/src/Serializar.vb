@@ -10,19 +10,15 @@ Public Class Serializar
     Public Shared Function DesSerializeObjeto(Of Clase)(xmlObject As String) As Clase
         Dim uObject As Clase
         Dim ser As New XmlSerializer(GetType(Clase))
-        ' The text is re-encoded as Latin-1 so the bytes match the encoding declaration that
-        ' SerializeObjeto writes.
-        Dim stream As New MemoryStream(StringToUTF8ByteArray(xmlObject))
-        Dim writer As New XmlTextWriter(stream, Encoding.GetEncoding("ISO-8859-1"))
-        Dim reader As New XmlTextReader(stream)
+        ' The reader takes the text as characters, so the encoding declaration it carries does not
+        ' change how it is decoded.
+        Dim reader As New XmlTextReader(New StringReader(xmlObject))
         reader.WhitespaceHandling = WhitespaceHandling.Significant
         reader.Normalization = True
         ' With no resolver, external DTDs and entity references are never fetched while reading.
         reader.XmlResolver = Nothing
 
         uObject = CType(ser.Deserialize(reader), Clase)
-
-        stream.Dispose()
 
         Return uObject
     End Function

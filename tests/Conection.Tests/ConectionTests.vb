@@ -14,6 +14,13 @@ Public Class ConectionTests
     End Sub
 
     <Fact>
+    Public Sub Serializar_ReadsTextThatDeclaresUtf8()
+        Dim p As Persona = Conection.Serializar.DesSerializeObjeto(Of Persona)(
+            "<?xml version=""1.0"" encoding=""utf-8""?><Persona><Nombre>Peñalolén</Nombre><Edad>7</Edad></Persona>")
+        Assert.Equal("Peñalolén", p.Nombre)
+    End Sub
+
+    <Fact>
     Public Sub Criptografia_DecryptsWhatItEncrypted()
         Dim c As New Conection.Criptografia
         c.Dato_DesEncriptado = "clave del certificado"

@@ -53,9 +53,9 @@ Public Class Sincronizar
 
                 Dim dtAdapter As OleDb.OleDbDataAdapter = New OleDb.OleDbDataAdapter("POS_Buscar_SincronizarDTE ", _Conn)
 
-                ' Clearing first stops rows from an earlier search, DTE or customer, from mixing
-                ' into this result.
-                dsDatos.Clear()
+                ' Resetting first drops the tables and columns of an earlier search, DTE or
+                ' customer, so they do not mix into this result.
+                dsDatos.Reset()
                 dtAdapter.Fill(dsDatos)
 
                 'Sompruevo si hay datos
@@ -93,7 +93,7 @@ Public Class Sincronizar
                 ' gives "Fact_Buscar_Cliente  @RutCLiente=12345678".
                 Dim dtAdapter As OleDb.OleDbDataAdapter = New OleDb.OleDbDataAdapter("Fact_Buscar_Cliente  @RutCLiente=" & _Rut, _Conn)
 
-                dsDatos.Clear()
+                dsDatos.Reset()
                 dtAdapter.Fill(dsDatos)
 
                 'Sompruevo si hay datos

@@ -61,9 +61,9 @@ Public Class BVehiculos
     End Sub
 
     Private Sub txtBuscar_TextChanged(sender As System.Object, e As System.EventArgs) Handles txtBuscar.TextChanged
-        ' Quotes are doubled so a typed apostrophe cannot break the filter expression; the
-        ' surrounding % signs match the text anywhere in the plate.
-        _dv.RowFilter = String.Format("VEHI_PATENTE like '%{0}%'", txtBuscar.Text.Replace("'", "''"))
+        ' Quotes are doubled and [, * and % are bracketed so typed characters cannot break the
+        ' filter expression; the surrounding % signs match the text anywhere in the plate.
+        _dv.RowFilter = String.Format("VEHI_PATENTE like '%{0}%'", txtBuscar.Text.Replace("'", "''").Replace("[", "[[]").Replace("*", "[*]").Replace("%", "[%]"))
     End Sub
 
 End Class

@@ -278,6 +278,7 @@ Public Class Botones
             ' Show does not block, so _boton is set before any menu item can be clicked.
             mnuBotonGasto.Show(Cursor.Position)
             _boton = sender
+            _resizing = False
 
         Else
             ' Releasing any button other than the right one ends both drag and resize.
@@ -550,6 +551,7 @@ Public Class Botones
             ' Show does not block, so _label is set before Eliminar can be clicked.
             mnuLabel.Show(Cursor.Position)
             _label = sender
+            l_isResizing = False
         Else
             l_isDragging = False
             l_isResizing = False

@@ -105,9 +105,13 @@ Public Class ConVentasporProducto
         Try
 
             _clsCon.dsConsulta.Clear()
+            ' The cleared table empties the grid, so the totals are reset with it; a failing
+            ' query throws and its message is shown below.
+            txtTILA.Text = 0
+            txtTIVA.Text = 0
+            txtTNeto.Text = 0
+            txtTVentaTotal.Text = 0
             _clsCon.BuscarVentasProducto(dtpDesde.Value, dtpHasta.Value, txtCodProducto.Text)
-            ' On a query error the grid is not rebound and the total boxes keep their earlier
-            ' text.
             If _clsCon.msgError = "" Then
                 ' Only the designer columns are shown, bound by DataPropertyName ("Venta Neta") to
                 ' the table's column names.

@@ -85,7 +85,7 @@ Public Class MaestroProductos
                 txtDescripcion.Text = _clsProducto.dtoProducto.PROD_DESCRIPCION_LARGA
                 txtCodigo.Text = _clsProducto.dtoProducto.PROD_CODIGO_BARRA
                 chkIVA.Checked = IIf(_clsProducto.dtoProducto.PROD_AFECTO_IMPTO = "S", True, False)
-                chkVigencia.Checked = IIf(_clsProducto.dtoProducto.PROD_VIGENCIA = "SI", True, False)
+                chkVigencia.Checked = IIf(_clsProducto.dtoProducto.PROD_VIGENCIA = "S", True, False)
                 cboImpuesto.SelectedValue = _clsProducto.dtoProducto.TIMP_ID_CODIGO
                 ' A classification of 0 or less leaves the combo with no selection instead of
                 ' matching a row.

@@ -231,7 +231,7 @@ Partial Class RegMovto
         '
         Me.cmdCancelar.BackColor = System.Drawing.SystemColors.Control
         Me.cmdCancelar.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.cmdCancelar.ForeColor = System.Drawing.SystemColors.Control
+        Me.cmdCancelar.ForeColor = System.Drawing.Color.Black
         Me.cmdCancelar.Image = CType(resources.GetObject("cmdCancelar.Image"), System.Drawing.Image)
         Me.cmdCancelar.ImageAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.cmdCancelar.Location = New System.Drawing.Point(100, 305)

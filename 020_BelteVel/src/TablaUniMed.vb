@@ -30,7 +30,7 @@ Public Class TablaUniMed
             If _clProducto.Existe Then
                 txtDescrip.Text = _clProducto.dtoUnidadMedida.UNIM_DESCRIPCION
                 txtAbre.Text = _clProducto.dtoUnidadMedida.UNIM_ABREVIACION
-                chkVigencia.Checked = IIf(_clProducto.dtoUnidadMedida.UNIM_VIGENCIA = "SI", True, False)
+                chkVigencia.Checked = IIf(_clProducto.dtoUnidadMedida.UNIM_VIGENCIA = "S", True, False)
             End If
             cmdCancelar.Enabled = True
             btnGuardar.Enabled = True

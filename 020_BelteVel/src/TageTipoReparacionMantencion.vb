@@ -27,7 +27,7 @@ Public Class TageTipoReparacionMantencion
         cmdGuardar.Enabled = False
         btnBuscar.Enabled = True
         cmdImprimir.Enabled = True
-        cmdEliminar.Enabled = True
+        cmdEliminar.Enabled = False
         TxtCodigo.Enabled = True
         chkVigente.Checked = True
     End Sub
@@ -250,6 +250,8 @@ Public Class TageTipoReparacionMantencion
             frmVisor.Text = "Reporte de Reparacion/Mantencion"
             frmVisor.MdiParent = Me.ParentForm
             frmVisor.ShowDialog()
+            frmVisor.Dispose()
+            frmRpt.Dispose()
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Imprimir", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try

@@ -17,6 +17,7 @@ Public Class TageVehiculosTipo
 
     Private Sub TageVehiculosTipo_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
+            Me.KeyPreview = True
             _clsVehiculosTipo.strConexion = _dtoEmpresa.Conexionbd
             _clsMarca.strConexion = _dtoEmpresa.Conexionbd
             Limpiar_Campos()
@@ -207,6 +208,8 @@ Public Class TageVehiculosTipo
             frmVisor.Text = "Reporte de Típo Vehículos "
             frmVisor.MdiParent = Me.ParentForm
             frmVisor.ShowDialog()
+            frmVisor.Dispose()
+            Reporte.Dispose()
 
         Catch ex As Exception
 

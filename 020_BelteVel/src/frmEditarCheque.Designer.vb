@@ -274,7 +274,7 @@ Partial Class frmEditarCheque
         'txtDescripcion
         '
         Me.txtDescripcion.Location = New System.Drawing.Point(137, 227)
-        Me.txtDescripcion.MaxLength = 10
+        Me.txtDescripcion.MaxLength = 32767
         Me.txtDescripcion.Multiline = True
         Me.txtDescripcion.Name = "txtDescripcion"
         Me.txtDescripcion.Size = New System.Drawing.Size(404, 77)

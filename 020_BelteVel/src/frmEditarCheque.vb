@@ -178,6 +178,7 @@ Public Class frmEditarCheque
                 txtTitular.Text = _clsCheque.dtoCheques.CHCA_TITULAR
                 txtMonto.Text = _clsCheque.dtoCheques.CHACA_MONTO
                 txtDescripcion.Text = _clsCheque.dtoCheques.CHCA_OBSEVACION
+                dtpFecha.Value = CDate(_clsCheque.dtoCheques.CHCA_FECHA)
                 ' This runs after the holder is set. If the box flips to False, CheckedChanged
                 ' empties txtTitular.
                 chkTercero.Checked = IIf(_clsCheque.dtoCheques.CHCA_TERCERO = "S", True, False)
@@ -222,6 +223,7 @@ Public Class frmEditarCheque
                 txtTitular.Text = _clsCheque.dtoCheques.CHCA_TITULAR
                 txtMonto.Text = _clsCheque.dtoCheques.CHACA_MONTO
                 txtDescripcion.Text = _clsCheque.dtoCheques.CHCA_OBSEVACION
+                dtpFecha.Value = CDate(_clsCheque.dtoCheques.CHCA_FECHA)
                 chkTercero.Checked = IIf(_clsCheque.dtoCheques.CHCA_TERCERO = "S", True, False)
 
                 estado = _clsCheque.dtoCheques.CHCA_ESTADO

@@ -40,6 +40,10 @@ Public Class frmInfFicha
 
     Private Sub Cancelar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancelar.Click
         Me.limpiar_campos()
+        If Not chkConFecha.Checked Then
+            dtpDesde.Value = New Date(1900, 1, 1)
+            dtpHasta.Value = New Date(2050, 12, 31)
+        End If
     End Sub
 
     Private Sub mostrar_datos()
@@ -63,20 +67,23 @@ Public Class frmInfFicha
             Dim strLine As String = String.Empty
             Dim strHeader As String = String.Empty
 
-            Dim objWriter As New System.IO.StreamWriter(fileName)
+            Using objWriter As New System.IO.StreamWriter(fileName)
 
             strHeader = String.Empty
-            ' Fields are joined with ";" and written unquoted, exactly as ToString gives them.
+            ' Fields are joined with ";" as ToString gives them; a value holding ";" is quoted.
             For count As Integer = 0 To dt.Columns.Count - 1
                 strHeader &= String.Format("{0};", dt.Columns(count).ToString())
             Next
+            If strHeader.Length > 0 Then strHeader = strHeader.Remove(strHeader.Length - 1)
 
             objWriter.WriteLine(strHeader.ToString())
 
             For rowcount As Integer = 0 To dt.Rows.Count - 1
                 strLine = String.Empty
                 For count As Integer = 0 To dt.Columns.Count - 1
-                    strLine &= dt.Rows(rowcount)(count).ToString + ";"
+                    Dim strCampo As String = dt.Rows(rowcount)(count).ToString
+                    If strCampo.Contains(";") Then strCampo = """" & strCampo.Replace("""", """""") & """"
+                    strLine &= strCampo + ";"
                 Next
 
                 ' Drops the trailing ";" from each data row. With zero columns the line is empty,
@@ -86,10 +93,10 @@ Public Class frmInfFicha
 
             Next
 
-            objWriter.Close()
+            End Using
 
         Catch ex As Exception
-            Throw New Exception
+            Throw
         End Try
 
     End Sub
@@ -145,6 +152,8 @@ Public Class frmInfFicha
             visor.Text = "Informe Nomina de Despacho"
             visor.MdiParent = Me.ParentForm
             visor.ShowDialog()
+            visor.Dispose()
+            rptMovtos.Dispose()
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try

@@ -71,18 +71,21 @@ Public Class frmInfProximaMantencion
             Dim i As Integer
             Dim sLine As String = String.Empty
             Dim strLine As String = String.Empty
-            Dim myStreamWriter As New System.IO.StreamWriter(fileName)
+            Using myStreamWriter As New System.IO.StreamWriter(fileName)
 
             strLine = String.Empty
             For i = 0 To dt.Columns.Count - 1
                 strLine &= String.Format("{0};", dt.Columns(i).ToString)
             Next
+            If strLine.Length > 0 Then strLine = strLine.Remove(strLine.Length - 1)
             myStreamWriter.WriteLine(strLine.ToString)
 
             For r As Integer = 0 To dt.Rows.Count - 1
                 sLine = String.Empty
                 For f As Integer = 0 To dt.Columns.Count - 1
-                    sLine = sLine & dt.Rows(r)(f).ToString & ";"
+                    Dim strCampo As String = dt.Rows(r)(f).ToString
+                    If strCampo.Contains(";") Then strCampo = """" & strCampo.Replace("""", """""") & """"
+                    sLine = sLine & strCampo & ";"
                 Next
                 ' Drops the trailing separator, so "A;B;" becomes "A;B". This needs at least one
                 ' column, or Remove gets -1.
@@ -90,10 +93,10 @@ Public Class frmInfProximaMantencion
                 myStreamWriter.WriteLine(sLine.ToString)
             Next
 
-            myStreamWriter.Close()
+            End Using
 
         Catch ex As Exception
-            Throw New Exception
+            Throw
         End Try
     End Sub
 
@@ -104,17 +107,19 @@ Public Class frmInfProximaMantencion
 
     Private Sub cmdImprimir_Click(sender As Object, e As EventArgs) Handles cmdImprimir.Click
         Try
-            Dim repForm As New InfProximaMantencion
+            Using repForm As New InfProximaMantencion
             Dim cad = ""
             Cargar_Informes(repForm)
             repForm.SetParameterValue("@Patente", txtPatente.Text & "")
 
 
-            Dim frm As New VisorReporte()
+            Using frm As New VisorReporte()
             frm.crvReportes.ReportSource = repForm
             frm.Text = "Informe Nomina de Despacho"
             frm.MdiParent = Me.ParentForm
             frm.ShowDialog()
+            End Using
+            End Using
 
         Catch ex As Exception
             MsgBox(ex.Message)

@@ -48,6 +48,10 @@ Public Class frmInfTrabajosTaller
     Private Sub Cancelar_Click(sender As System.Object, e As System.EventArgs) Handles Cancelar.Click
 
         limpiar_campos()
+        If Not chkConFecha.Checked Then
+            Me.dtpDesde.Value = New Date(1900, 1, 1)
+            Me.dtpHasta.Value = New Date(2050, 12, 31)
+        End If
 
     End Sub
 
@@ -75,9 +79,9 @@ Public Class frmInfTrabajosTaller
 #Region "Validaciones"
 
     Private Sub txtRut_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles txtRut.KeyPress
-        ' Only digits, backspace (8) and Enter (13) get through. Replacing any other key with
-        ' ChrW(0) discards it.
-        If InStr(1, "0123456789" & Chr(8) & Chr(13), e.KeyChar) = 0 Then
+        ' Only digits, the check digit K, backspace (8) and Enter (13) get through. Replacing any
+        ' other key with ChrW(0) discards it.
+        If InStr(1, "0123456789Kk" & Chr(8) & Chr(13), e.KeyChar) = 0 Then
             e.KeyChar = ChrW(0)
             Exit Sub
         End If
@@ -105,15 +109,16 @@ Public Class frmInfTrabajosTaller
 #End Region
 
     Public Sub ExportToExcel(dt As DataTable, fileName As String)
+        Dim sw As StreamWriter = Nothing
         Try
             Dim strLinea As String = System.String.Empty
             Dim strCabecera As String = System.String.Empty
-            Dim sw As StreamWriter
             sw = New StreamWriter(fileName)
             strCabecera = System.String.Empty
             For i As Integer = 0 To dt.Columns.Count - 1
                 strCabecera += [String].Format("{0};", dt.Columns(i).ToString())
             Next
+            If strCabecera.Length > 0 Then strCabecera = strCabecera.Remove(strCabecera.Length - 1)
 
             'write out the header information for the output file  
             sw.WriteLine(strCabecera.ToString())
@@ -122,15 +127,17 @@ Public Class frmInfTrabajosTaller
                 For i As Integer = 0 To dt.Columns.Count - 1
                     ' Fields are separated by ";". The separator after the last field is then cut,
                     ' so "A;B;" becomes "A;B".
-                    strLinea = strLinea + row(i).ToString() & ";"
+                    Dim strCampo As String = row(i).ToString()
+                    If strCampo.Contains(";") Then strCampo = """" & strCampo.Replace("""", """""") & """"
+                    strLinea = strLinea + strCampo & ";"
                 Next
                 strLinea = strLinea.Remove(strLinea.Length - 1).ToString()
                 sw.WriteLine(strLinea.ToString())
             Next
-            'close the output file  
-            sw.Close()
         Catch ex As Exception
-            Throw New Exception()
+            Throw
+        Finally
+            If sw IsNot Nothing Then sw.Close()
         End Try
     End Sub
 
@@ -187,6 +194,8 @@ Public Class frmInfTrabajosTaller
             frm.MdiParent = Me.ParentForm
 
             frm.ShowDialog()
+            frm.Dispose()
+            InfRep.Dispose()
 
         Catch ex As Exception
             MsgBox(ex.Message)

@@ -54,12 +54,13 @@ Public Class frmVerDocumentos
 
     Private Sub dgvDatos_DoubleClick(sender As Object, e As System.EventArgs) Handles dgvDatos.DoubleClick
         Try
-            Dim frm As New frmEditarCheque
-            frm.StartPosition = FormStartPosition.CenterScreen
-            frm.txtRUT.Text = lblRUT.Text
-            frm.txtRazonSocial.Text = lblNombre.Text
-            frm.txtIDCheque.Text = dgvDatos.CurrentRow.Cells("CHCA_ID").Value
-            frm.ShowDialog()
+            Using frm As New frmEditarCheque
+                frm.StartPosition = FormStartPosition.CenterScreen
+                frm.txtRUT.Text = lblRUT.Text
+                frm.txtRazonSocial.Text = lblNombre.Text
+                frm.txtIDCheque.Text = dgvDatos.CurrentRow.Cells("CHCA_ID").Value
+                frm.ShowDialog()
+            End Using
             ' Reloads after the dialog closes so edited values show at once.
             Buscar_Informacion()
         Catch ex As Exception

@@ -166,7 +166,7 @@ Public Class Caja
             Dim Mensaje As String = "¿Esta seguro que desea cerrar la caja?"
             Dim Titulo As String = "Cierre Caja"
             ' DefaultButton2 makes No the default, so pressing Enter does not close the register.
-            Dim Estilo As MsgBoxStyle = MsgBoxStyle.YesNo + MsgBoxStyle.Critical + MsgBoxStyle.Question + _
+            Dim Estilo As MsgBoxStyle = MsgBoxStyle.YesNo + MsgBoxStyle.Question + _
                                        MsgBoxStyle.DefaultButton2
             Dim Resultado As MsgBoxResult = MsgBox(Mensaje, Estilo, Titulo)
             If Resultado = MsgBoxResult.Yes Then

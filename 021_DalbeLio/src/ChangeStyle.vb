@@ -48,11 +48,13 @@ Public Class ChangeStyle
     Public Sub SetSelectable(ByVal ctrl As Control, ByVal value As Boolean)
 
         '定义函数，用来设置Selectable属性的值
-        '当在Hashtable中时，从hashtable中删除此项，否则，讲此控件加入hashtable
+        '当在Hashtable中时，值为true则从hashtable中删除此项，否则更新此项的值；不在时，讲此控件加入hashtable
 
         If hashtable.ContainsKey(ctrl) Then
             If value = True Then
                 hashtable.Remove(ctrl)
+            Else
+                hashtable(ctrl) = value
             End If
         Else
             hashtable.Add(ctrl, value)

@@ -1,4 +1,5 @@
 Public Class DesctoyRecargos
+    Private icoAtomico As Icon
     Private Sub cmdCancelar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancelar.Click
         Me.Close()
     End Sub
@@ -22,9 +23,20 @@ Public Class DesctoyRecargos
         If e.ColumnIndex = 4 Then Call Calcular_Total()
         ' Index 20 is the 21st row, which keeps the list to twenty entries.
         If (e.RowIndex > 19) Then
-            dgvDetalle.Rows.Remove(dgvDetalle.Rows(e.RowIndex))
-            MsgBox("No puede ingresar más de 20 recargos y descuentos")
+            Me.BeginInvoke(New Action(Of Integer)(AddressOf QuitarFilaExcedente), e.RowIndex)
         End If
+    End Sub
+
+    Private Sub QuitarFilaExcedente(ByVal indice As Integer)
+        Try
+            If indice < dgvDetalle.Rows.Count AndAlso Not dgvDetalle.Rows(indice).IsNewRow Then
+                dgvDetalle.Rows.Remove(dgvDetalle.Rows(indice))
+                Call Calcular_Total()
+            End If
+            MsgBox("No puede ingresar más de 20 recargos y descuentos")
+        Catch ex As Exception
+            MsgBox(ex.Message)
+        End Try
     End Sub
 
     Sub Calcular_Total()
@@ -85,7 +97,7 @@ Public Class DesctoyRecargos
         If (e.ColumnIndex = 0) AndAlso e.RowIndex >= 0 Then
             e.Paint(e.CellBounds, Windows.Forms.DataGridViewPaintParts.All)
             Dim celBoton As DataGridViewButtonCell = TryCast(Me.dgvDetalle.Rows(e.RowIndex).Cells("cllDelete"), DataGridViewButtonCell)
-            Dim icoAtomico As New Icon(grl_DirectorioAplicacion & "\img\Anular_16x16.ico")
+            If icoAtomico Is Nothing Then icoAtomico = New Icon(grl_DirectorioAplicacion & "\img\Anular_16x16.ico")
             e.Graphics.DrawIcon(icoAtomico, e.CellBounds.Left + 1, e.CellBounds.Top + 2)
             e.Handled = True
         End If
@@ -104,6 +116,13 @@ Public Class DesctoyRecargos
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try
+    End Sub
+
+    Private Sub DesctoyRecargos_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        If icoAtomico IsNot Nothing Then
+            icoAtomico.Dispose()
+            icoAtomico = Nothing
+        End If
     End Sub
 
     Private Sub DesctoyRecargos_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load

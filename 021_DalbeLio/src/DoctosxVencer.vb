@@ -99,6 +99,7 @@ Public Class DoctosxVencer
             Dim objFormulario As New frmCancelacion
             objFormulario.txtaPagar.Text = total
             objFormulario.ShowDialog()
+            objFormulario.Dispose()
 
             ' The payment is recorded only if grl_CancelaPago is False after the dialog closes.
             If grl_CancelaPago = False Then

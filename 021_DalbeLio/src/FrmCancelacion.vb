@@ -172,6 +172,10 @@ Public Class frmCancelacion
             ' Close runs only after every check passes. A thrown message leaves the dialog open.
             grl_CancelaPago = False
 
+            If Not (chkEfectivo.Checked Or chkCheque.Checked Or chkCredito.Checked Or chkDebito.Checked Or chkDirecto.Checked) Then
+                Throw New Exception("Debe seleccionar un medio de pago.")
+            End If
+
             If chkCheque.Checked Then
                 If Not IsNumeric(txtNroCheque.Text) Then
                     Throw New Exception("El nro de cheque debe ser un valor numerico.")
@@ -274,10 +278,10 @@ Public Class frmCancelacion
             If Not IsNumeric(txtDinero.Text) Then
                 Throw New Exception("El Valor debe ser Numerico.")
             End If
-            ' On a boleta, cash below the amount is reset to grl_total and rejected.
+            ' On a boleta, cash below the amount is reset to the amount due and rejected.
             If grl_EsBoleta Then
                 If System.Convert.ToDecimal(txtDinero.Text) - System.Convert.ToDecimal(txtaPagar.Text) < 0 Then
-                    txtDinero.Text = grl_total
+                    txtDinero.Text = txtaPagar.Text
                     Throw New Exception("El monto no puede ser menor al monto de la boleta.")
                 Else
                     txtVuelto.Text = System.Convert.ToDecimal(txtDinero.Text) - System.Convert.ToDecimal(txtaPagar.Text)

@@ -1,6 +1,7 @@
 Public Class Gastos
     Dim clsCaja As New syroBex.Caja
     Dim _dtoCaja As New syroBex.dtoCaja
+    Dim icoAnular As Icon
 
     Private Sub Gastos_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
@@ -31,7 +32,7 @@ Public Class Gastos
             If e.ColumnIndex = 0 Then
                 ' Rows.Count - 1 is the uncommitted new-row placeholder, which cannot be removed,
                 ' so clicks on it are ignored.
-                If e.RowIndex < dgvGastos.Rows.Count - 1 Then
+                If e.RowIndex >= 0 AndAlso e.RowIndex < dgvGastos.Rows.Count - 1 Then
                     dgvGastos.Rows.Remove(dgvGastos.Rows(e.RowIndex))
                     Calcular_Total()
                 End If
@@ -81,11 +82,21 @@ Public Class Gastos
             Dim dcbCell As DataGridViewButtonCell = TryCast(dgvGastos.Rows(e.RowIndex).Cells.Item("cllDelete"), DataGridViewButtonCell)
             Dim icoAux As Icon
 
-            icoAux = New Icon(grl_DirectorioAplicacion & "\img\Anular_16x16.ico")
+            If icoAnular Is Nothing Then
+                icoAnular = New Icon(grl_DirectorioAplicacion & "\img\Anular_16x16.ico")
+            End If
+            icoAux = icoAnular
             e.Graphics.DrawIcon(icoAux, e.CellBounds.Left + 1, e.CellBounds.Top + 2)
 
             ' Marking the cell handled keeps the default painting from drawing over the icon.
             e.Handled = True
+        End If
+    End Sub
+
+    Private Sub Gastos_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+        If icoAnular IsNot Nothing Then
+            icoAnular.Dispose()
+            icoAnular = Nothing
         End If
     End Sub
 

@@ -37,6 +37,7 @@ Public Class ImpCaja
 
         printer.DefaultPageSettings.PaperSize = customPaperSize
 
+        RemoveHandler printer.PrintPage, AddressOf print_PrintPage
         AddHandler printer.PrintPage, AddressOf print_PrintPage
         printer.Print()
     End Sub
@@ -68,7 +69,6 @@ Public Class ImpCaja
         Dim lineaCorta As String = New String("─", 20)
         miStringFormat = New StringFormat()
         Dim FontLineaReducido As New Font("Verdana", 7, FontStyle.Regular)
-        Dim FontLineaGastos As New Font("Verdana", 6, FontStyle.Regular)
         Dim FontLineaPDF417 As New Font("MW6 PDF417R6", 9.5)
         Dim FontLineaNegrita As New Font("Verdana", 8, FontStyle.Bold)
         Dim _AltoGasto As Integer
@@ -360,16 +360,17 @@ Public Class ImpCaja
                 miStringFormat.LineAlignment = StringAlignment.Near
                 gastos = g.Descripcion & "   " & g.TipoDocto & "/" & g.NroDocto
                 ' The row height comes from calcularAltoNecesario at a width of 300.
-                _AltoGasto = calcularAltoNecesario(gastos, FontLineaGastos, e, 300)
+                _AltoGasto = calcularAltoNecesario(gastos, FontLineaReducido, e, 300)
+                Dim _AltoDescripcion As Integer = _AltoGasto
                 e.Graphics.DrawString(gastos, FontLineaReducido, Brushes.Black, New Rectangle(30, _Alto, 300, _AltoGasto), miStringFormat)
                 gastos = Format(Convert.ToDecimal(g.Monto), "#,##0")
                 _AltoGasto = calcularAltoNecesario(gastos, FontLineaReducido, e, 300)
                 miStringFormat.Alignment = StringAlignment.Far
                 miStringFormat.LineAlignment = StringAlignment.Far
                 e.Graphics.DrawString(gastos, FontLineaReducido, Brushes.Black, New Rectangle(0, _Alto, 270, _AltoGasto), miStringFormat)
-                ' By this point _AltoGasto holds the amount's height, not the description's, and
-                ' that height sets the advance to the next expense.
-                _Alto += _AltoGasto + 2
+                ' By this point _AltoGasto holds the amount's height, not the description's. The
+                ' taller of the two sets the advance to the next expense.
+                _Alto += Math.Max(_AltoGasto, _AltoDescripcion) + 2
                 _Total_Gastos += g.Monto
             Next
         End If
@@ -468,6 +469,10 @@ Public Class ImpCaja
         ' Everything is drawn on this one page. Anything placed below the page height is not
         ' printed.
         e.HasMorePages = False
+        FontLineaReducido.Dispose()
+        FontLineaPDF417.Dispose()
+        FontLineaNegrita.Dispose()
+        miStringFormat.Dispose()
     End Sub
 
     ''' <summary>
@@ -480,9 +485,9 @@ Public Class ImpCaja
 
         If (sf.Width > espacioDisponible) Then
             sf = e.Graphics.MeasureString(strTexto, fuente)
-            ' The \ operator converts both operands to Long before dividing. For example, a width
+            ' The quotient is rounded down. For example, a width
             ' of 450 with 300 available gives 1 here, and the remainder of 150 adds a second row.
-            filas = sf.Width \ espacioDisponible
+            filas = Math.Floor(sf.Width / espacioDisponible)
 
             sf = e.Graphics.MeasureString(strTexto, fuente)
             If sf.Width Mod espacioDisponible > 0 Then

@@ -21,6 +21,7 @@ Public Class ImpCheques
         ' uses the left 300 units.
         Dim tamanoTexto As New PaperSize("imp", anchoEnPixels, 2000)
         printer.DefaultPageSettings.PaperSize = tamanoTexto
+        RemoveHandler printer.PrintPage, AddressOf print_PrintPage
         AddHandler printer.PrintPage, AddressOf print_PrintPage
 
         printer.Print()
@@ -82,7 +83,7 @@ Public Class ImpCheques
                         Dim str As String = objMP.NroCheque
                         ' The row still advances a fixed 15 whatever height comes back here. A
                         ' text that wraps runs past its 15-high box.
-                        Dim altoNecesarioNumero As Integer = calcularAltoNecesario(str, fuente, e, 90)
+                        Dim altoNecesarioNumero As Integer = calcularAltoNecesario(str, fuente, e, 60)
                         e.Graphics.DrawString(str, fuente, Brushes.Black, New Rectangle(0, RY, 60, altoNecesarioNumero), sf)
                         e.Graphics.DrawRectangle(Pens.Black, New Rectangle(0, RY - 3, 60, 15))
 
@@ -95,7 +96,7 @@ Public Class ImpCheques
                         str = str.Replace("Banco", "")
                         str = str.Replace("BANCO ", "")
                         str = str.Replace("BANCO", "")
-                        altoNecesarioNumero = calcularAltoNecesario(str, fuente, e, 90)
+                        altoNecesarioNumero = calcularAltoNecesario(str, fuente, e, 140)
                         e.Graphics.DrawString(str, fuente, Brushes.Black, New Rectangle(60, RY, 140, altoNecesarioNumero), sf)
                         e.Graphics.DrawRectangle(Pens.Black, New Rectangle(60, RY - 3, 140, 15))
 
@@ -105,7 +106,7 @@ Public Class ImpCheques
                         ' values. Two rows of 100.6 print as 101 and 101, while the total prints
                         ' 201.
                         str = Format(objMP.Monto, "#,##0")
-                        altoNecesarioNumero = calcularAltoNecesario(str, fuente, e, 90)
+                        altoNecesarioNumero = calcularAltoNecesario(str, fuente, e, 80)
                         e.Graphics.DrawString(str, fuente, Brushes.Black, New Rectangle(200, RY, 80, altoNecesarioNumero), sf)
                         e.Graphics.DrawRectangle(Pens.Black, New Rectangle(200, RY - 3, 80, 15))
 
@@ -148,7 +149,7 @@ Public Class ImpCheques
                 sf.Alignment = StringAlignment.Near
                 sf.LineAlignment = StringAlignment.Near
                 Dim str As String = objDetalle.NroCheque
-                Dim altoNecesarioNumero As Integer = calcularAltoNecesario(str, fuente, e, 90)
+                Dim altoNecesarioNumero As Integer = calcularAltoNecesario(str, fuente, e, 60)
                 e.Graphics.DrawString(str, fuente, Brushes.Black, New Rectangle(0, RY, 60, altoNecesarioNumero), sf)
                 e.Graphics.DrawRectangle(Pens.Black, New Rectangle(0, RY - 3, 60, 15))
 
@@ -158,14 +159,14 @@ Public Class ImpCheques
                 str = str.Replace("Banco", "")
                 str = str.Replace("BANCO ", "")
                 str = str.Replace("BANCO", "")
-                altoNecesarioNumero = calcularAltoNecesario(str, fuente, e, 90)
+                altoNecesarioNumero = calcularAltoNecesario(str, fuente, e, 140)
                 e.Graphics.DrawString(str, fuente, Brushes.Black, New Rectangle(60, RY, 140, altoNecesarioNumero), sf)
                 e.Graphics.DrawRectangle(Pens.Black, New Rectangle(60, RY - 3, 140, 15))
 
                 sf.Alignment = StringAlignment.Far
                 sf.LineAlignment = StringAlignment.Far
                 str = Format(objDetalle.Monto, "#,##0")
-                altoNecesarioNumero = calcularAltoNecesario(str, fuente, e, 90)
+                altoNecesarioNumero = calcularAltoNecesario(str, fuente, e, 80)
                 e.Graphics.DrawString(str, fuente, Brushes.Black, New Rectangle(200, RY, 80, altoNecesarioNumero), sf)
                 e.Graphics.DrawRectangle(Pens.Black, New Rectangle(200, RY - 3, 80, 15))
 
@@ -198,6 +199,11 @@ Public Class ImpCheques
         e.Graphics.DrawString(separador, fuenteBold, Brushes.Black, New Rectangle(0, RY, 300, 12), sf)
         ' Everything is drawn on one page. Content below the page edge is not printed.
         e.HasMorePages = False
+        sf.Dispose()
+        fuente.Dispose()
+        fuenteTitulo.Dispose()
+        fuenteCodigo.Dispose()
+        fuenteBold.Dispose()
 
     End Sub
 
@@ -213,9 +219,9 @@ Public Class ImpCheques
         If size.Width > espacioDisponible Then
             'calculo cuantas lineas
             size = e.Graphics.MeasureString(strTexto, fuente)
-            ' The `\` operator turns both widths into whole numbers before dividing, so a 200-wide
-            ' text in a 90 space gives 2 lines here, and the leftover 20 below adds a third.
-            nroLineas = size.Width \ espacioDisponible
+            ' The quotient is rounded down, so a 200-wide text in a 90 space gives 2 lines here,
+            ' and the leftover 20 below adds a third.
+            nroLineas = Math.Floor(size.Width / espacioDisponible)
             size = e.Graphics.MeasureString(strTexto, fuente)
             If size.Width Mod espacioDisponible > 0 Then
                 nroLineas += 1

@@ -36,6 +36,7 @@ Public Class ImpChequesCaja
         printer.DefaultPageSettings.PaperSize = mPagesize
 
 
+        RemoveHandler printer.PrintPage, AddressOf print_PrintPage
         AddHandler printer.PrintPage, AddressOf print_PrintPage
 
         printer.Print()
@@ -108,7 +109,7 @@ Public Class ImpChequesCaja
                         strPrint = Cheque.NroCheque
                         ' Alto only sets the height of the text box. The cell border and the row
                         ' step stay fixed at 15.
-                        Alto = calcularAltoNecesario(strPrint, infoFont, e, 90)
+                        Alto = calcularAltoNecesario(strPrint, infoFont, e, 60)
                         e.Graphics.DrawString(strPrint, infoFont, Brushes.Black, New Rectangle(0, y, 60, Alto), sf)
                         e.Graphics.DrawRectangle(Pens.Black, New Rectangle(0, y - 3, 60, 15))
 
@@ -122,7 +123,7 @@ Public Class ImpChequesCaja
                         strPrint = strPrint.Replace("Banco", "")
                         strPrint = strPrint.Replace("BANCO ", "")
                         strPrint = strPrint.Replace("BANCO", "")
-                        Alto = calcularAltoNecesario(strPrint, infoFont, e, 90)
+                        Alto = calcularAltoNecesario(strPrint, infoFont, e, 140)
                         e.Graphics.DrawString(strPrint, infoFont, Brushes.Black, New Rectangle(60, y, 140, Alto), sf)
                         e.Graphics.DrawRectangle(Pens.Black, New Rectangle(60, y - 3, 140, 15))
 
@@ -132,7 +133,7 @@ Public Class ImpChequesCaja
                         ' Amounts are shown with no decimals. Totals add the exact Monto values,
                         ' so the printed rows may not add up to the printed total.
                         strPrint = Format(Cheque.Monto, "#,##0")
-                        Alto = calcularAltoNecesario(strPrint, infoFont, e, 90)
+                        Alto = calcularAltoNecesario(strPrint, infoFont, e, 80)
                         e.Graphics.DrawString(strPrint, infoFont, Brushes.Black, New Rectangle(200, y, 80, Alto), sf)
                         e.Graphics.DrawRectangle(Pens.Black, New Rectangle(200, y - 3, 80, 15))
 
@@ -185,7 +186,7 @@ Public Class ImpChequesCaja
                 sf.LineAlignment = StringAlignment.Near
 
                 strPrint = Cheque.NroCheque
-                Alto = calcularAltoNecesario(strPrint, infoFont, e, 90)
+                Alto = calcularAltoNecesario(strPrint, infoFont, e, 60)
                 e.Graphics.DrawString(strPrint, infoFont, Brushes.Black, New Rectangle(0, y, 60, Alto), sf)
                 e.Graphics.DrawRectangle(Pens.Black, New Rectangle(0, y - 3, 60, 15))
 
@@ -196,7 +197,7 @@ Public Class ImpChequesCaja
                 strPrint = strPrint.Replace("Banco", "")
                 strPrint = strPrint.Replace("BANCO ", "")
                 strPrint = strPrint.Replace("BANCO", "")
-                Alto = calcularAltoNecesario(strPrint, infoFont, e, 90)
+                Alto = calcularAltoNecesario(strPrint, infoFont, e, 140)
                 e.Graphics.DrawString(strPrint, infoFont, Brushes.Black, New Rectangle(60, y, 140, Alto), sf)
                 e.Graphics.DrawRectangle(Pens.Black, New Rectangle(60, y - 3, 140, 15))
 
@@ -204,7 +205,7 @@ Public Class ImpChequesCaja
                 sf.LineAlignment = StringAlignment.Far
 
                 strPrint = Format(Cheque.Monto, "#,##0")
-                Alto = calcularAltoNecesario(strPrint, infoFont, e, 90)
+                Alto = calcularAltoNecesario(strPrint, infoFont, e, 80)
                 e.Graphics.DrawString(strPrint, infoFont, Brushes.Black, New Rectangle(200, y, 80, Alto), sf)
                 e.Graphics.DrawRectangle(Pens.Black, New Rectangle(200, y - 3, 80, 15))
                 totalChequesCobro = totalChequesCobro + Cheque.Monto
@@ -243,6 +244,12 @@ Public Class ImpChequesCaja
         ' The report is never split over pages, so rows past the bottom of the page are not
         ' printed.
         e.HasMorePages = False
+
+        infoFont.Dispose()
+        infoFontBold.Dispose()
+        codigoBarraFont.Dispose()
+        tituloFont.Dispose()
+        sf.Dispose()
     End Sub
 
 
@@ -257,7 +264,7 @@ Public Class ImpChequesCaja
         If sizeText.Width > espacioDisponible Then
             Dim renglonesUsar As Single
             sizeText = e.Graphics.MeasureString(strTexto, fuente)
-            renglonesUsar = sizeText.Width \ espacioDisponible
+            renglonesUsar = Math.Floor(sizeText.Width / espacioDisponible)
             sizeText = e.Graphics.MeasureString(strTexto, fuente)
             If sizeText.Width Mod espacioDisponible > 0 Then
                 renglonesUsar += 1

@@ -36,6 +36,7 @@ Public Class ImpCompPago
         printer.DefaultPageSettings.PaperSize = psCustomPaper
 
         ' The handler must be attached before Print, because Print raises PrintPage while it runs.
+        RemoveHandler printer.PrintPage, AddressOf print_PrintPage
         AddHandler printer.PrintPage, AddressOf print_PrintPage
         printer.Print()
 
@@ -229,6 +230,13 @@ Public Class ImpCompPago
         ' Everything is drawn on one page, so any rows past the page height are lost.
         e.HasMorePages = False
 
+        strFormat.Dispose()
+        fuenteMiniNormal.Dispose()
+        fuenteChica.Dispose()
+        fuenteChicaN.Dispose()
+        fuenteTimbre.Dispose()
+        fuenteMini.Dispose()
+
     End Sub
 
     ''' <summary>
@@ -243,7 +251,7 @@ Public Class ImpCompPago
         Dim tamaño As SizeF = e.Graphics.MeasureString(strTexto, fuente)
         If tamaño.Width > espacioDisponible Then
             tamaño = e.Graphics.MeasureString(strTexto, fuente)
-            veces = CLng(tamaño.Width) \ CLng(espacioDisponible)
+            veces = Math.Floor(tamaño.Width / espacioDisponible)
             tamaño = e.Graphics.MeasureString(strTexto, fuente)
             If tamaño.Width Mod espacioDisponible > 0 Then
                 veces += 1

@@ -29,6 +29,7 @@ Public Class ImpControlRuta
         printer.DefaultPageSettings.PaperSize = ci
 
 
+        RemoveHandler printer.PrintPage, AddressOf Me.print_PrintPage
         AddHandler printer.PrintPage, AddressOf Me.print_PrintPage
 
         printer.Print()
@@ -274,7 +275,7 @@ Public Class ImpControlRuta
                 altoTexto = calcularAltoNecesario(strValor, fntStd, e, 300)
                 e.Graphics.DrawString(strValor, fntStd, Brushes.Black, New Rectangle(0, iTop, 300, altoTexto), cf)
                 strValor = Format(dt.Monto, "#,##0")
-                altoTexto = calcularAltoNecesario(strValor, fntStd, e, 300)
+                altoTexto = Math.Max(altoTexto, calcularAltoNecesario(strValor, fntStd, e, 300))
                 cf.Alignment = StringAlignment.Far
                 cf.LineAlignment = StringAlignment.Far
                 ' LineAlignment Far places the amount on the bottom line of its box.
@@ -328,7 +329,7 @@ Public Class ImpControlRuta
                 ' Both '.' and ',' become the culture's decimal separator, so "1.5" and "1,5" both
                 ' read as 1.5 whatever the current culture is.
                 strValor = Format(CDec(dt.Cantidad.Replace(".", _SepDecimal).Replace(",", _SepDecimal)), "#,##0.00")
-                altoTexto = calcularAltoNecesario(strValor, fntStd, e, 300)
+                altoTexto = Math.Max(altoTexto, calcularAltoNecesario(strValor, fntStd, e, 300))
                 cf.Alignment = StringAlignment.Far
                 cf.LineAlignment = StringAlignment.Far
                 e.Graphics.DrawString(strValor, fntStd, Brushes.Black, New Rectangle(0, iTop, 270, altoTexto), cf)
@@ -354,6 +355,11 @@ Public Class ImpControlRuta
         ' Everything is drawn on one page. Content beyond the paper height is not carried onto a
         ' second page.
         e.HasMorePages = False
+
+        cf.Dispose()
+        fntStd.Dispose()
+        fntBarCode.Dispose()
+        fntBold.Dispose()
     End Sub
     ''' <summary>
     ''' Returns the height needed to draw strTexto wrapped within espacioDisponible: one measured
@@ -368,7 +374,7 @@ Public Class ImpControlRuta
             anchoTexto = e.Graphics.MeasureString(strTexto, fuente)
             ' Example: width 650 in a space of 300 gives 650 \ 300 = 2 full lines. The remainder
             ' of 50 adds one more line, so the result is three line heights.
-            rst = anchoTexto.Width \ espacioDisponible
+            rst = Math.Floor(anchoTexto.Width / espacioDisponible)
             anchoTexto = e.Graphics.MeasureString(strTexto, fuente)
             If anchoTexto.Width Mod espacioDisponible > 0 Then
                 rst += 1

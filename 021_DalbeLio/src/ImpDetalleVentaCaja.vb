@@ -15,10 +15,11 @@ Public Class ImpDetalleVentaCaja
         printer.PrinterSettings.Copies = 1
         Dim width As Short = 2000
         Dim height As Short = 20000
-        ' PaperSize is in hundredths of an inch, so 2000 by 2000 gives a 20 by 20 inch page.
-        Dim ps As New Printing.PaperSize("imp", width, 2000)
+        ' PaperSize is in hundredths of an inch, so 2000 by 20000 gives a 20 by 200 inch page.
+        Dim ps As New Printing.PaperSize("imp", width, height)
         printer.DefaultPageSettings.PaperSize = ps
-        ' The handler is attached on every call to Comprobante.
+        ' The handler is detached first, so one stays attached however often Comprobante runs.
+        RemoveHandler printer.PrintPage, AddressOf print_PrintPage
         AddHandler printer.PrintPage, AddressOf print_PrintPage
         printer.Print()
     End Sub
@@ -249,6 +250,11 @@ Public Class ImpDetalleVentaCaja
         e.Graphics.DrawString(totalLinea1, fuente_D, Brushes.Black, (New Rectangle(0, espacio, 300, 12)), formato)
         ' The whole report is one page, and anything below the page height is cut off.
         e.HasMorePages = False
+        formato.Dispose()
+        fuente.Dispose()
+        fuente_B.Dispose()
+        fuenteBarCodeLarge.Dispose()
+        fuente_D.Dispose()
     End Sub
 
     ''' <summary>
@@ -262,8 +268,7 @@ Public Class ImpDetalleVentaCaja
         sizef = e.Graphics.MeasureString(strTexto, fuente)
         If sizef.Width > espacioDisponible Then
             sizef = e.Graphics.MeasureString(strTexto, fuente)
-            ' The backslash operator rounds both Single values to Long before it divides.
-            aux = sizef.Width \ espacioDisponible
+            aux = Math.Floor(sizef.Width / espacioDisponible)
             sizef = e.Graphics.MeasureString(strTexto, fuente)
             If sizef.Width Mod espacioDisponible > 0 Then
                 aux = aux + 1

@@ -29,8 +29,9 @@ Public Class ImpDetalleVentaRuta
         Dim paperSize As New System.Drawing.Printing.PaperSize("imp", Height, Height)
         printer.DefaultPageSettings.PaperSize = paperSize
 
-        ' Each call adds this handler again, so the same PrintDocument prints the page once per
-        ' handler attached.
+        ' The handler is detached before it is attached, so only one stays attached across calls
+        ' and the page is drawn once.
+        RemoveHandler printer.PrintPage, AddressOf print_PrintPage
         AddHandler printer.PrintPage, AddressOf print_PrintPage
 
         printer.Print()
@@ -90,6 +91,8 @@ Public Class ImpDetalleVentaRuta
                     ' The folio, payment type and amounts share one YAxis, so they print on the
                     ' same line: left, centre and right.
                     e.Graphics.DrawString(ventas.Folio, fuente, Brushes.Black, New Rectangle(0, YAxis, 300, 12), formato)
+                    ' Monto_Docto is added once per document, whatever the number of payment rows.
+                    totalMontoPagoFacturas += CDec(ventas.Monto_Docto)
                     For Each medioPago As ControlRutaVentasDetalleMedioPago In ventas.MedioPago
                         formato.Alignment = StringAlignment.Center
                         formato.LineAlignment = StringAlignment.Center
@@ -102,9 +105,6 @@ Public Class ImpDetalleVentaRuta
                         e.Graphics.DrawString(Format(Convert.ToDecimal(medioPago.Monto), "#,##0") + " / " + Format(Convert.ToDecimal(ventas.Monto_Docto), "#,##0"), fuente, Brushes.Black, _
                                        New Rectangle(0, YAxis, 280, 12), formato)
                         totalVentasFacturas += CDec(medioPago.Monto)
-                        ' Monto_Docto is added once per payment row. A document of 10,000 paid in
-                        ' two methods adds 20,000 to this total.
-                        totalMontoPagoFacturas += CDec(ventas.Monto_Docto)
                         YAxis += 15
                     Next
                 End If
@@ -144,6 +144,7 @@ Public Class ImpDetalleVentaRuta
                     formato.Alignment = StringAlignment.Near
                     formato.LineAlignment = StringAlignment.Near
                     e.Graphics.DrawString(ventas.Folio, fuente, Brushes.Black, New Rectangle(0, YAxis, 300, 12), formato)
+                    totalMontoPagoBoletas += CDec(ventas.Monto_Docto)
                     For Each medioPago As ControlRutaVentasDetalleMedioPago In ventas.MedioPago
                         formato.Alignment = StringAlignment.Center
                         formato.LineAlignment = StringAlignment.Center
@@ -156,7 +157,6 @@ Public Class ImpDetalleVentaRuta
                         e.Graphics.DrawString(Format(medioPago.Monto, "#,##0") + " / " + Format(ventas.Monto_Docto, "#,##0"), fuente, Brushes.Black, _
                                        New Rectangle(0, YAxis, 280, 12), formato)
                         totalVentasBoletas += CDec(medioPago.Monto)
-                        totalMontoPagoBoletas += CDec(ventas.Monto_Docto)
                         YAxis += 15
                     Next
                 End If
@@ -188,6 +188,11 @@ Public Class ImpDetalleVentaRuta
         ' Only one page is ever printed. Rows past the paper height are not carried onto a further
         ' page.
         e.HasMorePages = False
+
+        formato.Dispose()
+        fuente.Dispose()
+        fuenteCodBarra.Dispose()
+        fuenteBold.Dispose()
     End Sub
 
 
@@ -203,7 +208,7 @@ Public Class ImpDetalleVentaRuta
         sizef = e.Graphics.MeasureString(strTexto, fuente)
         If sizef.Width > espacioDisponible Then
             sizef = e.Graphics.MeasureString(strTexto, fuente)
-            ctd = CLng(sizef.Width) \ CLng(espacioDisponible)
+            ctd = Math.Floor(sizef.Width / espacioDisponible)
 
             sizef = e.Graphics.MeasureString(strTexto, fuente)
             If sizef.Width Mod espacioDisponible > 0 Then

@@ -37,6 +37,7 @@ Public Class POS_IMPR
     ''' </summary>
     Sub Imprime_Boleta_Electronica(_clsboleta As xsdenvioBOLETA_V11.EnvioBOLETA, www As String)
 
+        Dim puertoAbierto As Boolean = False
 
         Try
             Dim rut As New clsValviria.RUT
@@ -59,6 +60,7 @@ Public Class POS_IMPR
 
             vl_r = LKPrint.OpenPort(_PuertoImpresora, 9600)
             If vl_r <> 0 Then Throw New Exception("Open Port Failed")
+            puertoAbierto = True
 
 
             rut.Rut_Sin_Formato = _clsboleta.SetDTE.DTE(0).Documento.Encabezado.Emisor.RUTEmisor
@@ -148,7 +150,8 @@ Public Class POS_IMPR
             Next
 
 
-            LKPrint.PrintText("TOTAL Afecto", 2, 0, 0)
+            LKPrint.PrintText("TOTAL Afecto " & Formato(_Afecto, "#,##0", 12) & vbNewLine, 2, 0, 0)
+            LKPrint.PrintText("TOTAL Exento " & Formato(_Exento, "#,##0", 12) & vbNewLine, 2, 0, 0)
 
             ' The signed TED block is serialized to text so it can be encoded as the receipt's
             ' barcode.
@@ -190,10 +193,12 @@ Public Class POS_IMPR
             ' ----------------------------------------------------------------------------
             ' * Close and release port used to communicate with the printer.
             ' * *** FAILURE TO CLOSE YOUR PORTS WILL CAUSE APPLICATION PROBLEMS!
+            puertoAbierto = False
             vl_r = LKPrint.ClosePort
             If vl_r <> 0 Then Throw New Exception("Close Port Failed")
 
         Catch ex As Exception
+            If puertoAbierto Then LKPrint.ClosePort()
             ' Callers receive a plain Exception that carries only the original message.
             Throw New Exception(ex.Message)
         End Try

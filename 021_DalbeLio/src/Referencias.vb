@@ -13,7 +13,7 @@ Public Class Referencias
             If e.ColumnIndex = 0 Then
                 ' The last row is the grid's empty new-row placeholder; Count - 1 keeps it from
                 ' being removed.
-                If e.RowIndex < dgvRef.Rows.Count - 1 Then dgvRef.Rows.Remove(dgvRef.Rows(e.RowIndex))
+                If e.RowIndex >= 0 AndAlso e.RowIndex < dgvRef.Rows.Count - 1 Then dgvRef.Rows.Remove(dgvRef.Rows(e.RowIndex))
 
             End If
 
@@ -47,8 +47,7 @@ Public Class Referencias
             End If
             ' Row index 20 is the 21st row, which caps the list at twenty references.
             If e.RowIndex > 19 Then
-                dgvRef.Rows.Remove(dgvRef.Rows(e.RowIndex))
-                MsgBox("No puede ingresar más de 20 Referencias.")
+                Me.BeginInvoke(New Action(Of Integer)(AddressOf QuitarFilaExcedente), e.RowIndex)
 
             End If
 
@@ -56,6 +55,15 @@ Public Class Referencias
             MsgBox(ex.Message)
         End Try
 
+    End Sub
+
+    Private Sub QuitarFilaExcedente(ByVal indice As Integer)
+        Try
+            If indice < dgvRef.Rows.Count AndAlso Not dgvRef.Rows(indice).IsNewRow Then dgvRef.Rows.Remove(dgvRef.Rows(indice))
+            MsgBox("No puede ingresar más de 20 Referencias.")
+        Catch ex As Exception
+            MsgBox(ex.Message)
+        End Try
     End Sub
 
     Private Sub cmdCancelar_Click(sender As Object, e As EventArgs) Handles cmdCancelar.Click
@@ -72,11 +80,11 @@ Public Class Referencias
                     ' x reaches Rows.Count only on the placeholder row, so that blank row is never
                     ' validated.
                     If x = dgvRef.Rows.Count Then Exit For
-                    If CBool(item.Cells(1).Value) Then
+                    If IsNumeric(item.Cells(1).Value) AndAlso CBool(item.Cells(1).Value) Then
                     End If
 
                     If Not IsNumeric(item.Cells(2).Value) Then strError &= "- No pude ingresar una Referencia sin un folio."
-                    If item.Cells(3).Value = "" Then strError &= "- No pude ingresar una Referencia sin Razon de referencia."
+                    If Convert.ToString(item.Cells(3).Value) = "" Then strError &= "- No pude ingresar una Referencia sin Razon de referencia."
                     If Not IsDate(item.Cells(4).Value) Then strError &= "- No pude ingresar una Referencia sin un Fecha."
                     x += 1
                 Next
@@ -99,6 +107,7 @@ Public Class Referencias
             Dim celBoton As DataGridViewButtonCell = TryCast(dgvRef.Rows(e.RowIndex).Cells("cllDelete"), DataGridViewButtonCell)
             Dim Icono As New Icon(grl_DirectorioAplicacion & "\img\Anular_16x16.ico")
             e.Graphics.DrawIcon(Icono, e.CellBounds.Left + 1, e.CellBounds.Top + 2)
+            Icono.Dispose()
             ' Without Handled, the grid would paint its default button over the icon.
             e.Handled = True
         End If

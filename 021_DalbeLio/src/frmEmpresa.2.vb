@@ -101,8 +101,9 @@ Partial Public Class frmEmpresa
     ''' file, is rethrown as a plain Exception carrying only the original message.
     ''' </summary>
     Public Sub Datos_Certificado(ByVal Ruta As String, ByVal Pass As String)
+        Dim DatosCert As System.Security.Cryptography.X509Certificates.X509Certificate2 = Nothing
         Try
-            Dim DatosCert As New System.Security.Cryptography.X509Certificates.X509Certificate2(Ruta, Pass, Security.Cryptography.X509Certificates.X509KeyStorageFlags.MachineKeySet)
+            DatosCert = New System.Security.Cryptography.X509Certificates.X509Certificate2(Ruta, Pass, Security.Cryptography.X509Certificates.X509KeyStorageFlags.MachineKeySet)
             _DTO.Persona = New dtoDatosCertificadoPersona
             _DTO.Persona.RUT = Buscar_Dato(DatosCert.Subject, "SERIALNUMBER")
             _DTO.Persona.Nombre = Buscar_Dato(DatosCert.Subject, "CN")
@@ -133,6 +134,8 @@ Partial Public Class frmEmpresa
             _DTO.Hash = DatosCert.Thumbprint & vbNewLine
         Catch ex As Exception
             Throw New Exception(ex.Message)
+        Finally
+            If DatosCert IsNot Nothing Then DatosCert.Reset()
         End Try
     End Sub
 

@@ -301,14 +301,15 @@ Partial Public Class frmEmpresa
 
             End If
 
-            ' An invalid RUT leaves the previously stored value in _dtoEmpresa unchanged, with no
-            ' message.
+            ' An invalid RUT stops the save with a message, before anything is written.
             Flg = _Rut.RutValidar(txtRut.Text)
             If Flg = True Then
 
                 _Rut.Rut_Sin_Formato = txtRut.Text
                 _dtoEmpresa.RUT = _Rut.Rut_Con_Guion
 
+            Else
+                Throw New Exception("El RUT de la empresa no es válido.")
             End If
 
             Flg = _Rut.RutValidar(txtRUTEnvia.Text)
@@ -335,10 +336,10 @@ Partial Public Class frmEmpresa
             If Flg = True Then
                 ' The file goes to the application directory, not DirectorioDatos, and
                 ' StreamWriter replaces any existing Empresa.xml.
-                Dim ArchSalida As New StreamWriter(grl_DirectorioAplicacion & "\" & "Empresa.xml")
-                Dim grabXML As New XmlSerializer(_dtoEmpresa.GetType)
-                grabXML.Serialize(ArchSalida, _dtoEmpresa)
-                ArchSalida.Close()
+                Using ArchSalida As New StreamWriter(grl_DirectorioAplicacion & "\" & "Empresa.xml")
+                    Dim grabXML As New XmlSerializer(_dtoEmpresa.GetType)
+                    grabXML.Serialize(ArchSalida, _dtoEmpresa)
+                End Using
 
             End If
             MsgBox("Los datos han sido guardados satisfactoriamente.")
@@ -382,7 +383,7 @@ Partial Public Class frmEmpresa
         cboCiudad.SelectedValue = _dtoEmpresa.Ciudad
         cboComuna.SelectedValue = _dtoEmpresa.Comuna
         txtDireccion.Text = _dtoEmpresa.Direccion
-        dtpFecRes.Text = CDate(_dtoEmpresa.FechaResolucion)
+        dtpFecRes.Value = Date.ParseExact(_dtoEmpresa.FechaResolucion, {"dd/MM/yyyy", "dd'/'MM'/'yyyy", "yyyy-MM-dd"}, System.Globalization.CultureInfo.CurrentCulture, Globalization.DateTimeStyles.None)
         txtGiro.Text = _dtoEmpresa.Giro
         txtGiroLargo.Text = _dtoEmpresa.GiroLargo
         txtKey.Text = _dtoEmpresa.KEY

@@ -48,7 +48,6 @@ Partial Public Class frmPOS
         picLogo.SizeMode = PictureBoxSizeMode.StretchImage
         picLogo.Size = New Size(154, 77)
         picLogo.Location = New Point(0, 0)
-        picLogo.Visible = True
         CierreDeCajaToolStripMenuItem.Visible = True
         AperturaDeCajaToolStripMenuItem.Visible = True
         DetalleVentasCajaToolStripMenuItem.Visible = True

@@ -24,8 +24,9 @@ Partial Public Class frmPOS
         If e.ColumnIndex = 9 AndAlso e.RowIndex >= 0 Then
             e.Paint(e.CellBounds, DataGridViewPaintParts.All)
             Dim dc As DataGridViewButtonCell = TryCast(Me.mnuGDPOS.Rows(e.RowIndex).Cells("cllDelete"), DataGridViewButtonCell)
-            Dim ic As New Icon(grl_DirectorioAplicacion & "\img\Anular_16x16.ico")
-            e.Graphics.DrawIcon(ic, e.CellBounds.Left + 1, e.CellBounds.Top + 2)
+            Using ic As New Icon(grl_DirectorioAplicacion & "\img\Anular_16x16.ico")
+                e.Graphics.DrawIcon(ic, e.CellBounds.Left + 1, e.CellBounds.Top + 2)
+            End Using
             e.Handled = True
         End If
     End Sub
@@ -214,8 +215,11 @@ Partial Public Class frmPOS
             ' A missing or unreadable Key.xml throws here, and the message appears in the box
             ' below.
             Dim Documento As StreamReader = New StreamReader(grl_DirectorioAplicacion & "\Key.xml")
-            oKey = LeerXML.Deserialize(Documento)
-            Documento.Close()
+            Try
+                oKey = LeerXML.Deserialize(Documento)
+            Finally
+                Documento.Close()
+            End Try
 
 
             Dim oDecriptado As New clsValviria.Criptografia
@@ -271,10 +275,19 @@ Partial Public Class frmPOS
 
             ' StreamWriter replaces any existing Key.xml, so the old key is lost as soon as this
             ' runs.
-            Dim EscribirXML As StreamWriter = New StreamWriter(grl_DirectorioAplicacion & "\Key.xml")
-            Dim Serializador As XmlSerializer = New XmlSerializer(dtoKey.GetType)
-            Serializador.Serialize(EscribirXML, dtoKey)
-            EscribirXML.Close()
+            Try
+                Dim EscribirXML As StreamWriter = New StreamWriter(grl_DirectorioAplicacion & "\Key.xml")
+                Try
+                    Dim Serializador As XmlSerializer = New XmlSerializer(dtoKey.GetType)
+                    Serializador.Serialize(EscribirXML, dtoKey)
+                Finally
+                    EscribirXML.Close()
+                End Try
+            Catch ex As Exception
+                MsgBox(ex.Message)
+                Cursor.Current = System.Windows.Forms.Cursors.Default
+                Return
+            End Try
 
             Me.pnlPassword.Visible = False
             Me.Panel1.Enabled = True

@@ -41,9 +41,9 @@ Public Class frmSincronizar
 
             Dim _rutaXML As String = _dtoEmpresa.DirectorioDatos & "\" & _Tabla & ".XML"
 
-            Dim _StreamWriter As New StreamWriter(_rutaXML, False, System.Text.Encoding.GetEncoding("ISO-8859-1"))
-            _StreamWriter.WriteLine(_Datos.XMLTabla)
-            _StreamWriter.Close()
+            Using _StreamWriter As New StreamWriter(_rutaXML, False, System.Text.Encoding.GetEncoding("ISO-8859-1"))
+                _StreamWriter.WriteLine(_Datos.XMLTabla)
+            End Using
         Else
             MsgBox(_Datos.MsgEstatus)
             Exit Sub

@@ -312,6 +312,7 @@ Public Class Guias
                 _Conn = conexion.AbrirConexion
                 Dim da As New OleDbDataAdapter("Fact_Buscar_Pedido @NroPedido='" & Replace(_NroPedido, "'", "''") & "'", _Conn)
                 dsPedido.Clear()
+                _dtDatos.Rows.Clear()
                 da.Fill(dsPedido)
                 Dim dr As DataRow
                 If dsPedido.Tables(0).Rows.Count > 0 Then
@@ -337,7 +338,7 @@ Public Class Guias
                         Dim Linea As DataRow = _dtDatos.NewRow
                         Linea("Codigo") = dr.Item("PROD_ID_CODIGO")
                         Linea("Descripcion") = dr.Item("PROD_DESCRIPCION")
-                        Linea("Observacion") = Replace(dr.Item("PEDE_OBSERVACION"), "''", "'")
+                        If Not IsDBNull(dr.Item("PEDE_OBSERVACION")) Then Linea("Observacion") = Replace(dr.Item("PEDE_OBSERVACION"), "''", "'")
                         Linea("Cantidad") = dr.Item("PEDE_CANTIDAD")
                         Linea("UnidMedida") = dr.Item("UNIM_ABREVIACION")
                         Linea("CodUnidMedida") = dr.Item("UNIM_ID_UNIDAD_MEDIDA")
@@ -462,6 +463,7 @@ Public Class Guias
     End Sub
 
     Public Sub Eliminar()
+        _Error = ""
         If _NroPedido = "" Then
             _Error = "Debe ingresar el Nro del Pedido."
         Else

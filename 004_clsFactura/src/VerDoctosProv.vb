@@ -426,7 +426,7 @@ Public Class VerDoctosProv
             Conetor.Str_Conexion = _strConexion
             _Conn = Conetor.AbrirConexion
             Dim DaDocto As New OleDb.OleDbDataAdapter("Fact_Buscar_VerDoctos_Prov_Excel @TipoDoc=" & TipoDocto & _
-                                                        ", @Estado=" & _Estado & _
+                                                        ", @Estado=" & Estado & _
                                                         ", @FechaD='" & Replace(DesdeEl, "'", "''") & "', @FechaH='" & Replace(HastaEl, "'", "''") & "'", _Conn)
             ds.Clear()
             DaDocto.Fill(ds)

@@ -257,7 +257,7 @@ Public Class VerDoctosProvSII
             _Conn = cnn.AbrirConexion
 
             'Arma la Consulta
-            Dim da As New System.Data.OleDb.OleDbDataAdapter("Fact_Buscar_VerDoctos_Prov_Excel @TipoDoc=" & TipoDocto & ", @Estado=" & _Estado & ", @FechaD='" & Replace(DesdeEl, "'", "''") & "', @FechaH='" & Replace(HastaEl, "'", "''") & "'", _Conn)
+            Dim da As New System.Data.OleDb.OleDbDataAdapter("Fact_Buscar_VerDoctos_Prov_Excel @TipoDoc=" & TipoDocto & ", @Estado=" & Estado & ", @FechaD='" & Replace(DesdeEl, "'", "''") & "', @FechaH='" & Replace(HastaEl, "'", "''") & "'", _Conn)
             ds.Clear()
             da.Fill(ds)
             If ds.Tables(0).Rows.Count > 0 Then

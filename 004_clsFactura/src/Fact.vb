@@ -275,6 +275,7 @@ Public Class ListaPrecio
     End Sub
 
     Public Sub Eliminar()
+        _Error = ""
         If _IDLPrecio = "" Then
             _Error = "Debe ingresar el Nro de la Lista Precio."
             Exit Sub

@@ -679,15 +679,16 @@ Public Class Provconfianza
     End Property
 
     Sub BuscarMasivo()
+        _Error = ""
         Try
             Dim oConfig As New Conection.Conexion
             oConfig.Str_Conexion = _strConexion
             _Conn = oConfig.AbrirConexion()
             Dim da As New OleDb.OleDbDataAdapter("EXEC Fact_Buscar_Proveedor_Confianza @RUT=?", _Conn)
             da.SelectCommand.Parameters.AddWithValue("@RUT", If(_RUT, ""))
-            ' dsProvConfianza and _Error are not cleared before this fill. Rows and messages
-            ' from earlier calls on the same instance, including BuscarContribuyente, stay in
-            ' them and count toward Existe.
+            ' Clearing first drops the rows an earlier call on this instance, BuscarContribuyente
+            ' too, left in dsProvConfianza, so Existe counts only this search's rows.
+            dsProvConfianza.Clear()
             da.Fill(dsProvConfianza)
             If dsProvConfianza.Tables(0).Rows.Count > 0 Then
                 _Existe = True
@@ -706,12 +707,14 @@ Public Class Provconfianza
     End Sub
 
     Sub BuscarContribuyente()
+        _Error = ""
         Try
             Dim oConfig As New Conection.Conexion
             oConfig.Str_Conexion = _strConexion
             _Conn = oConfig.AbrirConexion()
             Dim da As New OleDb.OleDbDataAdapter("EXEC Fact_Buscar_Proveedor_Contribuyente @RUT=?", _Conn)
             da.SelectCommand.Parameters.AddWithValue("@RUT", If(_RUT, ""))
+            dsProvConfianza.Clear()
             da.Fill(dsProvConfianza)
             If dsProvConfianza.Tables(0).Rows.Count > 0 Then
                 _Existe = True
@@ -775,6 +778,7 @@ Public Class Provconfianza
     End Function
 
     Sub Eliminar()
+        _Error = ""
         ' Only the RUT is required to delete; the company name is not checked.
         If _RUT = "" Then
             _Error = "Debe ingresar el Código del Banco."

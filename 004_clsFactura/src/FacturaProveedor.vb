@@ -625,7 +625,7 @@ Public Class FacturaProveedor
 
     ''' <summary>
     ''' Same arithmetic as the version without arguments, but it first stores the given amounts
-    ''' and percentages, and it adds TotImpto instead of _MontoImpto. For types 52 and 50 it
+    ''' and percentages, and TotImpto is kept as _MontoImpto. For types 52 and 50 it
     ''' also sets Afecto, Exento and the percentages to zero, and only their sum is kept in
     ''' SubTotal.
     ''' </summary>
@@ -654,7 +654,8 @@ Public Class FacturaProveedor
             _TotalDescto = _MtoDesctoAfecto + _MtoDesctoExento
             _Neto = _SubTotal - _MtoDesctoAfecto - MontoExento
             _MontoIVA = Round(_Neto * _PorIva / 100 + 0.0001, 0)
-            _TotalDocto = _Neto + _Exento - _MtoDesctoExento + _MontoIVA + TotImpto
+            _MontoImpto = TotImpto
+            _TotalDocto = _Neto + _Exento - _MtoDesctoExento + _MontoIVA + _MontoImpto
         End If
     End Sub
 
@@ -706,6 +707,7 @@ Public Class FacturaProveedor
     ''' Deletes by document type, number and supplier Rut. Usuario is sent along with them.
     ''' </summary>
     Sub Eliminar()
+        _Error = ""
         Try
             Dim objcnx As Conexion = New Conexion
             Dim sXML As String

@@ -49,8 +49,9 @@ Public Class InfAdminWeb
 
             dsA = New OleDb.OleDbDataAdapter("Fact_Buscar_Comprobante_Pago_Proveedores @correlativo='" + Replace(correlativo, "'", "''") + "'", _Conn)
 
-            ' Fill adds to whatever dsInf already holds. Existe reads only Tables(0), which is the
-            ' first table loaded on this instance.
+            ' Clearing first drops the rows an earlier lookup on this instance left, so Existe
+            ' counts only this lookup's rows.
+            dsInf.Clear()
             dsA.Fill(dsInf)
             If dsInf.Tables(0).Rows.Count > 0 Then
                 _Existe = True
@@ -80,6 +81,7 @@ Public Class InfAdminWeb
 
             dsA = New OleDb.OleDbDataAdapter("Fact_Buscar_Comprobante_Pago_Cliente @correlativo='" + Replace(correlativo, "'", "''") + "'", _Conn)
 
+            dsInf.Clear()
             dsA.Fill(dsInf)
             If dsInf.Tables(0).Rows.Count > 0 Then
                 _Existe = True
@@ -110,6 +112,7 @@ Public Class InfAdminWeb
             ' the receipt lookups.
             dsA = New OleDb.OleDbDataAdapter("Fact_Buscar_Clientes", _Conn)
 
+            dsInf.Clear()
             dsA.Fill(dsInf)
             If dsInf.Tables(0).Rows.Count > 0 Then
                 _Existe = True
@@ -137,6 +140,7 @@ Public Class InfAdminWeb
 
             dsA = New OleDb.OleDbDataAdapter("Fact_Buscar_Actividad_Economica", _Conn)
 
+            dsInf.Clear()
             dsA.Fill(dsInf)
             If dsInf.Tables(0).Rows.Count > 0 Then
                 _Existe = True
@@ -164,6 +168,7 @@ Public Class InfAdminWeb
 
             dsA = New OleDb.OleDbDataAdapter("Fact_Buscar_Proveedores", _Conn)
 
+            dsInf.Clear()
             dsA.Fill(dsInf)
             If dsInf.Tables(0).Rows.Count > 0 Then
                 _Existe = True

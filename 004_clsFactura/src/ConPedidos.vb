@@ -276,6 +276,7 @@ Public Class ConPedidos
                Dim _da As OleDbDataAdapter
                _da = New OleDbDataAdapter("Fact_Buscar_Pedido @NroPedido='" & Replace(_NroPedido, "'", "''") & "'", _Conn)
                dsPedido.Clear()
+               _dtDatos.Rows.Clear()
 
                _da.Fill(dsPedido)
 
@@ -299,7 +300,7 @@ Public Class ConPedidos
 					row = _dtDatos.NewRow()
 					row("Codigo") = rowq("PROD_ID_CODIGO")
 					row("Descripcion") = rowq("PROD_DESCRIPCION")
-					row("Observacion") = Replace(rowq("PEDE_OBSERVACION"), "''", "'")
+					If Not IsDBNull(rowq("PEDE_OBSERVACION")) Then row("Observacion") = Replace(rowq("PEDE_OBSERVACION"), "''", "'")
 					row("Cantidad") = rowq("PEDE_CANTIDAD")
 					row("UnidMedida") = rowq("UNIM_ABREVIACION")
 					row("CodUnidMedida") = rowq("UNIM_ID_UNIDAD_MEDIDA")
@@ -335,6 +336,7 @@ Public Class ConPedidos
 			_da = New OleDbDataAdapter("Fact_Buscar_InfPedido @NroPedido='" & Replace(_NroPedido, "'", "''") & "', @EstPedido='" & Replace("", "'", "''") & "', @RutCliente='" & Replace(_RUTClienteInf, "'", "''") & "',@FechaDesde='" & Replace(_FechaPedidoDesde, "'", "''") & "',@FechaHasta='" & Replace(_FechaPedidoHasta, "'", "''") & "', @OrdCompra='" & Replace(NroOc, "'", "''") & "',@CodCliente='" & Replace(_CodCliente, "'", "''") & "', @Orden='" & Replace(_BOrden, "'", "''") & "', @Forma='" & Replace(_BForma, "'", "''") & "' ", _Conn)
 
 			dsPedido2.Clear()
+			_dtDatosPedido.Rows.Clear()
 			_da.Fill(dsPedido2)
 
 			If dsPedido2.Tables(0).Rows.Count > 0 Then

@@ -278,6 +278,7 @@ Public Class Pedidos
                 Agregar_Parametro(cmd, _NroPedido)
                 da = New OleDb.OleDbDataAdapter(cmd)
                 dsPedido.Clear()
+                _dtDatos.Rows.Clear()
                 da.Fill(dsPedido)
                 ' Table 0 is the order header and table 1 its detail lines, so the procedure
                 ' must return both result sets.
@@ -303,8 +304,7 @@ Public Class Pedidos
 
                     'Datos del detalle
                     Dim dr As System.Data.DataRow
-                    ' New rows are added to whatever _dtDatos already holds.
-                    ' Inicializar_Tabla_Items empties it.
+                    ' _dtDatos was emptied above, so it holds only this order's lines.
                     For Each oRow As DataRow In dsPedido.Tables(1).Rows
                         dr = _dtDatos.NewRow()
                         dr.Item("Codigo") = oRow.Item("PROD_ID_CODIGO")

@@ -763,11 +763,12 @@ Public Class VentasConsolidadas
         End If
 
         If _rutVal = "" Then
+            Dim Dat As OleDb.OleDbDataAdapter = Nothing
             Try
                 Dim Cn = New Conection.Conexion
                 Cn.Str_Conexion = _strConexion
                 _Conn = Cn.AbrirConexion
-                Dim Dat As New OleDb.OleDbDataAdapter("Fact_Buscar_VentasConsolidadas @NroDes='" & Replace(_NroDes, "'", "''") & "', " & _
+                Dat = New OleDb.OleDbDataAdapter("Fact_Buscar_VentasConsolidadas @NroDes='" & Replace(_NroDes, "'", "''") & "', " & _
                                                         "@NroHas='" & Replace(_NroHas, "'", "''") & "', " & _
                                                         "@TipoDoc='" & Replace(_TipoDoc, "'", "''") & "', " & _
                                                         "@FechaD='" & Replace(_FechaD, "'", "''") & "', " & _
@@ -794,6 +795,7 @@ Public Class VentasConsolidadas
             Catch ex As Exception
                 _Error = ex.Message
                 If _Conn IsNot Nothing Then _Conn.Close()
+                If Dat IsNot Nothing Then Dat.Dispose()
             End Try
         End If
     End Sub

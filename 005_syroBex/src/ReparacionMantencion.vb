@@ -179,9 +179,8 @@ Public Class ReparacionMantencion
                     cbo.ValueMember = "REMA_ID"
                 End If
             Catch ex As Exception
-                ' Errors here are kept in _Error instead of thrown, so the form carries on with an
-                ' empty or partial combo.
                 Me._Error = "Error al llenar ComboBox." & vbNewLine & ex.Message
+                Throw New System.Exception(Me._Error)
             Finally
                 cn1.CerrarConexion(Me._Conn)
             End Try

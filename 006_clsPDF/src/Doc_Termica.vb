@@ -137,6 +137,7 @@ Public Class Doc_Termica
 
         'ESTABLECER TAMAÑO DE PAPEL
         Printer.DefaultPageSettings.PaperSize = pk
+        RemoveHandler Printer.PrintPage, AddressOf print_PrintPage
         AddHandler Printer.PrintPage, New PrintPageEventHandler(AddressOf print_PrintPage)
 
         Printer.Print()
@@ -213,6 +214,7 @@ Public Class Doc_Termica
             bm = System.Drawing.Image.FromFile(_Logo)
 
             e.Graphics.DrawImage(bm, 0, YPag, 120, 60)
+            bm.Dispose()
 
         End If
         YPag = YPag + (iAlto + 2)

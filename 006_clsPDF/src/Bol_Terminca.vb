@@ -101,6 +101,7 @@ Public Class Bol_Terminca
         printer.PrinterSettings.PrinterName = _strImpresora
         printer.PrinterSettings.Copies = _Copias
         printer.DefaultPageSettings.PaperSize = New PaperSize("imp", 285, 12600)
+        RemoveHandler printer.PrintPage, AddressOf print_PrintPage
         AddHandler printer.PrintPage, AddressOf print_PrintPage
         printer.Print()
     End Sub
@@ -118,7 +119,11 @@ Public Class Bol_Terminca
         Rut.Rut_Sin_Formato = Docto.Encabezado.Emisor.RUTEmisor
         Dim Titulo As String = "R.U.T. " & Rut.Rut_Con_Formato & vbCrLf & IIf(Docto.Encabezado.IdDoc.TipoDTE = DTEType.Item41, "BOLETA ELECTRÓNICA EXENTA", "BOLETA ELECTRÓNICA") & vbCrLf & "N° " & Format(Val(Docto.Encabezado.IdDoc.Folio), "0000000000")
         Dim Alto As Single = e.Graphics.MeasureString(Titulo, Negrita, 150).Height
-        If System.IO.File.Exists(_Logo) Then e.Graphics.DrawImage(Image.FromFile(_Logo), 0, 0, 120, 60)
+        If System.IO.File.Exists(_Logo) Then
+            Using imgLogo As Image = Image.FromFile(_Logo)
+                e.Graphics.DrawImage(imgLogo, 0, 0, 120, 60)
+            End Using
+        End If
         e.Graphics.DrawString(Titulo, Negrita, Brushes.Black, New RectangleF(130, YPag, 150, Alto), Centro)
         e.Graphics.DrawRectangle(Pens.Black, 130, YPag, 150, Alto)
         YPag += Alto + 2

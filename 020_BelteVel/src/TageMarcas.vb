@@ -8,6 +8,7 @@ Public Class TageMarcas
 
     Private Sub TageMarcas_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
+            Me.KeyPreview = True
             _clsMarca.strConexion = _dtoEmpresa.Conexionbd
             Call Limpiar_Campos()
         Catch ex As Exception
@@ -102,6 +103,8 @@ Public Class TageMarcas
             Visor.Text = "Reporte de Marcas"
             Visor.MdiParent = Me.ParentForm
             Visor.ShowDialog()
+            Visor.Dispose()
+            Infe.Dispose()
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Imprimir", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try

@@ -10,6 +10,7 @@ Public Class TageModelos
 
     Private Sub TageModelos_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
+            Me.KeyPreview = True
             _clsModelo.strConexion = _dtoEmpresa.Conexionbd
             _clsVehiculosTipo.strConexion = _dtoEmpresa.Conexionbd
             _clsMarca.strConexion = _dtoEmpresa.Conexionbd
@@ -212,6 +213,8 @@ Public Class TageModelos
             Visor.Text = "Reporte de Modelos"
             Visor.MdiParent = Me.ParentForm
             Visor.ShowDialog()
+            Visor.Dispose()
+            Infe.Dispose()
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Imprimir", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try

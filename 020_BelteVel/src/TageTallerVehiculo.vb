@@ -95,6 +95,8 @@ Public Class TageTallerVehiculo
             Visor.Text = "Reporte de Talleres"
             Visor.MdiParent = Me.ParentForm
             Visor.ShowDialog()
+            Visor.Dispose()
+            Infe.Dispose()
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Imprimir", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try

@@ -149,6 +149,8 @@ Public Class TageVehiculos
             Visor.Text = "Reporte de Vehículos"
             Visor.MdiParent = Me.ParentForm
             Visor.ShowDialog()
+            Visor.Dispose()
+            Infe.Dispose()
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Imprimir", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try

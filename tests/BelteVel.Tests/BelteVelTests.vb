@@ -44,4 +44,35 @@ Public Class BelteVelTests
         Assert.Equal("TALLER MECANICO", encabezado("Giro"))
     End Sub
 
+    <Fact>
+    Public Sub BuscarVehiculo_TypedWildcardOrBracketFiltersInsteadOfFailing()
+        Dim tabla As New Data.DataTable("Table")
+        tabla.Columns.Add("VEHI_PATENTE")
+        tabla.Rows.Add("AB*123")
+        tabla.Rows.Add("CD[123")
+        tabla.Rows.Add("EF1234")
+        Using frm As New BVehiculos
+            Dim dv = CType(GetType(BVehiculos).GetField("_dv", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frm), Data.DataView)
+            dv.Table = tabla
+            frm.txtBuscar.Text = "B*1"
+            Assert.Equal(1, dv.Count)
+            frm.txtBuscar.Text = "D[1"
+            Assert.Equal(1, dv.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TrabajosTaller_ExportKeepsOneColumnPerField()
+        Dim tabla As New Data.DataTable("Table")
+        tabla.Columns.Add("PATENTE")
+        tabla.Columns.Add("TRABAJO")
+        tabla.Rows.Add("AB1234", "Cambio de aceite; filtro")
+        Dim archivo = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".csv")
+        Using frm As New frmInfTrabajosTaller
+            frm.ExportToExcel(tabla, archivo)
+        End Using
+        Assert.Equal({"PATENTE;TRABAJO", "AB1234;""Cambio de aceite; filtro"""}, File.ReadAllLines(archivo))
+        File.Delete(archivo)
+    End Sub
+
 End Class

@@ -111,6 +111,7 @@ Public Class FirmaElectronica
             ' ImportNode is required because the Signature element belongs to a different owner
             ' document.
             Doc.DocumentElement.AppendChild(Doc.ImportNode(XmlDigitalSignature, True))
+            objCertFirma.Reset()
 
             ' Verifying a reparsed copy catches any change made by serialization or by the
             ' rewrapping above.
@@ -151,6 +152,7 @@ Public Class FirmaElectronica
         Dim xmlDigitalSignature As XmlElement = signedXml.GetXml()
 
         xmldocument.DocumentElement.AppendChild(xmldocument.ImportNode(xmlDigitalSignature, True))
+        objCertFirma.Reset()
     End Sub
 
     Shared Function VerificarXMLSignature(ByVal sDoc As String) As Boolean

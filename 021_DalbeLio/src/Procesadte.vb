@@ -21,7 +21,7 @@ Public Class Procesadte
         docto.Certificado = _dtoEmpresa.Certificado
         docto.ClaveCertificado = _dtoEmpresa.Password
         docto.TipoArchivo = "XML"
-        docto.FechaResol = Format(CDate(_dtoEmpresa.FechaResolucion), "yyyy-MM-dd")
+        docto.FechaResol = Format(Date.ParseExact(_dtoEmpresa.FechaResolucion, {"dd/MM/yyyy", "dd'/'MM'/'yyyy", "yyyy-MM-dd"}, Globalization.CultureInfo.CurrentCulture, Globalization.DateTimeStyles.None), "yyyy-MM-dd")
         docto.NumeroResol = _dtoEmpresa.NroResolucion
         docto.RUTEmisor = _dtoEmpresa.RUT
         docto.RUTEnvia = _dtoEmpresa.RUTCert

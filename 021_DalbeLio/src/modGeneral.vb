@@ -81,13 +81,13 @@ Module modGeneral
             _dtoEmpresa = New dtoEmpresa
             Dim x As XmlSerializer = New XmlSerializer(_dtoEmpresa.GetType())
 
-            Dim reader As StreamReader = New StreamReader(grl_DirectorioAplicacion & "\Empresa.xml")
+            Using reader As StreamReader = New StreamReader(grl_DirectorioAplicacion & "\Empresa.xml")
 
-            ' Deserialize returns Object, so this assignment compiles only with Option Strict off.
-            ' The instance created above only supplies the type for the serializer.
-            _dtoEmpresa = x.Deserialize(reader)
+                ' Deserialize returns Object, so this assignment compiles only with Option Strict off.
+                ' The instance created above only supplies the type for the serializer.
+                _dtoEmpresa = x.Deserialize(reader)
 
-            reader.Close()
+            End Using
 
         Else
 
@@ -257,10 +257,10 @@ Module modGeneral
 
             ' Overwrites the table's .XML file in the data folder using ISO-8859-1. The folder
             ' must already exist.
-            Dim oSWR As New StreamWriter(str_PathArchivo, False, System.Text.Encoding.GetEncoding("ISO-8859-1"))
+            Using oSWR As New StreamWriter(str_PathArchivo, False, System.Text.Encoding.GetEncoding("ISO-8859-1"))
 
-            oSWR.WriteLine(_dtoSinc.XMLTabla)
-            oSWR.Close()
+                oSWR.WriteLine(_dtoSinc.XMLTabla)
+            End Using
 
         Else
             Throw New Exception(_dtoSinc.MsgEstatus)

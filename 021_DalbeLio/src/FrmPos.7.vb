@@ -402,9 +402,9 @@ Partial Public Class frmPOS
             Dim Archivo As String = PathLog & "\frmPOs.LOG"
 
             ' True opens the file in append mode, so each call adds to that day's log.
-            Dim wr As New StreamWriter(Archivo, True)
-            wr.WriteLine(Datos)
-            wr.Close()
+            Using wr As New StreamWriter(Archivo, True)
+                wr.WriteLine(Datos)
+            End Using
 
         Catch ex As Exception
         End Try

@@ -73,6 +73,50 @@ Public Class DalbeLioTests
         Assert.Contains("<CAF_Folio_Disponible>2</CAF_Folio_Disponible>", File.ReadAllText(Path.Combine(m.Carpeta, "CAF.xml")))
     End Sub
 
+    ''' <summary>In a month-first culture a boleta still signs the day-first resolution date frmEmpresa saves (22/08/2014) as 2014-08-22.</summary>
+    <FactConPantalla>
+    Public Sub Boleta39_FechaResolucionDiaPrimeroEnCulturaMesPrimero()
+        Dim m As New Material
+        m.Certificado()
+        m.TablaCaf(39, 1, 10)
+        Empresa(m, "")
+        Cargar_Variables()
+        _dtoEmpresa.FechaResolucion = "22/08/2014"
+        grl_DirectorioAplicacion = AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c)
+        clt_RUT = 66666666 : clt_DV = "6" : clt_RazonSocial = "CLIENTE GENERICO"
+        Dim cultura = Threading.Thread.CurrentThread.CurrentCulture
+        Try
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+            Using f As New frmPOS
+                f.mnuGDPOS.Rows.Add("P1", "PRODUCTO UNO", 1, "UN", 1190, 1000, 0, 0, False, "", 0, 0, 0, 0, 0, 0, 0, 0, "")
+                f.TotalLinea(0)
+                f.Calcular_Totales()
+                f.Boleta(39)
+            End Using
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = cultura
+        End Try
+        Assert.Contains("<FchResol>2014-08-22</FchResol>", File.ReadAllText(Path.Combine(m.Carpeta, "DTE", "DTE_39_000000001.XML"), Text.Encoding.GetEncoding("ISO-8859-1")))
+    End Sub
+
+    ''' <summary>With no Empresa.xml, frmEmpresa opens in a month-first culture showing the built-in resolution date 22/08/2014.</summary>
+    <FactConPantalla>
+    Public Sub frmEmpresa_AbreConLaFechaDeResolucionDiaPrimero()
+        grl_DirectorioAplicacion = New Material().Carpeta
+        Cargar_Variables()
+        _dtoEmpresa.DirectorioDatos = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data")
+        Dim cultura = Threading.Thread.CurrentThread.CurrentCulture
+        Try
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+            Using f As New frmEmpresa
+                f.Show()
+                Assert.Equal(New Date(2014, 8, 22), f.dtpFecRes.Value.Date)
+            End Using
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = cultura
+        End Try
+    End Sub
+
     ''' <summary>A factura (33) passes clsFactura.DTE's checks and reaches its save, which fails into its own database message here.</summary>
     <FactConPantalla>
     Public Sub Factura33_LlegaALaBaseDeDatos()

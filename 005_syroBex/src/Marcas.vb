@@ -237,15 +237,12 @@ Public Class Marcas
                 ds.Clear()
                 Dim DataAdapter As New System.Data.OleDb.OleDbDataAdapter("Courier_Buscar_Marcas  @IdCodigo=0, @Orden='" & _BOrden & "', @Forma='" & _BForma & "', @Buscar='" & _BBuscarTXT & "', @Vigencia='" & Replace(_BVigencia, "'", "''") & "'", _Conn)
                 DataAdapter.Fill(ds)
-                If ds.Tables(0).Rows.Count > 0 Then
-                    cbo.DataSource = ds.Tables(0)
-                    cbo.DisplayMember = "MARC_DESCRIPCION"
-                    cbo.ValueMember = "MARC_ID"
-                End If
                 If AgregaVacio = True Then
                     Dim filaVacia As DataRow = ds.Tables(0).NewRow()
                     filaVacia("MARC_DESCRIPCION") = "-- vacio --"
                     ds.Tables(0).Rows.InsertAt(filaVacia, 0)
+                End If
+                If ds.Tables(0).Rows.Count > 0 Then
                     cbo.DataSource = ds.Tables(0)
                     cbo.DisplayMember = "MARC_DESCRIPCION"
                     cbo.ValueMember = "MARC_ID"
@@ -280,15 +277,12 @@ Public Class Marcas
                 ds.Clear()
                 Dim DataAdapter As New System.Data.OleDb.OleDbDataAdapter("Courier_Buscar_Marcas  @IdCodigo=0, @Orden='" & _BOrden & "', @Forma='" & _BForma & "', @Buscar='" & _BBuscarTXT & "', @Vigencia='" & Replace(_BVigencia, "'", "''") & "'", _Conn)
                 DataAdapter.Fill(ds)
-                If ds.Tables(0).Rows.Count > 0 Then
-                    cbo.DataSource = ds.Tables(0)
-                    cbo.DisplayMember = "MARC_DESCRIPCION"
-                    cbo.ValueMember = "MARC_ID"
-                End If
                 If AgregaVacio = True Then
                     Dim filaVacia As DataRow = ds.Tables(0).NewRow()
                     filaVacia("MARC_DESCRIPCION") = "-- vacio --"
                     ds.Tables(0).Rows.InsertAt(filaVacia, 0)
+                End If
+                If ds.Tables(0).Rows.Count > 0 Then
                     cbo.DataSource = ds.Tables(0)
                     cbo.DisplayMember = "MARC_DESCRIPCION"
                     cbo.ValueMember = "MARC_ID"

@@ -297,7 +297,6 @@ Public Class LibroBoleta
                 dsLibBol.Clear()
                 ds.Fill(dsLibBol)
 
-                xdb.CerrarConexion(_Conn)
                 ds.Dispose()
                 dsLibBol.Dispose()
             End If

@@ -206,24 +206,10 @@ Public Class OpcUser
                 Me._opcOtro02 = dsOpcUsuario.Tables(0).Rows(0).Item("Otro02")
                 Me._opcOtro03 = dsOpcUsuario.Tables(0).Rows(0).Item("Otro03")
             Else
-                Me._opcGrabar = "N"
-                Me._opcEliminar = "N"
-                Me._opcBuscar = "N"
-                Me._opcImprimir = "N"
-                Me._opcCancelar = "N"
-                Me._opcOtro01 = "N"
-                Me._opcOtro02 = "N"
-                Me._opcOtro03 = "N"
+                Denegar_Acciones()
             End If
         Catch ex As Exception
-            Me._opcGrabar = "N"
-            Me._opcEliminar = "N"
-            Me._opcBuscar = "N"
-            Me._opcImprimir = "N"
-            Me._opcCancelar = "N"
-            Me._opcOtro01 = "N"
-            Me._opcOtro02 = "N"
-            Me._opcOtro03 = "N"
+            Denegar_Acciones()
             _Error = ex.Message
         Finally
             daUser.Dispose()
@@ -231,6 +217,20 @@ Public Class OpcUser
             _cnx.CerrarConexion(_Conn)
         End Try
 
+    End Sub
+
+    ''' <summary>
+    ''' Sets all eight flags to "N", so every action is denied.
+    ''' </summary>
+    Private Sub Denegar_Acciones()
+        Me._opcGrabar = "N"
+        Me._opcEliminar = "N"
+        Me._opcBuscar = "N"
+        Me._opcImprimir = "N"
+        Me._opcCancelar = "N"
+        Me._opcOtro01 = "N"
+        Me._opcOtro02 = "N"
+        Me._opcOtro03 = "N"
     End Sub
     ''' <summary>
     ''' Fills the caller's DataSet with the options for a user and system, using named parameters.

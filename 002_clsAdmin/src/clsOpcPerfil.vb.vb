@@ -219,26 +219,12 @@ Public Class OpcPerfil
 
             Else
                 ' No row means no permission, so every action is denied.
-                _opcGrabar = "N"
-                _opcEliminar = "N"
-                _opcBuscar = "N"
-                _opcImprimir = "N"
-                _opcCancelar = "N"
-                _opcOtro01 = "N"
-                _opcOtro02 = "N"
-                _opcOtro03 = "N"
+                Denegar_Acciones()
             End If
 
         Catch ex As Exception
             ' If the read fails, every action is denied.
-            _opcGrabar = "N"
-            _opcEliminar = "N"
-            _opcBuscar = "N"
-            _opcImprimir = "N"
-            _opcCancelar = "N"
-            _opcOtro01 = "N"
-            _opcOtro02 = "N"
-            _opcOtro03 = "N"
+            Denegar_Acciones()
             _Error = ex.Message
         Finally
             Adp.Dispose()
@@ -246,6 +232,20 @@ Public Class OpcPerfil
             appConn.CerrarConexion(_Conn)
         End Try
 
+    End Sub
+
+    ''' <summary>
+    ''' Sets all eight flags to "N", so every action is denied.
+    ''' </summary>
+    Private Sub Denegar_Acciones()
+        _opcGrabar = "N"
+        _opcEliminar = "N"
+        _opcBuscar = "N"
+        _opcImprimir = "N"
+        _opcCancelar = "N"
+        _opcOtro01 = "N"
+        _opcOtro02 = "N"
+        _opcOtro03 = "N"
     End Sub
 
     ''' <summary>

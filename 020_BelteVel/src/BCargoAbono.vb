@@ -50,7 +50,7 @@ Public Class BCargoAbono
 
     Private Sub txtBuscar_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtBuscar.TextChanged
         If _dv.Table Is Nothing Then Exit Sub
-        _dv.RowFilter = String.Format("CABO_DESCRIPCION like '%{0}%'", txtBuscar.Text.Replace("'", "''").Replace("[", "[[]").Replace("*", "[*]").Replace("%", "[%]"))
+        _dv.RowFilter = String.Format("CABO_DESCRIPCION like '%{0}%'", Filtro_Like(txtBuscar.Text))
     End Sub
 
 End Class

@@ -81,20 +81,7 @@ Public Class BClientesEvretix
 
 
     Private Sub txtBuscar_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtBuscar.TextChanged
-        Dim filtro As New System.Text.StringBuilder()
-        For Each c As Char In txtBuscar.Text
-            Select Case c
-                Case "["c, "]"c, "*"c, "%"c
-                    filtro.Append("[").Append(c).Append("]")
-                Case "'"c
-                    filtro.Append("''")
-                Case Else
-                    filtro.Append(c)
-            End Select
-        Next
-        ' Brackets make [, ], * and % literal in the LIKE pattern, and doubling ' keeps it inside
-        ' the quoted string, so "50%" filters on "50[%]".
-        _dv.RowFilter = String.Format("CLTE_Razon_Social like '%{0}%'", filtro.ToString())
+        _dv.RowFilter = String.Format("CLTE_Razon_Social like '%{0}%'", Filtro_Like(txtBuscar.Text))
     End Sub
 
 #End Region

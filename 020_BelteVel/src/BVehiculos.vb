@@ -61,9 +61,9 @@ Public Class BVehiculos
     End Sub
 
     Private Sub txtBuscar_TextChanged(sender As System.Object, e As System.EventArgs) Handles txtBuscar.TextChanged
-        ' Quotes are doubled and [, * and % are bracketed so typed characters cannot break the
-        ' filter expression; the surrounding % signs match the text anywhere in the plate.
-        _dv.RowFilter = String.Format("VEHI_PATENTE like '%{0}%'", txtBuscar.Text.Replace("'", "''").Replace("[", "[[]").Replace("*", "[*]").Replace("%", "[%]"))
+        ' Filtro_Like keeps typed characters from breaking the filter expression; the
+        ' surrounding % signs match the text anywhere in the plate.
+        _dv.RowFilter = String.Format("VEHI_PATENTE like '%{0}%'", Filtro_Like(txtBuscar.Text))
     End Sub
 
 End Class

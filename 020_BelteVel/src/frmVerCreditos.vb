@@ -34,17 +34,8 @@ Public Class frmVerCreditos
     End Sub
 
     Private Sub txtBuscar_TextChanged(sender As Object, e As EventArgs) Handles txtBuscar.TextChanged
-        Dim filtro As New System.Text.StringBuilder
-        For Each c As Char In txtBuscar.Text
-            Select Case c
-                Case "'"c : filtro.Append("''")
-                Case "["c, "]"c, "*"c, "%"c : filtro.Append("[").Append(c).Append("]")
-                Case Else : filtro.Append(c)
-            End Select
-        Next
-        ' Quotes are doubled and [, ], * and % are wrapped in brackets so typed text matches
-        ' literally; empty text gives '%%', which shows every row.
-        _dv.RowFilter = String.Format("CLTE_RAZON_SOCIAL like '%{0}%'", filtro.ToString())
+        ' Empty text gives '%%', which shows every row.
+        _dv.RowFilter = String.Format("CLTE_RAZON_SOCIAL like '%{0}%'", Filtro_Like(txtBuscar.Text))
     End Sub
 
     Private Sub dgvDatos_SelectionChanged(sender As Object, e As EventArgs) Handles dgvDatos.SelectionChanged

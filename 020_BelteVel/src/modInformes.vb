@@ -1,7 +1,8 @@
 Imports CrystalDecisions.CrystalReports.Engine
 
 ''' <summary>
-''' The globals 020 reads beside 021's modGeneral: the signed-in user and the common report set-up.
+''' The globals 020 reads beside 021's modGeneral: the signed-in user, the common report set-up and
+''' the search boxes' filter text.
 ''' </summary>
 Module modInformes
 
@@ -22,5 +23,24 @@ Module modInformes
         rpt.SetParameterValue("Ciudad_Pais", _dtoEmpresa.DesCiudad & "")
         rpt.SetParameterValue("Giro", _dtoEmpresa.Giro & "")
     End Sub
+
+    ''' <summary>
+    ''' Typed text as a literal inside a RowFilter's LIKE '...': brackets make [, ], * and %
+    ''' literal, and doubling ' keeps it inside the quoted string, so "50%" filters on "50[%]".
+    ''' </summary>
+    Public Function Filtro_Like(ByVal texto As String) As String
+        Dim filtro As New System.Text.StringBuilder()
+        For Each c As Char In texto
+            Select Case c
+                Case "["c, "]"c, "*"c, "%"c
+                    filtro.Append("[").Append(c).Append("]")
+                Case "'"c
+                    filtro.Append("''")
+                Case Else
+                    filtro.Append(c)
+            End Select
+        Next
+        Return filtro.ToString()
+    End Function
 
 End Module

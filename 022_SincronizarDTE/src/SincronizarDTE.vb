@@ -141,7 +141,7 @@ Public Class SincronizarDTE
                 ' handled.
                 For li_Indice = 0 To str_Directorio.Split("\"c).Length - 1
                     str_DirVal = str_DirVal & str_Directorio.Split("\"c)(li_Indice)
-                    If Not Directory.Exists(str_DirVal) Then
+                    If str_DirVal.Length > Path.GetPathRoot(str_Directorio).Length AndAlso Not Directory.Exists(str_DirVal) Then
                         Directory.CreateDirectory(str_DirVal)
                     End If
                     str_DirVal = str_DirVal & "\"
@@ -154,19 +154,23 @@ Public Class SincronizarDTE
     End Sub
 
     Dim FlagActiv As Boolean
+    Private ReadOnly LockActiv As New Object
     Private Sub Tim_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles Tim.Elapsed
         Dim die As String
         EventLog1.WriteEntry("ACTIVADO", EventLogEntryType.Information)
 
-        FechProc = Now
-        Servicio = "Sincronizar_DTE"
-
         ' The timer raises Elapsed on a thread-pool thread. A run that lasts longer than the
         ' interval would overlap with the next tick, so this flag makes a tick return while a
         ' run is still active. The "ACTIVADO" entry above is still written on every tick.
-        If FlagActiv Then
-            Exit Sub
-        End If
+        SyncLock LockActiv
+            If FlagActiv Then
+                Exit Sub
+            End If
+            FlagActiv = True
+        End SyncLock
+
+        FechProc = Now
+        Servicio = "Sincronizar_DTE"
         die = ""
         Try
             FlagActiv = True
@@ -206,6 +210,8 @@ Public Class SincronizarDTE
             EventLog1.WriteEntry(die, EventLogEntryType.Error)
         End Try
 
-        FlagActiv = False
+        SyncLock LockActiv
+            FlagActiv = False
+        End SyncLock
     End Sub
 End Class

@@ -178,11 +178,11 @@ Public Class SolicitarFolios
         Try
             If Not Directory.Exists(str_Directorio) Then
 
-                ' The path is built one segment at a time. "C:\A\B" checks "C:", then "C:\A", then
-                ' "C:\A\B", creating each level that is missing.
+                ' The path is built one segment at a time. "C:\A\B" checks "C:\A", then
+                ' "C:\A\B", creating each level below the root that is missing.
                 For pos = 0 To (str_Directorio.Split("\"c).Length - 1)
                     dir &= str_Directorio.Split("\"c)(pos)
-                    If Not Directory.Exists(dir) Then
+                    If dir.Length > Path.GetPathRoot(str_Directorio).Length AndAlso Not Directory.Exists(dir) Then
                         Directory.CreateDirectory(dir)
                     End If
                     dir &= "\"
@@ -202,6 +202,11 @@ Public Class SolicitarFolios
 
             grl_dtCaf = dsRead.Tables(0)
         Catch ex As Exception
+            If File.Exists(Config.ConfigServices.ClienteXML.DirCaf & "\CAF.xml") Then
+                ' A range granted now could not be added to the unread table, so no request is made.
+                BtnSeleccionar.Enabled = False
+                Throw
+            End If
             grl_dtCaf.TableName = "XMLCAF"
             grl_dtCaf.Columns.Add("DTET_Tipo_Documento", GetType(Integer))
             grl_dtCaf.Columns.Add("CAF_Folio_Inicio", GetType(String))

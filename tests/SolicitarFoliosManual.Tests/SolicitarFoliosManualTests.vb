@@ -88,4 +88,17 @@ Public Class SolicitarFoliosManualTests
             Assert.False(File.Exists(Path.Combine(Carpeta, "CAF.xml")))
         End Using
     End Sub
+
+    <FactConPantalla>
+    Public Sub Un_CAF_xml_ilegible_se_informa_y_no_se_pierde_en_la_siguiente_solicitud()
+        File.WriteAllText(Path.Combine(Carpeta, "CAF.xml"), "<DocumentElement><XMLCAF><DTET_Tipo_Documento>39</DTET_Tipo_Documento>")
+        Using f As New SolicitarFolios
+            Assert.Single(Mensajes(Sub() f.Show()))
+            Control(Of ComboBox)(f, "cboTipoDoctos").SelectedValue = "33"
+            Control(Of TextBox)(f, "txtCantidad").Text = "10"
+            Mensajes(Sub() Control(Of Button)(f, "BtnSeleccionar").PerformClick())
+            Assert.Equal("<DocumentElement><XMLCAF><DTET_Tipo_Documento>39</DTET_Tipo_Documento>", File.ReadAllText(Path.Combine(Carpeta, "CAF.xml")))
+            Assert.Empty(Servidor.Autorizaciones)
+        End Using
+    End Sub
 End Class

@@ -95,11 +95,11 @@ Public Class SolicitarFolios
     End Sub
 
     Private Sub Tim_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles Tim.Elapsed
-        FechProc = Now()
         Dim Msj As String = ""
         Dim IsError As Boolean = False
         Static EnProceso As Boolean = False
         If EnProceso Then Exit Sub
+        FechProc = Now()
         Try
             GuardarLog(FechProc, New String("="c, 80))
             GuardarLog(FechProc, "Iniciando para solicitar Folios " & Format(Now(), "dd/MM/yyyy HH:mm:ss:ffff"))
@@ -236,7 +236,7 @@ Public Class SolicitarFolios
 
                 For X As Integer = 0 To str_Directorio.Split("\"c).Length - 1
                     DirAux &= str_Directorio.Split("\"c)(X)
-                    If Not IO.Directory.Exists(DirAux) Then
+                    If DirAux.Length > IO.Path.GetPathRoot(str_Directorio).Length AndAlso Not IO.Directory.Exists(DirAux) Then
                         IO.Directory.CreateDirectory(DirAux)
                     End If
                     DirAux &= "\"

@@ -568,8 +568,8 @@ Public Class CargaTXTCltXML
 #Region "Funciones y Procedimientos"
 
     ''' <summary>
-    ''' Creates a path one segment at a time. For "D:\Logs\Srv" it checks "D:", then "D:\Logs", then
-    ''' "D:\Logs\Srv", creating whichever is missing. Errors are rethrown with the directory name
+    ''' Creates a path one segment at a time. For "D:\Logs\Srv" it checks "D:\Logs", then
+    ''' "D:\Logs\Srv", creating whichever is missing below the root. Errors are rethrown with the directory name
     ''' prepended.
     ''' </summary>
     Public Sub VerificarDirectorios(ByVal str_Directorio As String)
@@ -580,7 +580,7 @@ Public Class CargaTXTCltXML
                 'Analizar el directorio por proceso y creal los directorios que utilizará
                 For i = 0 To str_Directorio.Split("\").Length - 1
                     str_VD = str_VD & str_Directorio.Split("\")(i)
-                    If Not Directory.Exists(str_VD) Then
+                    If str_VD.Length > Path.GetPathRoot(str_Directorio).Length AndAlso Not Directory.Exists(str_VD) Then
                         Directory.CreateDirectory(str_VD)
                     End If
                     str_VD = str_VD & "\"

@@ -679,9 +679,9 @@ Public Class AceptacionReclamo
     End Sub
 
     ''' <summary>
-    ''' Creates the path one segment at a time: "C:\Logs\A" checks "C:", then "C:\Logs", then
-    ''' "C:\Logs\A". A path starting with a backslash yields an empty first segment, and
-    ''' CreateDirectory("") throws, which is reported wrapped.
+    ''' Creates the path one segment at a time: "C:\Logs\A" checks "C:\Logs", then
+    ''' "C:\Logs\A". The root, and the empty first segments of a network path, are skipped.
+    ''' A failure is reported wrapped.
     ''' </summary>
     Public Sub VerificarDirectorios(ByVal str_Directorio As String)
 
@@ -690,7 +690,7 @@ Public Class AceptacionReclamo
             If System.IO.Directory.Exists(str_Directorio) = False Then
                 For Cont As Integer = 0 To str_Directorio.Split("\").Length - 1
                     str_DirectorioDestino += str_Directorio.Split("\")(Cont)
-                    If System.IO.Directory.Exists(str_DirectorioDestino) = False Then
+                    If str_DirectorioDestino.Length > System.IO.Path.GetPathRoot(str_Directorio).Length AndAlso System.IO.Directory.Exists(str_DirectorioDestino) = False Then
                         System.IO.Directory.CreateDirectory(str_DirectorioDestino)
                     End If
                     str_DirectorioDestino += "\"

@@ -375,8 +375,8 @@ Public Class Consulta_EnvioSII
     End Sub
 
     ''' <summary>
-    ''' Creates each missing level of the path in turn. For example, "C:\A\B" checks "C:", then
-    ''' "C:\A", then "C:\A\B".
+    ''' Creates each missing level of the path below its root in turn. For example, "C:\A\B"
+    ''' checks "C:\A", then "C:\A\B".
     ''' </summary>
     Public Sub VerificarDirectorios(ByVal str_Directorio As String)
         Dim var_Sub As Integer
@@ -386,11 +386,10 @@ Public Class Consulta_EnvioSII
             If Not System.IO.Directory.Exists(str_Directorio) Then
                 For var_Sub = 0 To str_Directorio.Split("\").Length - 1
                     var_Dir = var_Dir + str_Directorio.Split("\")(var_Sub)
-                    If Not System.IO.Directory.Exists(var_Dir) Then
+                    If var_Dir.Length > System.IO.Path.GetPathRoot(str_Directorio).Length AndAlso Not System.IO.Directory.Exists(var_Dir) Then
                         System.IO.Directory.CreateDirectory(var_Dir)
                     End If
-                    ' The separator is added after the check, so the first segment is tested as
-                    ' "C:" and later ones as "C:\A".
+                    ' The separator is added after the check, so each level is tested without one.
                     var_Dir = var_Dir + "\"
                     'Concatena    
                 Next

@@ -1300,7 +1300,7 @@ Public Class LeerEmails
             If Not System.IO.Directory.Exists(str_Directorio) Then
                 For rec As Integer = 0 To str_Directorio.Split("\").Length - 1
                     Buff = Buff & str_Directorio.Split("\")(rec)
-                    If Not System.IO.Directory.Exists(Buff) Then
+                    If Buff.Length > System.IO.Path.GetPathRoot(str_Directorio).Length AndAlso Not System.IO.Directory.Exists(Buff) Then
                         System.IO.Directory.CreateDirectory(Buff)
                     End If
                     Buff = Buff & "\"

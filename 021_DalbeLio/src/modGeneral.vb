@@ -169,7 +169,7 @@ Module modGeneral
             If Not Directory.Exists(str_Directorio) Then
                 For intI = 0 To str_Directorio.Split("\"c).Length - 1
                     str_Dir &= str_Directorio.Split("\"c)(intI)
-                    If Not Directory.Exists(str_Dir) Then
+                    If str_Dir.Length > Path.GetPathRoot(str_Directorio).Length AndAlso Not Directory.Exists(str_Dir) Then
                         Directory.CreateDirectory(str_Dir)
                     End If
                     str_Dir &= "\"

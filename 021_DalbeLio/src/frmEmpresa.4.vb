@@ -71,11 +71,11 @@ Partial Public Class frmEmpresa
                 If MsgBox("Este directorio no existe, desea crearlo para continuar?", MsgBoxStyle.YesNo + MsgBoxStyle.Question + MsgBoxStyle.SystemModal, "Advertencia") = MsgBoxResult.Yes Then
                     sPath = ""
                     ' Creates the path one segment at a time. For C:\Datos\Nuevo\ the pieces are
-                    ' "C:", "Datos", "Nuevo" and "", and each growing prefix is created if
-                    ' missing.
+                    ' "C:", "Datos", "Nuevo" and "", and each growing prefix below the root is
+                    ' created if missing.
                     For i = 0 To Me.txtDirectorioDatos.Text.Split("\"c).Length - 1
                         sPath = sPath & Me.txtDirectorioDatos.Text.Split("\"c)(i)
-                        If Not System.IO.Directory.Exists(sPath) Then
+                        If sPath.Length > System.IO.Path.GetPathRoot(Me.txtDirectorioDatos.Text).Length AndAlso Not System.IO.Directory.Exists(sPath) Then
                             System.IO.Directory.CreateDirectory(sPath)
                         End If
                         sPath = sPath & "\"

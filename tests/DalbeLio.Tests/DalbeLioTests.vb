@@ -123,7 +123,7 @@ Public Class DalbeLioTests
         Assert.StartsWith("Existen problemas al actualizar BD", Factura33("AV. UNO 123"))
     End Sub
 
-    ''' <summary>A factura clsFactura refuses (no address) stops Factura with the reason, so the close (frmPOS.3) never reaches the till's GrabarVentas.</summary>
+    ''' <summary>A factura clsFactura refuses (no address) stops Factura with the reason, so the close (btnCerrarVenta_Click) never reaches the till's GrabarVentas.</summary>
     <FactConPantalla>
     Public Sub Factura33_SinDireccionSeDetieneConElMotivo()
         Assert.Contains("Debe ingresar Direccion Despacho", Factura33(""))

@@ -81,7 +81,7 @@ Partial Public Class SincronizadorDTE
     End Property
 End Class
 
-#If False Then ' repeat of 020_BelteVel/src/wsSincronizar/Reference.2.vb, built once in wsSincronizar/wsSincronizar.vbproj
+#If False Then ' repeat of 020_BelteVel/src/wsSincronizar/Reference.EventArgs.vb, built once in wsSincronizar/wsSincronizar.vbproj
 <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.8.3752.0"),  _
  System.Diagnostics.DebuggerStepThroughAttribute(),  _
  System.ComponentModel.DesignerCategoryAttribute("code")>  _

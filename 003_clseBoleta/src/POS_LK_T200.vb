@@ -142,10 +142,10 @@ Public Class POS_LK_T200
            
             'Query Qr
             Dim DataLenghtTemp As Integer = timbre.Length + 3
-            Dim pL As Integer = (Int(DataLenghtTemp / 256))
-            Dim pH As Integer = DataLenghtTemp - 256 * pL
+            Dim pH As Integer = (Int(DataLenghtTemp / 256))
+            Dim pL As Integer = DataLenghtTemp - 256 * pH
             'Query Qr
-            objCom1.WriteLine(Chr(&H1D) & "(k" & Chr(pH) & Chr(pL) & Chr(&H30) & "P0" & timbre & Chr(&H1D) & "(k" & Chr(&H3) & Chr(&H0) & Chr(&H30) & Chr(&H51) & Chr(&H30))
+            objCom1.WriteLine(Chr(&H1D) & "(k" & Chr(pL) & Chr(pH) & Chr(&H30) & "P0" & timbre & Chr(&H1D) & "(k" & Chr(&H3) & Chr(&H0) & Chr(&H30) & Chr(&H51) & Chr(&H30))
            
             objCom1.WriteLine("Timbre Electronico SII")
             objCom1.WriteLine(Chr(27) & "G" & Chr(1) & "RES. NRO " & _clsboleta.SetDTE.Caratula.NroResol & " DEL " & FechaResolucion(_clsboleta.SetDTE.Caratula.FchResol) & Chr(27) & "G" & Chr(0))

@@ -70,9 +70,7 @@ Public Class POS_IBM
             Impresora.WriteLine(Chr(&H1D) + "(k" + Chr(&H3) + Chr(&H0) + Chr(&H30) + Chr(&H44) + Chr(m))
 
             'Nivel de corrección de errores
-            Dim pL As Integer
             Dim m1 As Integer
-            pL = 56
             m1 = 48
             m = 56
 

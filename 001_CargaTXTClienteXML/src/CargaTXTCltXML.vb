@@ -242,7 +242,6 @@ Public Class CargaTXTCltXML
                 VerificarDirectorios(Config.ConfigServices.ClienteXML.DirDTExSincronizar)
 
                 Dim f_Origen As String = e.FullPath
-                Dim Spl() As String = f_Origen.Split("\")
                 ' Only the last path segment is kept. "C:\In\sub\F1.TXT" gives "F1.TXT", so files
                 ' from subfolders land flat in the dated folders.
                 Archivo = Path.GetFileName(f_Origen)

@@ -418,29 +418,29 @@ Public Class CargaTXTCltXML
 
                     Else
                         'No es Boleta!!
-                        Dim Esquemas As New DoctoTXT_DTE_XML
-                        Esquemas.DIR_ESQUEMAS = Config.ConfigServices.ClienteXML.DirEsquemas
-                        Esquemas.DirectorioCaf = Config.ConfigServices.ClienteXML.DirCaf
-                        Esquemas.DirectorioDTE = Config.ConfigServices.ClienteXML.DirDTExSincronizar
-                        Esquemas.Certificado = Config.ConfigServices.ClienteXML.Certificado
+                        Dim doctoDTE As New DoctoTXT_DTE_XML
+                        doctoDTE.DIR_ESQUEMAS = Config.ConfigServices.ClienteXML.DirEsquemas
+                        doctoDTE.DirectorioCaf = Config.ConfigServices.ClienteXML.DirCaf
+                        doctoDTE.DirectorioDTE = Config.ConfigServices.ClienteXML.DirDTExSincronizar
+                        doctoDTE.Certificado = Config.ConfigServices.ClienteXML.Certificado
 
                         Dim Criptografia As New Conection.Criptografia
                         Criptografia.Dato_DesEncriptado = Config.ConfigServices.ClienteXML.ClaveCertificado
-                        Esquemas.ClaveCertificado = Criptografia.Dato_Encriptado
+                        doctoDTE.ClaveCertificado = Criptografia.Dato_Encriptado
 
                         Verificar_Archivo(DirSalida & "\" & strFecha & "\" & Archivo)
-                        Esquemas.ArchivoLog = Metodo
-                        Esquemas.DirectorioCopia = DirCopia
+                        doctoDTE.ArchivoLog = Metodo
+                        doctoDTE.DirectorioCopia = DirCopia
 
                         '20081003 - Se modifica procedimiento a Function, para pasar
                         'como parámetro el nombre del archivo que se está procesando.
 
-                        resultado = Esquemas.ProcesarDocumentos(str_texto, UCase(TipoArchivo))
+                        resultado = doctoDTE.ProcesarDocumentos(str_texto, UCase(TipoArchivo))
                         GuardarLog(FechProc, "Archivo procesado: " & Archivo)
 
                         Try
-                            ArchivoPDFCedible = DirPDF & "\" & strFecha & "\DTE-" & Esquemas.TipoDocto & "-" & Format(Esquemas.FolioSII, "00000000") & "_Cedible" & ".pdf"
-                            ArchivoPDF = DirPDF & "\" & strFecha & "\DTE-" & Esquemas.TipoDocto & "-" & Format(Esquemas.FolioSII, "00000000") & ".pdf"
+                            ArchivoPDFCedible = DirPDF & "\" & strFecha & "\DTE-" & doctoDTE.TipoDocto & "-" & Format(doctoDTE.FolioSII, "00000000") & "_Cedible" & ".pdf"
+                            ArchivoPDF = DirPDF & "\" & strFecha & "\DTE-" & doctoDTE.TipoDocto & "-" & Format(doctoDTE.FolioSII, "00000000") & ".pdf"
                             Dim PDF_Factura() As Byte = Nothing
                             Dim GenPdfDoc As New GenPDF
                             'Mover Archivo Procesado

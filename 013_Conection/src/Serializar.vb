@@ -24,10 +24,10 @@ Public Class Serializar
     End Function
 
     Public Shared Function StringToUTF8ByteArray(pXmlString As [String]) As Byte()
-        Dim encoding__1 As Encoding = Encoding.GetEncoding("ISO-8859-1")
+        Dim isoEncoding As Encoding = Encoding.GetEncoding("ISO-8859-1")
         ' Characters outside Latin-1 become '?' under the default replacement fallback, so such
         ' text does not round-trip.
-        Dim byteArray As Byte() = encoding__1.GetBytes(pXmlString)
+        Dim byteArray As Byte() = isoEncoding.GetBytes(pXmlString)
         Return byteArray
     End Function
 

@@ -362,7 +362,7 @@ Public Class GenPDF_TORMEBEX
         myDocumento.Add(miTablaDetalle)
         ' Linea de DESCUENTO
         Dim Descuento As Decimal = 0
-        Dim TotemZonal As Decimal = 0
+        Dim Recargo As Decimal = 0
         ' Global discounts are not read for type 43.
         If Not (IdDoc = 43) Then
             If Not IsNothing(_clsDocumentoDTE.Item.DscRcgGlobal) Then
@@ -390,7 +390,7 @@ Public Class GenPDF_TORMEBEX
                     Else
                         ' Linea que resta descuento                        
                         If _clsDocumentoDTE.Item.DscRcgGlobal(m).TpoMov = DTEDefTypeDocumentoDscRcgGlobalTpoMov.D Then
-                            TotemZonal = TotemZonal + _clsDocumentoDTE.Item.DscRcgGlobal(m).ValorDR
+                            Recargo = Recargo + _clsDocumentoDTE.Item.DscRcgGlobal(m).ValorDR
                         End If
                     End If
                 Next

@@ -96,9 +96,9 @@ Public Class GenPDF_Termica_8cm
             Case 33 : Titulo = "FACTURA ELECTRONICA"
             Case 34 : Titulo = "FACTURA NO AFECTA O EXENTA ELECTRONICA"
             Case 46 : Titulo = "FACTURA DE COMPRA ELECTRONICA"
-            Case 52 : Titulo = "GUIA DE DESPACHO ELECTRONICA"
-            Case 56 : Titulo = "NOTA DE DEBITO ELECTRONICA"
-            Case 61 : Titulo = "NOTA DE CREDITO ELECTRONICA"
+            Case e_TipoDTE.GuiaDespachoElect : Titulo = "GUIA DE DESPACHO ELECTRONICA"
+            Case e_TipoDTE.NotaDebElect : Titulo = "NOTA DE DEBITO ELECTRONICA"
+            Case e_TipoDTE.NotaCredElect : Titulo = "NOTA DE CREDITO ELECTRONICA"
         End Select
 
         Dim FONT As New iTextSharp.text.Font(iTextSharp.text.Font.HELVETICA, 7, iTextSharp.text.Font.NORMAL)

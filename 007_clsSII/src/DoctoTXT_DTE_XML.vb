@@ -86,17 +86,17 @@ Public Class DoctoTXT_DTE_XML
 
         ' TED: the document's key data with the CAF, signed SHA1withRSA by the CAF's private key.
         Dim Receptor = Enc.Element(S + "Receptor")
-        Dim DD As New XElement(S + "DD", E("RE", Enc.Element(S + "Emisor").Element(S + "RUTEmisor")), E("TD", _TipoDocto), E("F", _FolioSII),
-                               E("FE", IdDoc.Element(S + "FchEmis")), E("RR", Receptor.Element(S + "RUTRecep")),
-                               E("RSR", Left(CStr(Receptor.Element(S + "RznSocRecep")), 40)), E("MNT", Enc.Element(S + "Totales").Element(S + "MntTotal")),
-                               E("IT1", Left(CStr(Documento.Element(S + "Detalle").Element(S + "NmbItem")), 40)),
-                               XElement.Parse(caf.DocumentElement.OuterXml.Replace("<CAF ", "<CAF xmlns=""" & NS_SII & """ ")), E("TSTED", Format(Now, "yyyy-MM-ddTHH:mm:ss")))
+        Dim DD As New XElement(S + "DD", Elemento("RE", Enc.Element(S + "Emisor").Element(S + "RUTEmisor")), Elemento("TD", _TipoDocto), Elemento("F", _FolioSII),
+                               Elemento("FE", IdDoc.Element(S + "FchEmis")), Elemento("RR", Receptor.Element(S + "RUTRecep")),
+                               Elemento("RSR", Left(CStr(Receptor.Element(S + "RznSocRecep")), 40)), Elemento("MNT", Enc.Element(S + "Totales").Element(S + "MntTotal")),
+                               Elemento("IT1", Left(CStr(Documento.Element(S + "Detalle").Element(S + "NmbItem")), 40)),
+                               XElement.Parse(caf.DocumentElement.OuterXml.Replace("<CAF ", "<CAF xmlns=""" & NS_SII & """ ")), Elemento("TSTED", Format(Now, "yyyy-MM-ddTHH:mm:ss")))
         DD.Element(S + "CAF").Attribute("xmlns").Remove() ' CAF keeps the namespace, without a declaration of its own: DD is written as it is signed
         Dim textoDD = DD.ToString(SaveOptions.DisableFormatting).Replace(" xmlns=""" & NS_SII & """", "")
         Dim rsa = JavaScience.opensslkey.DecodePrivateKeyInfo(JavaScience.opensslkey.DecodePkcs8PrivateKey(llave))
         Dim frmt = rsa.SignData(System.Text.Encoding.GetEncoding("ISO-8859-1").GetBytes(textoDD), "SHA1")
         Documento.Add(New XElement(S + "TED", New XAttribute("version", "1.0"), DD, New XElement(S + "FRMT", New XAttribute("algoritmo", "SHA1withRSA"), Convert.ToBase64String(frmt))),
-                      E("TmstFirma", Format(Now, "yyyy-MM-ddTHH:mm:ss")))
+                      Elemento("TmstFirma", Format(Now, "yyyy-MM-ddTHH:mm:ss")))
 
         Dim xmlDTE As New XmlDocument With {.PreserveWhitespace = True}
         xmlDTE.LoadXml("<?xml version=""1.0"" encoding=""ISO-8859-1""?>" & doc.ToString(SaveOptions.DisableFormatting))
@@ -112,14 +112,14 @@ Public Class DoctoTXT_DTE_XML
         Return xmlDTE.OuterXml
     End Function
 
-    Private Function E(ByVal nombre As String, ByVal valor As Object) As XElement
+    Private Function Elemento(ByVal nombre As String, ByVal valor As Object) As XElement
         If TypeOf valor Is XElement Then valor = CType(valor, XElement).Value
         If valor Is Nothing OrElse Trim(CStr(valor)) = "" Then Return Nothing
         Return New XElement(S + nombre, Trim(CStr(valor)))
     End Function
 
     ''' <summary>Field f of a record, Nothing when the record is shorter.</summary>
-    Private Shared Function C(ByVal r() As String, ByVal f As Integer) As String
+    Private Shared Function Campo(ByVal r() As String, ByVal f As Integer) As String
         Return If(f < r.Length, r(f).Trim(), Nothing)
     End Function
 
@@ -135,33 +135,33 @@ Public Class DoctoTXT_DTE_XML
             Dim r = linea.Replace(ControlChars.Cr, "").Split("|"c)
             Select Case r(0)
                 Case "ENC"
-                    Emisor = New XElement(S + "Emisor", E("RUTEmisor", C(r, 19)), E("RznSoc", C(r, 20)), E("GiroEmis", C(r, 21)), E("Sucursal", C(r, 22)),
-                                          E("CdgSIISucur", C(r, 23)), E("DirOrigen", C(r, 24)), E("CmnaOrigen", C(r, 25)), E("CiudadOrigen", C(r, 26)))
-                    Totales = New XElement(S + "Totales", E("MntNeto", C(r, 47)), E("MntExe", C(r, 48)), E("MntBase", C(r, 49)), E("TasaIVA", C(r, 50)), E("IVA", C(r, 51)), E("MntTotal", C(r, 57)))
-                    Dim transporte = New XElement(S + "Transporte", E("Patente", C(r, 42)), E("RUTTrans", C(r, 43)), E("DirDest", C(r, 44)), E("CmnaDest", C(r, 45)), E("CiudadDest", C(r, 46)))
+                    Emisor = New XElement(S + "Emisor", Elemento("RUTEmisor", Campo(r, 19)), Elemento("RznSoc", Campo(r, 20)), Elemento("GiroEmis", Campo(r, 21)), Elemento("Sucursal", Campo(r, 22)),
+                                          Elemento("CdgSIISucur", Campo(r, 23)), Elemento("DirOrigen", Campo(r, 24)), Elemento("CmnaOrigen", Campo(r, 25)), Elemento("CiudadOrigen", Campo(r, 26)))
+                    Totales = New XElement(S + "Totales", Elemento("MntNeto", Campo(r, 47)), Elemento("MntExe", Campo(r, 48)), Elemento("MntBase", Campo(r, 49)), Elemento("TasaIVA", Campo(r, 50)), Elemento("IVA", Campo(r, 51)), Elemento("MntTotal", Campo(r, 57)))
+                    Dim transporte = New XElement(S + "Transporte", Elemento("Patente", Campo(r, 42)), Elemento("RUTTrans", Campo(r, 43)), Elemento("DirDest", Campo(r, 44)), Elemento("CmnaDest", Campo(r, 45)), Elemento("CiudadDest", Campo(r, 46)))
                     Documento = New XElement(S + "Documento", New XElement(S + "Encabezado",
-                        New XElement(S + "IdDoc", E("TipoDTE", C(r, 1)), New XElement(S + "Folio", Val(C(r, 3))), E("FchEmis", C(r, 4)), E("TipoDespacho", C(r, 6)),
-                                     E("IndTraslado", C(r, 7)), E("MntBruto", C(r, 9)), E("FmaPago", C(r, 10)), E("FchVenc", If(C(r, 18) = "0001-01-01", "", C(r, 18)))),
+                        New XElement(S + "IdDoc", Elemento("TipoDTE", Campo(r, 1)), New XElement(S + "Folio", Val(Campo(r, 3))), Elemento("FchEmis", Campo(r, 4)), Elemento("TipoDespacho", Campo(r, 6)),
+                                     Elemento("IndTraslado", Campo(r, 7)), Elemento("MntBruto", Campo(r, 9)), Elemento("FmaPago", Campo(r, 10)), Elemento("FchVenc", If(Campo(r, 18) = "0001-01-01", "", Campo(r, 18)))),
                         Emisor,
-                        New XElement(S + "Receptor", E("RUTRecep", C(r, 29)), E("RznSocRecep", C(r, 31)), E("GiroRecep", C(r, 32)), E("Contacto", C(r, 33)),
-                                     E("CorreoRecep", C(r, 34)), E("DirRecep", C(r, 35)), E("CmnaRecep", C(r, 36)), E("CiudadRecep", C(r, 37))),
+                        New XElement(S + "Receptor", Elemento("RUTRecep", Campo(r, 29)), Elemento("RznSocRecep", Campo(r, 31)), Elemento("GiroRecep", Campo(r, 32)), Elemento("Contacto", Campo(r, 33)),
+                                     Elemento("CorreoRecep", Campo(r, 34)), Elemento("DirRecep", Campo(r, 35)), Elemento("CmnaRecep", Campo(r, 36)), Elemento("CiudadRecep", Campo(r, 37))),
                         If(transporte.HasElements, transporte, Nothing), Totales))
                 Case "ACT"
-                    actecos.Add(E("Acteco", C(r, 1)))
+                    actecos.Add(Elemento("Acteco", Campo(r, 1)))
                 Case "IMP"
-                    impuestos.Add(New XElement(S + "ImptoReten", E("TipoImp", C(r, 1)), E("TasaImp", C(r, 2)), E("MontoImp", C(r, 3))))
+                    impuestos.Add(New XElement(S + "ImptoReten", Elemento("TipoImp", Campo(r, 1)), Elemento("TasaImp", Campo(r, 2)), Elemento("MontoImp", Campo(r, 3))))
                 Case "DET"
-                    Detalle = New XElement(S + "Detalle", E("NroLinDet", C(r, 1)), E("IndExe", C(r, 2)), E("NmbItem", C(r, 3)), E("DscItem", C(r, 4)),
-                                           E("QtyItem", C(r, 8)), E("UnmdItem", C(r, 11)), E("PrcItem", C(r, 12)), E("DescuentoPct", If(Val(C(r, 16)) = 0, "", C(r, 16))),
-                                           E("DescuentoMonto", If(Val(C(r, 17)) = 0, "", C(r, 17))), E("CodImpAdic", C(r, 20)), E("MontoItem", C(r, 21)))
+                    Detalle = New XElement(S + "Detalle", Elemento("NroLinDet", Campo(r, 1)), Elemento("IndExe", Campo(r, 2)), Elemento("NmbItem", Campo(r, 3)), Elemento("DscItem", Campo(r, 4)),
+                                           Elemento("QtyItem", Campo(r, 8)), Elemento("UnmdItem", Campo(r, 11)), Elemento("PrcItem", Campo(r, 12)), Elemento("DescuentoPct", If(Val(Campo(r, 16)) = 0, "", Campo(r, 16))),
+                                           Elemento("DescuentoMonto", If(Val(Campo(r, 17)) = 0, "", Campo(r, 17))), Elemento("CodImpAdic", Campo(r, 20)), Elemento("MontoItem", Campo(r, 21)))
                     detalles.Add(Detalle)
                 Case "ITEM"
-                    Detalle.Element(S + "NroLinDet").AddAfterSelf(New XElement(S + "CdgItem", E("TpoCodigo", C(r, 1)), E("VlrCodigo", C(r, 2))))
+                    Detalle.Element(S + "NroLinDet").AddAfterSelf(New XElement(S + "CdgItem", Elemento("TpoCodigo", Campo(r, 1)), Elemento("VlrCodigo", Campo(r, 2))))
                 Case "REF"
-                    otros.Add(New XElement(S + "Referencia", E("NroLinRef", C(r, 1)), E("TpoDocRef", C(r, 2)), E("IndGlobal", C(r, 3)), E("FolioRef", C(r, 4)),
-                                           E("FchRef", C(r, 6)), E("CodRef", C(r, 7)), E("RazonRef", C(r, 8))))
+                    otros.Add(New XElement(S + "Referencia", Elemento("NroLinRef", Campo(r, 1)), Elemento("TpoDocRef", Campo(r, 2)), Elemento("IndGlobal", Campo(r, 3)), Elemento("FolioRef", Campo(r, 4)),
+                                           Elemento("FchRef", Campo(r, 6)), Elemento("CodRef", Campo(r, 7)), Elemento("RazonRef", Campo(r, 8))))
                 Case "DESCG"
-                    otros.Insert(0, New XElement(S + "DscRcgGlobal", E("NroLinDR", C(r, 1)), E("TpoMov", C(r, 2)), E("GlosaDR", C(r, 3)), E("TpoValor", C(r, 4)), E("ValorDR", C(r, 5))))
+                    otros.Insert(0, New XElement(S + "DscRcgGlobal", Elemento("NroLinDR", Campo(r, 1)), Elemento("TpoMov", Campo(r, 2)), Elemento("GlosaDR", Campo(r, 3)), Elemento("TpoValor", Campo(r, 4)), Elemento("ValorDR", Campo(r, 5))))
             End Select
         Next
         If Documento Is Nothing OrElse detalles.Count = 0 Then Throw New Exception("Archivo sin encabezado (ENC) o sin detalle (DET).")

@@ -405,55 +405,55 @@ Public Class Doc_Termica_58mm
         Dim Afecto As Decimal = 0
         Dim Exento As Decimal = 0
 
-        For Each nallar2 As DTEDefTypeDocumentoDetalle In Doc.Item.Detalle
+        For Each Detalle As DTEDefTypeDocumentoDetalle In Doc.Item.Detalle
 
             ' A null entry in Detalle is skipped entirely and adds nothing to any total.
-            If Not IsNothing(nallar2) Then
+            If Not IsNothing(Detalle) Then
                 sf.Alignment = StringAlignment.Near
                 sf.LineAlignment = StringAlignment.Near
                 'codigo
-                If Not IsNothing(nallar2.CdgItem) Then
+                If Not IsNothing(Detalle.CdgItem) Then
                     ' Only the first item code prints.
-                    EDito = nallar2.CdgItem(0).VlrCodigo
+                    EDito = Detalle.CdgItem(0).VlrCodigo
                     e.Graphics.DrawString(EDito, Fuente, System.Drawing.Brushes.Black, New System.Drawing.Rectangle(0, alto, 50, 12), sf)
                 End If
 
 
                 'Descripcion
 
-                EDito = nallar2.NmbItem
+                EDito = Detalle.NmbItem
                 ' The description is clipped to one 12-high line, 180 wide, so longer names are
                 ' cut off.
                 e.Graphics.DrawString(EDito, Fuente, System.Drawing.Brushes.Black, New System.Drawing.Rectangle(50, alto, 180, 12), sf)
 
                 'cantidad/unidad
-                EDito = LTrim(Formato(nallar2.QtyItem, "###0.00", IIf(Len(nallar2.QtyItem.ToString) > 7, Len(nallar2.QtyItem.ToString), 7)) & " " & XFormato(nallar2.UnmdItem, 4))
+                EDito = LTrim(Formato(Detalle.QtyItem, "###0.00", IIf(Len(Detalle.QtyItem.ToString) > 7, Len(Detalle.QtyItem.ToString), 7)) & " " & XFormato(Detalle.UnmdItem, 4))
                 e.Graphics.DrawString(EDito, Fuente, System.Drawing.Brushes.Black, New System.Drawing.Rectangle(230, alto, 150, 12), sf)
 
                 'precio unitario
                 sf.Alignment = StringAlignment.Far
                 sf.LineAlignment = StringAlignment.Far
-                EDito = Formato(nallar2.PrcItem, "#,##0.00", 10)
+                EDito = Formato(Detalle.PrcItem, "#,##0.00", 10)
                 e.Graphics.DrawString(EDito, Fuente, System.Drawing.Brushes.Black, New System.Drawing.Rectangle(285, alto, 60, 12), sf)
 
 
                 ' This is quantity × unit price rounded to a whole number, not MontoItem.
                 ' SUB-TOTAL sums MontoItem, so the printed line values need not add up to it.
-                EDito = Format(nallar2.QtyItem * nallar2.PrcItem, "#,##0")
+                EDito = Format(Detalle.QtyItem * Detalle.PrcItem, "#,##0")
                 e.Graphics.DrawString(EDito, Fuente, System.Drawing.Brushes.Black, New System.Drawing.Rectangle(342, alto, 60, 12), sf)
                 alto = alto + 12
 
-                If Not IsNothing(nallar2.Subcantidad) Then
+                If Not IsNothing(Detalle.Subcantidad) Then
 
-                    For iSub As Integer = 0 To nallar2.Subcantidad.Length - 1
-                        If nallar2.Subcantidad(iSub).SubCod = "IEV/FEEP" Then
+                    For iSub As Integer = 0 To Detalle.Subcantidad.Length - 1
+                        If Detalle.Subcantidad(iSub).SubCod = "IEV/FEEP" Then
                             ' Each line adds SubQty × QtyItem rounded to a whole number.
                             ' Math.Round rounds halves to even by default, so 2.5 × 5 = 12.5 adds
                             ' 12. Subcodes other than "IEV/FEEP" and "IEF" are ignored.
-                            IEV_FEEP += Math.Round(nallar2.Subcantidad(iSub).SubQty * nallar2.QtyItem)
+                            IEV_FEEP += Math.Round(Detalle.Subcantidad(iSub).SubQty * Detalle.QtyItem)
                         End If
-                        If nallar2.Subcantidad(iSub).SubCod = "IEF" Then
-                            IEF += Math.Round(nallar2.Subcantidad(iSub).SubQty * nallar2.QtyItem)
+                        If Detalle.Subcantidad(iSub).SubCod = "IEF" Then
+                            IEF += Math.Round(Detalle.Subcantidad(iSub).SubQty * Detalle.QtyItem)
                         End If
                     Next
 
@@ -461,10 +461,10 @@ Public Class Doc_Termica_58mm
 
                 ' Only IndExe Item2 counts as exempt. Every other value goes to Afecto, which
                 ' feeds SUB-TOTAL and the percentage discounts.
-                If nallar2.IndExe = DTEDefTypeDocumentoDetalleIndExe.Item2 Then 'Item2 = exento
-                    Exento += nallar2.MontoItem
+                If Detalle.IndExe = DTEDefTypeDocumentoDetalleIndExe.Item2 Then 'Item2 = exento
+                    Exento += Detalle.MontoItem
                 Else
-                    Afecto += nallar2.MontoItem
+                    Afecto += Detalle.MontoItem
                 End If
 
             End If

@@ -131,15 +131,15 @@ Public Class Clientes
             Try
                 ' Single quotes are doubled so the text stays one SQL string literal: ab'c is sent as
                 ' 'ab''c'. How the name is matched is up to the procedure.
-                Dim AdpPedidos As New OleDbDataAdapter("Fact_Buscar_Cliente @RazSocial='" & Replace(_BBuscarTXT, "'", "''") & "'", _Conn)
+                Dim AdpClientes As New OleDbDataAdapter("Fact_Buscar_Cliente @RazSocial='" & Replace(_BBuscarTXT, "'", "''") & "'", _Conn)
                 dsClientes.Clear()
-                AdpPedidos.Fill(dsClientes)
+                AdpClientes.Fill(dsClientes)
                 If dsClientes.Tables(0).Rows.Count > 0 Then
                     _Existe = True
                 Else
                     _Existe = False
                 End If
-                AdpPedidos.Dispose()
+                AdpClientes.Dispose()
                 dsClientes.Dispose()
             Finally
                 cnx.CerrarConexion(_Conn)
@@ -443,15 +443,15 @@ Public Class ClientesEvretix
             _Conn = cnx.AbrirConexion()
             Try
                 ' Quotes in the search text are doubled as in Clientes.BuscarMasivo.
-                Dim AdpPedidos As New OleDbDataAdapter("EVRETIX_Buscar_Cliente_POS @RazSocial='" & Replace(_BBuscarTXT, "'", "''") & "'", _Conn)
+                Dim AdpClientes As New OleDbDataAdapter("EVRETIX_Buscar_Cliente_POS @RazSocial='" & Replace(_BBuscarTXT, "'", "''") & "'", _Conn)
                 dsClientes.Clear()
-                AdpPedidos.Fill(dsClientes)
+                AdpClientes.Fill(dsClientes)
                 If dsClientes.Tables(0).Rows.Count > 0 Then
                     _Existe = True
                 Else
                     _Existe = False
                 End If
-                AdpPedidos.Dispose()
+                AdpClientes.Dispose()
                 dsClientes.Dispose()
             Finally
                 cnx.CerrarConexion(_Conn)

@@ -214,7 +214,7 @@ Public Class DoctosxVencer
                 Catch ex As Exception
                     ' If sync fails for any reason, the JSON is stored locally with status 5
                     ' instead. The payment is still recorded and the receipt is still printed.
-                    Me._clsCance.Actualiza_CancelacionDocto(JSON, 5, Now(), _dtoEmpresa.IDEquipo)
+                    Me._clsCance.Actualiza_CancelacionDocto(JSON, pos_Tipo_Movto.SincDocumentos, Now(), _dtoEmpresa.IDEquipo)
                 End Try
 
                 Dim impComprobante As New ImpCompPago

@@ -202,7 +202,7 @@ Partial Public Class frmPOS
                                     ' still prints. If that call throws too, the inner handler
                                     ' shows the message and both the voucher and the grid
                                     ' clearing are skipped.
-                                    _clsCance.Actualiza_CancelacionDocto(x, 5, Now, _dtoEmpresa.IDEquipo)
+                                    _clsCance.Actualiza_CancelacionDocto(x, pos_Tipo_Movto.SincDocumentos, Now, _dtoEmpresa.IDEquipo)
                                 End Try
 
 
@@ -307,7 +307,7 @@ Partial Public Class frmPOS
                                     SincronizarPagos(x)
 
                                 Catch ex As Exception
-                                    _clsCance.Actualiza_CancelacionDocto(x, 5, Now, _dtoEmpresa.IDEquipo)
+                                    _clsCance.Actualiza_CancelacionDocto(x, pos_Tipo_Movto.SincDocumentos, Now, _dtoEmpresa.IDEquipo)
                                 End Try
 
 
@@ -455,7 +455,7 @@ Partial Public Class frmPOS
                                     SincronizarPagos(x)
 
                                 Catch ex As Exception
-                                    _clsCance.Actualiza_CancelacionDocto(x, 5, Now, _dtoEmpresa.IDEquipo)
+                                    _clsCance.Actualiza_CancelacionDocto(x, pos_Tipo_Movto.SincDocumentos, Now, _dtoEmpresa.IDEquipo)
                                 End Try
 
 
@@ -556,7 +556,7 @@ Partial Public Class frmPOS
                                     SincronizarPagos(x)
 
                                 Catch ex As Exception
-                                    _clsCance.Actualiza_CancelacionDocto(x, 5, Now, _dtoEmpresa.IDEquipo)
+                                    _clsCance.Actualiza_CancelacionDocto(x, pos_Tipo_Movto.SincDocumentos, Now, _dtoEmpresa.IDEquipo)
                                 End Try
 
 

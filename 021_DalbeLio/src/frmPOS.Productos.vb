@@ -11,7 +11,7 @@ Imports System.Data.SqlClient
 Partial Public Class frmPOS
     Inherits System.Windows.Forms.Form
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles btnProd.Click
+    Private Sub btnProd_Click(sender As Object, e As EventArgs) Handles btnProd.Click
 
         Try
             ' Cleared before the dialog so an empty value afterwards means nothing was chosen.
@@ -354,7 +354,7 @@ Partial Public Class frmPOS
 
     End Sub
 
-    Private Sub Button1_Click_1(sender As Object, e As EventArgs) Handles btnRef.Click
+    Private Sub btnRef_Click(sender As Object, e As EventArgs) Handles btnRef.Click
 
         Dim cls As New Referencias
         cls.ShowDialog()

@@ -1,5 +1,5 @@
 Public Class DesctoyRecargos
-    Private icoAtomico As Icon
+    Private icoAnular As Icon
     Private Sub cmdCancelar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancelar.Click
         Me.Close()
     End Sub
@@ -97,8 +97,8 @@ Public Class DesctoyRecargos
         If (e.ColumnIndex = 0) AndAlso e.RowIndex >= 0 Then
             e.Paint(e.CellBounds, Windows.Forms.DataGridViewPaintParts.All)
             Dim celBoton As DataGridViewButtonCell = TryCast(Me.dgvDetalle.Rows(e.RowIndex).Cells("cllDelete"), DataGridViewButtonCell)
-            If icoAtomico Is Nothing Then icoAtomico = New Icon(grl_DirectorioAplicacion & "\img\Anular_16x16.ico")
-            e.Graphics.DrawIcon(icoAtomico, e.CellBounds.Left + 1, e.CellBounds.Top + 2)
+            If icoAnular Is Nothing Then icoAnular = New Icon(grl_DirectorioAplicacion & "\img\Anular_16x16.ico")
+            e.Graphics.DrawIcon(icoAnular, e.CellBounds.Left + 1, e.CellBounds.Top + 2)
             e.Handled = True
         End If
     End Sub
@@ -119,9 +119,9 @@ Public Class DesctoyRecargos
     End Sub
 
     Private Sub DesctoyRecargos_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
-        If icoAtomico IsNot Nothing Then
-            icoAtomico.Dispose()
-            icoAtomico = Nothing
+        If icoAnular IsNot Nothing Then
+            icoAnular.Dispose()
+            icoAnular = Nothing
         End If
     End Sub
 

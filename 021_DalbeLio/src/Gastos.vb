@@ -80,13 +80,11 @@ Public Class Gastos
         If e.ColumnIndex = 0 AndAlso e.RowIndex >= 0 Then
             e.Paint(e.CellBounds, Windows.Forms.DataGridViewPaintParts.All)
             Dim dcbCell As DataGridViewButtonCell = TryCast(dgvGastos.Rows(e.RowIndex).Cells.Item("cllDelete"), DataGridViewButtonCell)
-            Dim icoAux As Icon
 
             If icoAnular Is Nothing Then
                 icoAnular = New Icon(grl_DirectorioAplicacion & "\img\Anular_16x16.ico")
             End If
-            icoAux = icoAnular
-            e.Graphics.DrawIcon(icoAux, e.CellBounds.Left + 1, e.CellBounds.Top + 2)
+            e.Graphics.DrawIcon(icoAnular, e.CellBounds.Left + 1, e.CellBounds.Top + 2)
 
             ' Marking the cell handled keeps the default painting from drawing over the icon.
             e.Handled = True

@@ -84,7 +84,7 @@ Public Class ServidorSII
         doc.LoadXml(sobre)
         Dim metodo As XmlElement = Nothing
         For Each nodo As XmlNode In doc.DocumentElement.ChildNodes
-            If nodo.LocalName = "Body" Then metodo = CType(nodo, XmlElement).FirstChild
+            If nodo.LocalName = "Body" Then metodo = nodo.FirstChild
         Next
         Dim args As New Dictionary(Of String, String)
         For Each nodo As XmlNode In metodo.ChildNodes

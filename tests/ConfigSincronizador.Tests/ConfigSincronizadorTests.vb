@@ -104,8 +104,7 @@ Public Class ConfigSincronizadorTests
     End Sub
 
     Private Sub OpenSsl(ByVal carpeta As String, ByVal args As String)
-        Dim psi As New ProcessStartInfo("openssl", args) With {.UseShellExecute = False, .RedirectStandardError = True, .WorkingDirectory = carpeta}
-        Using p = Process.Start(psi)
+        Using p = Process.Start(New ProcessStartInfo("openssl", args) With {.UseShellExecute = False, .RedirectStandardError = True, .WorkingDirectory = carpeta})
             Dim errores = p.StandardError.ReadToEnd()
             p.WaitForExit()
             If p.ExitCode <> 0 Then Throw New Exception("openssl " & args & ": " & errores)

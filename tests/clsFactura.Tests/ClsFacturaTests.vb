@@ -26,8 +26,7 @@ Public Class ClsFacturaTests
         Dim lineas() As String = txt.Genera_Archivo().Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries)
 
         Assert.Equal(6, lineas.Length)
-        Dim enc() As String = lineas(0).Split("|"c)
-        Assert.Equal({"ENC", "33", "", "1501", "2026-12-14"}, enc.Take(5).ToArray())
+        Assert.Equal({"ENC", "33", "", "1501", "2026-12-14"}, lineas(0).Split("|"c).Take(5).ToArray())
         Assert.Contains("|2027-01-13|76123456-0|Emisor Ltda|", lineas(0))
         Assert.Contains("|3000|||19.00|570||||||3820|||", lineas(0))
         ' The extra tax (code 25, 10%) on the wine line: 2500 * 10 / 100.

@@ -91,8 +91,7 @@ Public Class clsPDFTests
         ' The one image of the page is the QR code, one grey byte a pixel.
         Dim lector As New PdfReader(qr.PDFArray)
         Assert.Contains("COMPROBANTE DE RESERVA", Texto(qr.PDFArray))
-        Dim recursos As PdfDictionary = lector.GetPageN(1).GetAsDict(PdfName.Resources)
-        Dim objetos As PdfDictionary = recursos.GetAsDict(PdfName.Xobject)
+        Dim objetos As PdfDictionary = lector.GetPageN(1).GetAsDict(PdfName.Resources).GetAsDict(PdfName.Xobject)
         Dim imagen As PRStream = Nothing
         For Each nombre As PdfName In objetos.Keys
             imagen = CType(PdfReader.GetPdfObject(objetos.Get(nombre)), PRStream)

@@ -23,8 +23,7 @@ Public Class Material
     End Sub
 
     Private Sub OpenSsl(ByVal args As String)
-        Dim psi As New ProcessStartInfo("openssl", args) With {.UseShellExecute = False, .RedirectStandardError = True, .WorkingDirectory = Carpeta}
-        Using p = Process.Start(psi)
+        Using p = Process.Start(New ProcessStartInfo("openssl", args) With {.UseShellExecute = False, .RedirectStandardError = True, .WorkingDirectory = Carpeta})
             Dim errores = p.StandardError.ReadToEnd()
             p.WaitForExit()
             If p.ExitCode <> 0 Then Throw New Exception("openssl " & args & ": " & errores)
@@ -40,8 +39,7 @@ Public Class Material
 
     ''' <summary>The services' settings (clsSII.Config) with the certification URLs on the stand-in.</summary>
     Public Function Urls() As clsSII.ConfigServicesEnviarDTECertificacion
-        Dim cfg As New clsSII.Config
-        Dim c = cfg.ConfigServices.EnviarDTE.Certificacion
+        Dim c = New clsSII.Config().ConfigServices.EnviarDTE.Certificacion
         c.URL_Semilla = Sii.Url & "DTEWS/CrSeed.jws?wsdl"
         c.URL_Token = Sii.Url & "DTEWS/GetTokenFromSeed.jws?wsdl"
         c.URL_Upload = Sii.Url & "cgi_dte/UPL/DTEUpload"

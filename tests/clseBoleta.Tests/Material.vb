@@ -18,8 +18,7 @@ Public Class Material
     End Sub
 
     Public Function OpenSsl(ByVal args As String) As String
-        Dim psi As New ProcessStartInfo("openssl", args) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True, .WorkingDirectory = Carpeta}
-        Using p = Process.Start(psi)
+        Using p = Process.Start(New ProcessStartInfo("openssl", args) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True, .WorkingDirectory = Carpeta})
             Dim salida = p.StandardOutput.ReadToEnd()
             Dim errores = p.StandardError.ReadToEnd()
             p.WaitForExit()

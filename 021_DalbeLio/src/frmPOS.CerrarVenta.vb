@@ -17,11 +17,11 @@ Partial Public Class frmPOS
         Try
             ' The last grid row is left out. It is the same row the exempt count excludes by
             ' comparing with Rows.Count - 1. With four rows, indexes 0 to 2 are checked.
-            For x As Integer = 0 To mnuGDPOS.Rows.Count - 2
+            For x As Integer = 0 To dgvDetalle.Rows.Count - 2
                 ' Under late binding an empty cell (Nothing) also equals "", so it counts as
                 ' missing a code. The exception skips the payment dialog and goes straight to
                 ' the outer handler.
-                If mnuGDPOS.Rows(x).Cells("Codigo").Value = "" Then
+                If dgvDetalle.Rows(x).Cells("Codigo").Value = "" Then
                     Throw New Exception("Existen Productos sin codigo en el detalle del documento. Revisar que este todo correcto.")
                 End If
 
@@ -48,7 +48,7 @@ Partial Public Class frmPOS
                     If InStr(lblTipoDocto.Text, "FACTURA ELECTRÓNICA") > 0 Then
                         Dim exento As Integer = 0
                         Dim tipodto As Integer = 33 ' Afecta
-                        For Each objrow As DataGridViewRow In mnuGDPOS.Rows
+                        For Each objrow As DataGridViewRow In dgvDetalle.Rows
                             ' An unset Exento cell compares as False and counts as not exempt.
                             If objrow.Cells("Exento").Value = True Then
                                 exento += 1
@@ -57,7 +57,7 @@ Partial Public Class frmPOS
                         ' The type changes to 34 only when every counted row is exempt.
                         ' Example: three product rows plus the trailing row give Rows.Count 4,
                         ' so exento must be 3.
-                        If exento = mnuGDPOS.Rows.Count - 1 Then
+                        If exento = dgvDetalle.Rows.Count - 1 Then
                             tipodto = 34
                         End If
                         ' The steps below read the folio and total from clsFactura.Item, so
@@ -337,14 +337,14 @@ Partial Public Class frmPOS
                         End If
                         Dim exento As Integer = 0
                         Dim tipodto As Integer = 39
-                        For Each objrow As DataGridViewRow In mnuGDPOS.Rows
+                        For Each objrow As DataGridViewRow In dgvDetalle.Rows
                             If objrow.Cells("Exento").Value = True Then
                                 exento += 1
                             End If
                         Next
                         ' The receipt follows the same rule as the invoice: 41 only when every
                         ' counted row is exempt, otherwise 39.
-                        If exento = mnuGDPOS.Rows.Count - 1 Then
+                        If exento = dgvDetalle.Rows.Count - 1 Then
                             tipodto = 41
                         End If
                         ' Only DTE(0) of clsBoleta.SetDTE is read below, for the folio and the

@@ -3,7 +3,7 @@ Partial Class frmPOS
 
     Friend WithEvents picLogo As System.Windows.Forms.PictureBox
     Friend WithEvents lblDatosEmpresa As System.Windows.Forms.Label
-    Friend WithEvents mnuGDPOS As System.Windows.Forms.DataGridView
+    Friend WithEvents dgvDetalle As System.Windows.Forms.DataGridView
     Friend WithEvents PanelBotnera As System.Windows.Forms.Panel
     Friend WithEvents btn7 As System.Windows.Forms.Button
     Friend WithEvents btn0 As System.Windows.Forms.Button

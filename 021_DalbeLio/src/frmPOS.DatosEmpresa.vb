@@ -78,31 +78,31 @@ Partial Public Class frmPOS
         If InStr(lblTipoDocto.Text, "FACTURA ELECTRÓNICA") > 0 Then
             ' The format is "N" plus the decimal count. A DecimalPrecioFac of 2 gives "N2", so
             ' 1234.5 shows as 1,234.50 in the current culture.
-            mnuGDPOS.Columns("Cantidad").DefaultCellStyle.Format = "N" & _dtoEmpresa.DecimalCantidadFac
-            mnuGDPOS.Columns("PreUnitNet").DefaultCellStyle.Format = "N" & _dtoEmpresa.DecimalPrecioFac
-            mnuGDPOS.Columns("PreUnit").DefaultCellStyle.Format = "N" & _dtoEmpresa.DecimalPrecioFac
+            dgvDetalle.Columns("Cantidad").DefaultCellStyle.Format = "N" & _dtoEmpresa.DecimalCantidadFac
+            dgvDetalle.Columns("PreUnitNet").DefaultCellStyle.Format = "N" & _dtoEmpresa.DecimalPrecioFac
+            dgvDetalle.Columns("PreUnit").DefaultCellStyle.Format = "N" & _dtoEmpresa.DecimalPrecioFac
             ' A MontosBrutos of zero shows the net unit price, and any other value shows the gross
             ' one. Only one price column is visible at a time.
             If _dtoEmpresa.MontosBrutos = 0 Then
-                mnuGDPOS.Columns("PreUnit").Visible = False
-                mnuGDPOS.Columns("PreUnitNet").Visible = True
+                dgvDetalle.Columns("PreUnit").Visible = False
+                dgvDetalle.Columns("PreUnitNet").Visible = True
             Else
-                mnuGDPOS.Columns("PreUnitNet").Visible = False
-                mnuGDPOS.Columns("PreUnit").Visible = True
+                dgvDetalle.Columns("PreUnitNet").Visible = False
+                dgvDetalle.Columns("PreUnit").Visible = True
             End If
             Calcular_totalesDTE()
-            mnuGDPOS.Focus()
+            dgvDetalle.Focus()
         Else
-            mnuGDPOS.Columns("Cantidad").DefaultCellStyle.Format = "N" & _dtoEmpresa.DecimalCantidadBOL
-            mnuGDPOS.Columns("PreUnitNet").DefaultCellStyle.Format = "N" & _dtoEmpresa.DecimalPrecioBOL
-            mnuGDPOS.Columns("PreUnit").DefaultCellStyle.Format = "N" & _dtoEmpresa.DecimalPrecioBOL
-            mnuGDPOS.Columns("PreUnitNet").Visible = False
-            mnuGDPOS.Columns("PreUnit").Visible = True
+            dgvDetalle.Columns("Cantidad").DefaultCellStyle.Format = "N" & _dtoEmpresa.DecimalCantidadBOL
+            dgvDetalle.Columns("PreUnitNet").DefaultCellStyle.Format = "N" & _dtoEmpresa.DecimalPrecioBOL
+            dgvDetalle.Columns("PreUnit").DefaultCellStyle.Format = "N" & _dtoEmpresa.DecimalPrecioBOL
+            dgvDetalle.Columns("PreUnitNet").Visible = False
+            dgvDetalle.Columns("PreUnit").Visible = True
             Calcular_Totales()
-            mnuGDPOS.Focus()
+            dgvDetalle.Focus()
         End If
 
-        mnuGDPOS.Focus()
+        dgvDetalle.Focus()
 
     End Sub
 

@@ -20,7 +20,7 @@ Partial Class frmPOS
         Dim DataGridViewCellStyle10 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmPOS))
         Me.lblDatosEmpresa = New System.Windows.Forms.Label()
-        Me.mnuGDPOS = New System.Windows.Forms.DataGridView()
+        Me.dgvDetalle = New System.Windows.Forms.DataGridView()
         Me.Codigo = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.Descripcion = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.Cantidad = New System.Windows.Forms.DataGridViewTextBoxColumn()
@@ -129,7 +129,7 @@ Partial Class frmPOS
         Me.ToolStripSeparator2 = New System.Windows.Forms.ToolStripSeparator()
         Me.ToolStripMenuItem6 = New System.Windows.Forms.ToolStripMenuItem()
         Me.ChangeStyle1 = New DalbeLio.ChangeStyle()
-        CType(Me.mnuGDPOS, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.dgvDetalle, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.PanelBotnera.SuspendLayout()
         Me.GroupBox2.SuspendLayout()
         Me.grbDescuentosYRecargos.SuspendLayout()
@@ -152,10 +152,10 @@ Partial Class frmPOS
         Me.lblDatosEmpresa.Text = "Label1ssss"
         Me.lblDatosEmpresa.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
-        'mnuGDPOS
+        'dgvDetalle
         '
-        Me.mnuGDPOS.AllowUserToDeleteRows = False
-        Me.mnuGDPOS.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.dgvDetalle.AllowUserToDeleteRows = False
+        Me.dgvDetalle.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
         DataGridViewCellStyle4.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
         DataGridViewCellStyle4.BackColor = System.Drawing.SystemColors.Control
         DataGridViewCellStyle4.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -163,9 +163,9 @@ Partial Class frmPOS
         DataGridViewCellStyle4.SelectionBackColor = System.Drawing.SystemColors.Highlight
         DataGridViewCellStyle4.SelectionForeColor = System.Drawing.SystemColors.HighlightText
         DataGridViewCellStyle4.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
-        Me.mnuGDPOS.ColumnHeadersDefaultCellStyle = DataGridViewCellStyle4
-        Me.mnuGDPOS.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
-        Me.mnuGDPOS.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.Codigo, Me.Descripcion, Me.Cantidad, Me.UniMed, Me.PreUnit, Me.PreUnitNet, Me.Descto, Me.Total, Me.Exento, Me.cllDelete, Me.CodigoImpto, Me.PctImptoFijo, Me.PctImptoVar, Me.MontoDescto, Me.ValorImptoFijo, Me.TotalImptoFijo, Me.ValorImptoVar, Me.TotalImptoVar, Me.DescLarga})
+        Me.dgvDetalle.ColumnHeadersDefaultCellStyle = DataGridViewCellStyle4
+        Me.dgvDetalle.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
+        Me.dgvDetalle.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.Codigo, Me.Descripcion, Me.Cantidad, Me.UniMed, Me.PreUnit, Me.PreUnitNet, Me.Descto, Me.Total, Me.Exento, Me.cllDelete, Me.CodigoImpto, Me.PctImptoFijo, Me.PctImptoVar, Me.MontoDescto, Me.ValorImptoFijo, Me.TotalImptoFijo, Me.ValorImptoVar, Me.TotalImptoVar, Me.DescLarga})
         DataGridViewCellStyle1.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
         DataGridViewCellStyle1.BackColor = System.Drawing.SystemColors.Window
         DataGridViewCellStyle1.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -173,10 +173,10 @@ Partial Class frmPOS
         DataGridViewCellStyle1.SelectionBackColor = System.Drawing.SystemColors.Highlight
         DataGridViewCellStyle1.SelectionForeColor = System.Drawing.SystemColors.HighlightText
         DataGridViewCellStyle1.WrapMode = System.Windows.Forms.DataGridViewTriState.[False]
-        Me.mnuGDPOS.DefaultCellStyle = DataGridViewCellStyle1
-        Me.mnuGDPOS.Location = New System.Drawing.Point(10, 115)
-        Me.mnuGDPOS.Name = "mnuGDPOS"
-        Me.mnuGDPOS.RowHeadersBorderStyle = System.Windows.Forms.DataGridViewHeaderBorderStyle.Single
+        Me.dgvDetalle.DefaultCellStyle = DataGridViewCellStyle1
+        Me.dgvDetalle.Location = New System.Drawing.Point(10, 115)
+        Me.dgvDetalle.Name = "dgvDetalle"
+        Me.dgvDetalle.RowHeadersBorderStyle = System.Windows.Forms.DataGridViewHeaderBorderStyle.Single
         DataGridViewCellStyle2.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
         DataGridViewCellStyle2.BackColor = System.Drawing.SystemColors.Control
         DataGridViewCellStyle2.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -184,10 +184,10 @@ Partial Class frmPOS
         DataGridViewCellStyle2.SelectionBackColor = System.Drawing.SystemColors.Highlight
         DataGridViewCellStyle2.SelectionForeColor = System.Drawing.SystemColors.HighlightText
         DataGridViewCellStyle2.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
-        Me.mnuGDPOS.RowHeadersDefaultCellStyle = DataGridViewCellStyle2
-        Me.mnuGDPOS.RowHeadersVisible = False
-        Me.mnuGDPOS.Size = New System.Drawing.Size(1005, 343)
-        Me.mnuGDPOS.TabIndex = 4
+        Me.dgvDetalle.RowHeadersDefaultCellStyle = DataGridViewCellStyle2
+        Me.dgvDetalle.RowHeadersVisible = False
+        Me.dgvDetalle.Size = New System.Drawing.Size(1005, 343)
+        Me.dgvDetalle.TabIndex = 4
         '
         'Codigo
         '
@@ -1002,7 +1002,7 @@ Partial Class frmPOS
         Me.Panel1.Controls.Add(Me.GroupBox2)
         Me.Panel1.Controls.Add(Me.lblDatosEmpresa)
         Me.Panel1.Controls.Add(Me.grbDescuentosYRecargos)
-        Me.Panel1.Controls.Add(Me.mnuGDPOS)
+        Me.Panel1.Controls.Add(Me.dgvDetalle)
         Me.Panel1.Controls.Add(Me.lblTipoDocto)
         Me.Panel1.Controls.Add(Me.PanelBotnera)
         Me.Panel1.Controls.Add(Me.PictureBox2)
@@ -1332,7 +1332,7 @@ Partial Class frmPOS
         Me.Name = "frmPOS"
         Me.Text = "Registro de Ventas"
         Me.WindowState = System.Windows.Forms.FormWindowState.Maximized
-        CType(Me.mnuGDPOS, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.dgvDetalle, System.ComponentModel.ISupportInitialize).EndInit()
         Me.PanelBotnera.ResumeLayout(False)
         Me.GroupBox2.ResumeLayout(False)
         Me.GroupBox2.PerformLayout()

@@ -11,7 +11,7 @@ Partial Public Class frmPOS
     Inherits System.Windows.Forms.Form
 
 #Region "PosOnline: Eventos de la Grilla"
-    Private Sub dgvDetalle_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles mnuGDPOS.CellEndEdit
+    Private Sub dgvDetalle_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvDetalle.CellEndEdit
         Try
             If e.ColumnIndex = 0 Then
                 Dim columna As Integer = e.ColumnIndex
@@ -25,42 +25,42 @@ Partial Public Class frmPOS
                 precioOrg = Nothing
                 ' A "quantity#code" entry splits on the first two parts. For example, "3#1050"
                 ' gives quantity 3 and product 1050. Text after a second "#" is ignored.
-                If InStr(CType(mnuGDPOS.Rows(mnuGDPOS.CurrentCellAddress.Y).Cells(mnuGDPOS.CurrentCellAddress.X).Value, String), "#") > 0 Then
-                    idProducto = mnuGDPOS.Rows(mnuGDPOS.CurrentCellAddress.Y).Cells(mnuGDPOS.CurrentCellAddress.X).Value.ToString().Split("#")(1)
-                    cantidad = mnuGDPOS.Rows(mnuGDPOS.CurrentCellAddress.Y).Cells(mnuGDPOS.CurrentCellAddress.X).Value.ToString().Split("#")(0)
+                If InStr(CType(dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y).Cells(dgvDetalle.CurrentCellAddress.X).Value, String), "#") > 0 Then
+                    idProducto = dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y).Cells(dgvDetalle.CurrentCellAddress.X).Value.ToString().Split("#")(1)
+                    cantidad = dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y).Cells(dgvDetalle.CurrentCellAddress.X).Value.ToString().Split("#")(0)
                 Else
                     ' Scale parsing needs a configured prefix above zero and exactly 13
                     ' characters. Anything else is taken whole as the product id with quantity 1.
-                    If _dtoEmpresa.CodigoBalanza > 0 And mnuGDPOS.Rows(mnuGDPOS.CurrentCellAddress.Y).Cells(mnuGDPOS.CurrentCellAddress.X).Value.ToString().Length = 13 Then
-                        If mnuGDPOS.Rows(mnuGDPOS.CurrentCellAddress.Y).Cells(mnuGDPOS.CurrentCellAddress.X).Value.ToString().Substring(0, 2) = _dtoEmpresa.CodigoBalanza Then
+                    If _dtoEmpresa.CodigoBalanza > 0 And dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y).Cells(dgvDetalle.CurrentCellAddress.X).Value.ToString().Length = 13 Then
+                        If dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y).Cells(dgvDetalle.CurrentCellAddress.X).Value.ToString().Substring(0, 2) = _dtoEmpresa.CodigoBalanza Then
                             ' In a 13-character scale code, characters 0-1 are the scale prefix,
                             ' 2-6 are the product id (5 characters) and 7-11 are the quantity. The
                             ' 13th character is not read.
-                            idProducto = CType(mnuGDPOS.Rows(mnuGDPOS.CurrentCellAddress.Y).Cells(mnuGDPOS.CurrentCellAddress.X).Value.ToString().Substring(2, 5), String)
+                            idProducto = CType(dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y).Cells(dgvDetalle.CurrentCellAddress.X).Value.ToString().Substring(2, 5), String)
                             ' When the second character of the product id is "1", the quantity
                             ' digits are read as thousandths. For example, "01500" becomes 1.5.
                             ' Any other id takes the digits as a whole count.
                             If idProducto.Substring(1, 1) = 1 Then
-                                cantidad = CType((mnuGDPOS.Rows(mnuGDPOS.CurrentCellAddress.Y).Cells(mnuGDPOS.CurrentCellAddress.X).Value.ToString().Substring(7, 5) / 1000), String)
+                                cantidad = CType((dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y).Cells(dgvDetalle.CurrentCellAddress.X).Value.ToString().Substring(7, 5) / 1000), String)
                             Else
                                 ' A quantity field of all zeros falls back to one unit, so the
                                 ' line never gets a zero quantity.
-                                If mnuGDPOS.Rows(mnuGDPOS.CurrentCellAddress.Y).Cells(mnuGDPOS.CurrentCellAddress.X).Value.ToString().Substring(7, 5) = 0 Then
+                                If dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y).Cells(dgvDetalle.CurrentCellAddress.X).Value.ToString().Substring(7, 5) = 0 Then
                                     cantidad = 1
                                 Else
                                     ' The quantity keeps its leading zeros as text, so "00003" is
                                     ' stored as "00003" and converted only when multiplied.
-                                    cantidad = mnuGDPOS.Rows(mnuGDPOS.CurrentCellAddress.Y).Cells(mnuGDPOS.CurrentCellAddress.X).Value.ToString().Substring(7, 5)
+                                    cantidad = dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y).Cells(dgvDetalle.CurrentCellAddress.X).Value.ToString().Substring(7, 5)
                                 End If
                             End If
                         Else
                             columna = 0
-                            idProducto = CType(mnuGDPOS.Rows(mnuGDPOS.CurrentCellAddress.Y).Cells(mnuGDPOS.CurrentCellAddress.X).Value, String)
+                            idProducto = CType(dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y).Cells(dgvDetalle.CurrentCellAddress.X).Value, String)
                             cantidad = 1
                         End If
                     Else
                         columna = 0
-                        idProducto = CType(mnuGDPOS.Rows(mnuGDPOS.CurrentCellAddress.Y).Cells(mnuGDPOS.CurrentCellAddress.X).Value, String)
+                        idProducto = CType(dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y).Cells(dgvDetalle.CurrentCellAddress.X).Value, String)
                         cantidad = 1
                     End If
 
@@ -81,11 +81,11 @@ Partial Public Class frmPOS
                     ' Table 1 holds the customer's price-list row. Without it the entry is cleared
                     ' and the row is dropped, unless it is the last row.
                     If _clsProducto.dsProducto.Tables(1).Rows.Count = 0 Then
-                        mnuGDPOS.Rows(mnuGDPOS.CurrentCellAddress.Y).Cells(mnuGDPOS.CurrentCellAddress.X).Value = ""
+                        dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y).Cells(dgvDetalle.CurrentCellAddress.X).Value = ""
                         ' Only rows above the last one are removed, so the entry row is never
                         ' deleted.
-                        If mnuGDPOS.CurrentCellAddress.Y < mnuGDPOS.Rows.Count - 1 Then
-                            mnuGDPOS.Rows.Remove(mnuGDPOS.Rows(mnuGDPOS.CurrentCellAddress.Y))
+                        If dgvDetalle.CurrentCellAddress.Y < dgvDetalle.Rows.Count - 1 Then
+                            dgvDetalle.Rows.Remove(dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y))
                         End If
                         edicion = True
                         Throw New Exception("Producto no Tiene asociada una lista de precios para este cliente.")
@@ -125,7 +125,7 @@ Partial Public Class frmPOS
                                         ' The Catch removes the current row and replaces any inner
                                         ' message with one combined message. The two specific
                                         ' messages above are never shown.
-                                        mnuGDPOS.Rows.Remove(mnuGDPOS.Rows(mnuGDPOS.CurrentCellAddress.Y))
+                                        dgvDetalle.Rows.Remove(dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y))
                                         Throw New Exception("Se no se encontraron los valores de UTM o Factor de Combustible para el periodo en curso.")
                                     End Try
 
@@ -145,7 +145,7 @@ Partial Public Class frmPOS
                                             Throw New Exception("Se no se encontraron los valores de UTM  para el periodo en curso.")
                                         End If
                                     Catch ex As Exception
-                                        mnuGDPOS.Rows.Remove(mnuGDPOS.Rows(mnuGDPOS.CurrentCellAddress.Y))
+                                        dgvDetalle.Rows.Remove(dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y))
                                         Throw New Exception("Se no se encontraron los valores de UTM o Factor de Combustible para el periodo en curso.")
                                     End Try
 
@@ -163,7 +163,7 @@ Partial Public Class frmPOS
                                             Throw New Exception("Se no se encontraron los valores de UTM  para el periodo en curso.")
                                         End If
                                     Catch ex As Exception
-                                        mnuGDPOS.Rows.Remove(mnuGDPOS.Rows(mnuGDPOS.CurrentCellAddress.Y))
+                                        dgvDetalle.Rows.Remove(dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y))
                                         Throw New Exception("Se no se encontraron los valores de UTM o Factor de Combustible para el periodo en curso.")
                                     End Try
 
@@ -181,7 +181,7 @@ Partial Public Class frmPOS
                                             Throw New Exception("Se no se encontraron los valores de UTM  para el periodo en curso.")
                                         End If
                                     Catch ex As Exception
-                                        mnuGDPOS.Rows.Remove(mnuGDPOS.Rows(mnuGDPOS.CurrentCellAddress.Y))
+                                        dgvDetalle.Rows.Remove(dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y))
                                         Throw New Exception("Se no se encontraron los valores de UTM o Factor de Combustible para el periodo en curso.")
                                     End Try
 
@@ -199,7 +199,7 @@ Partial Public Class frmPOS
                                             Throw New Exception("Se no se encontraron los valores de UTM  para el periodo en curso.")
                                         End If
                                     Catch ex As Exception
-                                        mnuGDPOS.Rows.Remove(mnuGDPOS.Rows(mnuGDPOS.CurrentCellAddress.Y))
+                                        dgvDetalle.Rows.Remove(dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y))
                                         Throw New Exception("Se no se encontraron los valores de UTM o Factor de Combustible para el periodo en curso.")
                                     End Try
 
@@ -220,13 +220,13 @@ Partial Public Class frmPOS
                         montoLinea = CType(precio * cantidad, Decimal)
                         ' Typing on the last row appends a new line and clears the typed cell, so
                         ' the last row is always left free for the next code.
-                        If mnuGDPOS.Rows.Count - 1 = mnuGDPOS.CurrentCellAddress.Y Then
+                        If dgvDetalle.Rows.Count - 1 = dgvDetalle.CurrentCellAddress.Y Then
                             edicion = True
-                            mnuGDPOS.Rows(mnuGDPOS.CurrentCellAddress.Y).Cells(mnuGDPOS.CurrentCellAddress.X).Value = ""
+                            dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y).Cells(dgvDetalle.CurrentCellAddress.X).Value = ""
                             ' The order of these values must match the grid's column order. There
                             ' are 19 values, ending with the long description.
-                            mnuGDPOS.Rows.Add(idProducto, codigo, cantidad, codUnidMedida, precio, neto, descto, montoLinea, ProductoAfecto, "", impto, factorBase, factorVariable, 0, 0, 0, 0, 0, descripcionLarga)
-                            TotalLinea(mnuGDPOS.RowCount - 2)
+                            dgvDetalle.Rows.Add(idProducto, codigo, cantidad, codUnidMedida, precio, neto, descto, montoLinea, ProductoAfecto, "", impto, factorBase, factorVariable, 0, 0, 0, 0, 0, descripcionLarga)
+                            TotalLinea(dgvDetalle.RowCount - 2)
                             ' The document type is read from the label text. Only "FACTURA
                             ' ELECTRÓNICA" uses the DTE totals; every other type uses the standard
                             ' totals.
@@ -239,27 +239,27 @@ Partial Public Class frmPOS
                             ' Typing on an existing row overwrites that line in place, column by
                             ' column, instead of adding a row.
                             edicion = True
-                            mnuGDPOS.Rows(mnuGDPOS.CurrentCellAddress.Y).Cells(0).Value = idProducto
-                            mnuGDPOS.Rows(mnuGDPOS.CurrentCellAddress.Y).Cells(1).Value = codigo
-                            mnuGDPOS.Rows(mnuGDPOS.CurrentCellAddress.Y).Cells(2).Value = cantidad.ToString().Replace(".", _SepDecimal).Replace(",", _SepDecimal)
-                            mnuGDPOS.Rows(mnuGDPOS.CurrentCellAddress.Y).Cells(3).Value = codUnidMedida
+                            dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y).Cells(0).Value = idProducto
+                            dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y).Cells(1).Value = codigo
+                            dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y).Cells(2).Value = cantidad.ToString().Replace(".", _SepDecimal).Replace(",", _SepDecimal)
+                            dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y).Cells(3).Value = codUnidMedida
                             If InStr(lblTipoDocto.Text, "FACTURA ELECTRÓNICA") > 0 Then
                                 ' Price and net price use the company's invoice decimals here and
                                 ' its receipt decimals in the Else branch.
-                                mnuGDPOS.Rows(mnuGDPOS.CurrentCellAddress.Y).Cells(4).Value = Format(Convert.ToDecimal(precio.ToString().Replace(".", _SepDecimal).Replace(",", _SepDecimal)), "N" & _dtoEmpresa.DecimalPrecioFac.ToString)
-                                mnuGDPOS.Rows(mnuGDPOS.CurrentCellAddress.Y).Cells(5).Value = Format(Convert.ToDecimal(neto.ToString().Replace(".", _SepDecimal).Replace(",", _SepDecimal)), "N" & _dtoEmpresa.DecimalPrecioFac.ToString)
+                                dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y).Cells(4).Value = Format(Convert.ToDecimal(precio.ToString().Replace(".", _SepDecimal).Replace(",", _SepDecimal)), "N" & _dtoEmpresa.DecimalPrecioFac.ToString)
+                                dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y).Cells(5).Value = Format(Convert.ToDecimal(neto.ToString().Replace(".", _SepDecimal).Replace(",", _SepDecimal)), "N" & _dtoEmpresa.DecimalPrecioFac.ToString)
                             Else
-                                mnuGDPOS.Rows(mnuGDPOS.CurrentCellAddress.Y).Cells(4).Value = Format(Convert.ToDecimal(precio.ToString().Replace(".", _SepDecimal).Replace(",", _SepDecimal)), "N" & _dtoEmpresa.DecimalPrecioBOL.ToString)
-                                mnuGDPOS.Rows(mnuGDPOS.CurrentCellAddress.Y).Cells(5).Value = Format(Convert.ToDecimal(neto.ToString().Replace(".", _SepDecimal).Replace(",", _SepDecimal)), "N" & _dtoEmpresa.DecimalPrecioBOL.ToString)
+                                dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y).Cells(4).Value = Format(Convert.ToDecimal(precio.ToString().Replace(".", _SepDecimal).Replace(",", _SepDecimal)), "N" & _dtoEmpresa.DecimalPrecioBOL.ToString)
+                                dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y).Cells(5).Value = Format(Convert.ToDecimal(neto.ToString().Replace(".", _SepDecimal).Replace(",", _SepDecimal)), "N" & _dtoEmpresa.DecimalPrecioBOL.ToString)
                             End If
-                            mnuGDPOS.Rows(mnuGDPOS.CurrentCellAddress.Y).Cells(6).Value = descto.ToString().Replace(".", _SepDecimal).Replace(",", _SepDecimal)
-                            mnuGDPOS.Rows(mnuGDPOS.CurrentCellAddress.Y).Cells(7).Value = montoLinea.ToString().Replace(".", _SepDecimal).Replace(",", _SepDecimal)
-                            mnuGDPOS.Rows(mnuGDPOS.CurrentCellAddress.Y).Cells(8).Value = ProductoAfecto
-                            mnuGDPOS.Rows(mnuGDPOS.CurrentCellAddress.Y).Cells(9).Value = ""
-                            mnuGDPOS.Rows(mnuGDPOS.CurrentCellAddress.Y).Cells(10).Value = impto
-                            mnuGDPOS.Rows(mnuGDPOS.CurrentCellAddress.Y).Cells(11).Value = factorBase.ToString().Replace(".", _SepDecimal).Replace(",", _SepDecimal)
-                            mnuGDPOS.Rows(mnuGDPOS.CurrentCellAddress.Y).Cells(12).Value = factorVariable.ToString().Replace(".", _SepDecimal).Replace(",", _SepDecimal)
-                            mnuGDPOS.Rows(mnuGDPOS.CurrentCellAddress.Y).Cells("DescLarga").Value = descripcionLarga
+                            dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y).Cells(6).Value = descto.ToString().Replace(".", _SepDecimal).Replace(",", _SepDecimal)
+                            dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y).Cells(7).Value = montoLinea.ToString().Replace(".", _SepDecimal).Replace(",", _SepDecimal)
+                            dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y).Cells(8).Value = ProductoAfecto
+                            dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y).Cells(9).Value = ""
+                            dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y).Cells(10).Value = impto
+                            dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y).Cells(11).Value = factorBase.ToString().Replace(".", _SepDecimal).Replace(",", _SepDecimal)
+                            dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y).Cells(12).Value = factorVariable.ToString().Replace(".", _SepDecimal).Replace(",", _SepDecimal)
+                            dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y).Cells("DescLarga").Value = descripcionLarga
                             TotalLinea(e.RowIndex)
                             If InStr(lblTipoDocto.Text, "FACTURA ELECTRÓNICA") > 0 Then
                                 Calcular_totalesDTE()
@@ -271,9 +271,9 @@ Partial Public Class frmPOS
                 Else
                     ' An unknown product clears the typed text and drops the row, unless it is the
                     ' last row, before reporting the error.
-                    mnuGDPOS.Rows(mnuGDPOS.CurrentCellAddress.Y).Cells(mnuGDPOS.CurrentCellAddress.X).Value = ""
-                    If mnuGDPOS.CurrentCellAddress.Y < mnuGDPOS.Rows.Count - 1 Then
-                        mnuGDPOS.Rows.Remove(mnuGDPOS.Rows(mnuGDPOS.CurrentCellAddress.Y))
+                    dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y).Cells(dgvDetalle.CurrentCellAddress.X).Value = ""
+                    If dgvDetalle.CurrentCellAddress.Y < dgvDetalle.Rows.Count - 1 Then
+                        dgvDetalle.Rows.Remove(dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y))
                     End If
 
                     edicion = True
@@ -283,17 +283,17 @@ Partial Public Class frmPOS
 
             ' Quantity, price, net price and discount (columns 2, 4, 5 and 6) are revalidated when
             ' edited on any row except the last.
-            If Not e.RowIndex = mnuGDPOS.RowCount - 1 Then
+            If Not e.RowIndex = dgvDetalle.RowCount - 1 Then
                 If e.ColumnIndex = 2 Or e.ColumnIndex = 4 Or e.ColumnIndex = 5 Or e.ColumnIndex = 6 Then
                     ' A non-numeric entry is reset to 0 before the error is raised. The reset
                     ' value is then totalled in the Catch.
-                    If Not IsNumeric(mnuGDPOS.Rows(e.RowIndex).Cells(e.ColumnIndex).Value.Replace(".", _SepDecimal).Replace(",", _SepDecimal)) Then
-                        mnuGDPOS.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = 0
+                    If Not IsNumeric(dgvDetalle.Rows(e.RowIndex).Cells(e.ColumnIndex).Value.Replace(".", _SepDecimal).Replace(",", _SepDecimal)) Then
+                        dgvDetalle.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = 0
                         Throw New Exception("Debe ingresar un dato numerico")
                     End If
                     ' The cell is stored back as a Decimal so that TotalLinea reads a number, not
                     ' text.
-                    mnuGDPOS.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = Convert.ToDecimal(mnuGDPOS.Rows(e.RowIndex).Cells(e.ColumnIndex).Value.ToString().Replace(".", _SepDecimal).Replace(",", _SepDecimal))
+                    dgvDetalle.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = Convert.ToDecimal(dgvDetalle.Rows(e.RowIndex).Cells(e.ColumnIndex).Value.ToString().Replace(".", _SepDecimal).Replace(",", _SepDecimal))
                     TotalLinea(e.RowIndex)
                     If InStr(lblTipoDocto.Text, "FACTURA ELECTRÓNICA") > 0 Then
                         Calcular_totalesDTE()
@@ -315,7 +315,7 @@ Partial Public Class frmPOS
             MsgBox(ex.Message)
             ' Focus returns to the first cell of the last row so the cashier can type the next
             ' code.
-            mnuGDPOS.CurrentCell = mnuGDPOS.Rows(mnuGDPOS.Rows.Count - 1).Cells(0)
+            dgvDetalle.CurrentCell = dgvDetalle.Rows(dgvDetalle.Rows.Count - 1).Cells(0)
         End Try
     End Sub
 

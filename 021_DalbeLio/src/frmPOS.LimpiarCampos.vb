@@ -39,8 +39,8 @@ Partial Public Class frmPOS
         End If
         ' The grid is unbound first because Rows.Clear is not allowed on a data-bound
         ' DataGridView.
-        mnuGDPOS.DataSource = Nothing
-        mnuGDPOS.Rows.Clear()
+        dgvDetalle.DataSource = Nothing
+        dgvDetalle.Rows.Clear()
         ' Every sale starts with the generic customer and price list 1 until another customer is
         ' chosen.
         clt_RUT = 66666666
@@ -65,26 +65,26 @@ Partial Public Class frmPOS
         If InStr(lblTipoDocto.Text, "FACTURA ELECTRÓNICA") > 0 Then
             ' Decimal places for quantity and prices come from the company's invoice settings.
             ' MontosBrutos = 0 shows the net unit price, otherwise the gross one.
-            mnuGDPOS.Columns("Cantidad").DefaultCellStyle.Format = "N" & _dtoEmpresa.DecimalCantidadFac
-            mnuGDPOS.Columns("PreUnitNet").DefaultCellStyle.Format = "N" & _dtoEmpresa.DecimalPrecioFac
-            mnuGDPOS.Columns("PreUnit").DefaultCellStyle.Format = "N" & _dtoEmpresa.DecimalPrecioFac
+            dgvDetalle.Columns("Cantidad").DefaultCellStyle.Format = "N" & _dtoEmpresa.DecimalCantidadFac
+            dgvDetalle.Columns("PreUnitNet").DefaultCellStyle.Format = "N" & _dtoEmpresa.DecimalPrecioFac
+            dgvDetalle.Columns("PreUnit").DefaultCellStyle.Format = "N" & _dtoEmpresa.DecimalPrecioFac
             If _dtoEmpresa.MontosBrutos = 0 Then
-                mnuGDPOS.Columns("PreUnit").Visible = False
-                mnuGDPOS.Columns("PreUnitNet").Visible = True
+                dgvDetalle.Columns("PreUnit").Visible = False
+                dgvDetalle.Columns("PreUnitNet").Visible = True
             Else
-                mnuGDPOS.Columns("PreUnitNet").Visible = False
-                mnuGDPOS.Columns("PreUnit").Visible = True
+                dgvDetalle.Columns("PreUnitNet").Visible = False
+                dgvDetalle.Columns("PreUnit").Visible = True
             End If
             Calcular_totalesDTE()
         Else
-            mnuGDPOS.Columns("Cantidad").DefaultCellStyle.Format = "N" & _dtoEmpresa.DecimalCantidadBOL
-            mnuGDPOS.Columns("PreUnitNet").DefaultCellStyle.Format = "N" & _dtoEmpresa.DecimalPrecioBOL
-            mnuGDPOS.Columns("PreUnit").DefaultCellStyle.Format = "N" & _dtoEmpresa.DecimalPrecioBOL
-            mnuGDPOS.Columns("PreUnitNet").Visible = False
-            mnuGDPOS.Columns("PreUnit").Visible = True
+            dgvDetalle.Columns("Cantidad").DefaultCellStyle.Format = "N" & _dtoEmpresa.DecimalCantidadBOL
+            dgvDetalle.Columns("PreUnitNet").DefaultCellStyle.Format = "N" & _dtoEmpresa.DecimalPrecioBOL
+            dgvDetalle.Columns("PreUnit").DefaultCellStyle.Format = "N" & _dtoEmpresa.DecimalPrecioBOL
+            dgvDetalle.Columns("PreUnitNet").Visible = False
+            dgvDetalle.Columns("PreUnit").Visible = True
             Calcular_Totales()
         End If
-        mnuGDPOS.Focus()
+        dgvDetalle.Focus()
     End Sub
 
     Public Sub LabelCliente()
@@ -107,7 +107,7 @@ Partial Public Class frmPOS
         End If
         lblCliente.Text &= vbNewLine & clt_LPrecio & vbNewLine
     End Sub
-    Private Sub mnuGDPOS_CellBeginEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs) Handles mnuGDPOS.CellBeginEdit
+    Private Sub dgvDetalle_CellBeginEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs) Handles dgvDetalle.CellBeginEdit
         Try
             ' Columns are picked by index, so reordering grid columns changes which cells are
             ' normalised.
@@ -116,17 +116,17 @@ Partial Public Class frmPOS
                 ' only thousands separators, e.g. with "," as separator "1.234,5" becomes
                 ' "1234,5". Any exception here, such as an empty cell, is ignored and the value
                 ' stays as it was.
-                mnuGDPOS.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = mnuGDPOS.Rows(e.RowIndex).Cells(e.ColumnIndex).Value.ToString.Replace(_SepDecimal, "*").Replace(".", "").Replace(",", "").Replace("*", _SepDecimal)
+                dgvDetalle.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = dgvDetalle.Rows(e.RowIndex).Cells(e.ColumnIndex).Value.ToString.Replace(_SepDecimal, "*").Replace(".", "").Replace(",", "").Replace("*", _SepDecimal)
             End If
         Catch ex As Exception
         End Try
     End Sub
-    Private Sub dgvDetalle_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles mnuGDPOS.CellClick
+    Private Sub dgvDetalle_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvDetalle.CellClick
         Try
             If e.ColumnIndex = 9 Then
                 ' A RowIndex of -1 is the header, and the last row is never removed by this click.
-                If e.RowIndex >= 0 AndAlso e.RowIndex < mnuGDPOS.Rows.Count - 1 Then
-                    mnuGDPOS.Rows.Remove(mnuGDPOS.Rows(e.RowIndex))
+                If e.RowIndex >= 0 AndAlso e.RowIndex < dgvDetalle.Rows.Count - 1 Then
+                    dgvDetalle.Rows.Remove(dgvDetalle.Rows(e.RowIndex))
                     ' Totals must be recalculated after the row is gone, using the routine that
                     ' matches the document type shown.
                     If InStr(lblTipoDocto.Text, "FACTURA ELECTRÓNICA") > 0 Then
@@ -140,7 +140,7 @@ Partial Public Class frmPOS
             MsgBox(ex.Message)
         End Try
     End Sub
-    Private Sub mnuGDPOS_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles mnuGDPOS.CellDoubleClick
+    Private Sub dgvDetalle_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvDetalle.CellDoubleClick
 
     End Sub
 

@@ -107,13 +107,13 @@ Partial Public Class frmPOS
         txtOtImpuestos.Visible = False
         btnRef.Visible = False
         LabelCliente()
-        mnuGDPOS.Columns("Cantidad").DefaultCellStyle.Format = "N" & _dtoEmpresa.DecimalCantidadBOL
-        mnuGDPOS.Columns("PreUnitNet").DefaultCellStyle.Format = "N" & _dtoEmpresa.DecimalPrecioBOL
-        mnuGDPOS.Columns("PreUnit").DefaultCellStyle.Format = "N" & _dtoEmpresa.DecimalPrecioBOL
-        mnuGDPOS.Columns("PreUnitNet").Visible = False
-        mnuGDPOS.Columns("PreUnit").Visible = True
+        dgvDetalle.Columns("Cantidad").DefaultCellStyle.Format = "N" & _dtoEmpresa.DecimalCantidadBOL
+        dgvDetalle.Columns("PreUnitNet").DefaultCellStyle.Format = "N" & _dtoEmpresa.DecimalPrecioBOL
+        dgvDetalle.Columns("PreUnit").DefaultCellStyle.Format = "N" & _dtoEmpresa.DecimalPrecioBOL
+        dgvDetalle.Columns("PreUnitNet").Visible = False
+        dgvDetalle.Columns("PreUnit").Visible = True
         Calcular_Totales()
-        mnuGDPOS.Focus()
+        dgvDetalle.Focus()
     End Sub
 
     Private Sub btnOtros_Click(sender As Object, e As EventArgs) Handles btnOtros.Click
@@ -153,8 +153,8 @@ Partial Public Class frmPOS
     ''' invoice shown net), less the line's discount percentage, each rounded half up.
     ''' </summary>
     Public Sub TotalLinea(ByVal Fila As Integer)
-        If Fila < 0 OrElse Fila >= mnuGDPOS.Rows.Count Then Exit Sub
-        Dim Linea As DataGridViewRow = mnuGDPOS.Rows(Fila)
+        If Fila < 0 OrElse Fila >= dgvDetalle.Rows.Count Then Exit Sub
+        Dim Linea As DataGridViewRow = dgvDetalle.Rows(Fila)
         Dim Precio As Object = Linea.Cells("PreUnit").Value
         If InStr(lblTipoDocto.Text, "FACTURA ELECTRÓNICA") > 0 And _dtoEmpresa.MontosBrutos = 0 Then Precio = Linea.Cells("PreUnitNet").Value
         Dim Bruto As Decimal = Math.Round(CDec(Val(Linea.Cells("Cantidad").Value)) * CDec(Val(Precio)) + 0.0001D, 0)
@@ -183,8 +183,8 @@ Partial Public Class frmPOS
         _clsFactura.TipoDoctoReferencia = "0"
         _clsFactura.IndMntoBruto = IIf(_dtoEmpresa.MontosBrutos = -1, 1, 0)
         _clsFactura.PorIva = _dtoEmpresa.TasaIVA
-        For i As Integer = 0 To mnuGDPOS.Rows.Count - 2
-            With mnuGDPOS.Rows(i)
+        For i As Integer = 0 To dgvDetalle.Rows.Count - 2
+            With dgvDetalle.Rows(i)
                 _clsFactura.AgregarDetalle(.Cells("Codigo").Value & "", .Cells("Descripcion").Value & "", .Cells("DescLarga").Value & "",
                     Val(.Cells("Cantidad").Value), .Cells("UniMed").Value & "", "",
                     Val(IIf(_dtoEmpresa.MontosBrutos = -1, .Cells("PreUnit").Value, .Cells("PreUnitNet").Value)),
@@ -247,10 +247,10 @@ Partial Public Class frmPOS
             If CDec(txtExento.Text) > 0 Then .Totales.MntExe = CDec(txtExento.Text).ToString("0")
             .Totales.MntTotal = CDec(txtAPagar.Text).ToString("0")
         End With
-        ReDim Doc.Documento.Detalle(mnuGDPOS.Rows.Count - 2)
-        For i As Integer = 0 To mnuGDPOS.Rows.Count - 2
+        ReDim Doc.Documento.Detalle(dgvDetalle.Rows.Count - 2)
+        For i As Integer = 0 To dgvDetalle.Rows.Count - 2
             Dim Det As New BOLETADefTypeDocumentoDetalle
-            With mnuGDPOS.Rows(i)
+            With dgvDetalle.Rows(i)
                 Det.NroLinDet = i + 1
                 Det.CdgItem = {New BOLETADefTypeDocumentoDetalleCdgItem}
                 Det.CdgItem(0).TpoCodigo = "INT1"

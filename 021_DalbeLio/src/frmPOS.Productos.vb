@@ -165,8 +165,8 @@ Partial Public Class frmPOS
                     ' Values are positional and must follow the grid's column order. For fuel
                     ' codes PorcImpuesto stays 0 and the variable factor fills the next column.
                     ' For other codes the variable column is 0.
-                    mnuGDPOS.Rows.Add(Codigo, Descripcion, Cantidad, Unidad, PrecioVenta, PrecioNeto, Descuento, Total, Exento, "", Impuesto, PorcImpuesto, AFCombustibleVar, 0, 0, 0, 0, 0, DescripcionLarga)
-                    TotalLinea(mnuGDPOS.RowCount - 2)
+                    dgvDetalle.Rows.Add(Codigo, Descripcion, Cantidad, Unidad, PrecioVenta, PrecioNeto, Descuento, Total, Exento, "", Impuesto, PorcImpuesto, AFCombustibleVar, 0, 0, 0, 0, 0, DescripcionLarga)
+                    TotalLinea(dgvDetalle.RowCount - 2)
 
                     ' The document type is recognised only by this phrase in the label text. Every
                     ' other type goes through Calcular_Totales.
@@ -183,7 +183,7 @@ Partial Public Class frmPOS
 
             End If
             str_retorno = ""
-            mnuGDPOS.Focus()
+            dgvDetalle.Focus()
 
 
         Catch ex As Exception
@@ -241,25 +241,25 @@ Partial Public Class frmPOS
 
             ' The loop stops one short of RowCount, so the grid's last row is never sent. That row
             ' is the new-row placeholder when the grid allows adding rows.
-            For i As Integer = 0 To mnuGDPOS.RowCount - 2
+            For i As Integer = 0 To dgvDetalle.RowCount - 2
                 Array.Resize(Detalle, i + 1)
                 Detalle(i) = New clsValviria.XMLCalculoDetalle
-                Detalle(i).Codigo = mnuGDPOS.Item("Codigo", i).Value
-                Detalle(i).Descripcion = mnuGDPOS.Item("Descripcion", i).Value
-                Detalle(i).Cantidad = Convert.ToDecimal(mnuGDPOS.Item("Cantidad", i).Value)
+                Detalle(i).Codigo = dgvDetalle.Item("Codigo", i).Value
+                Detalle(i).Descripcion = dgvDetalle.Item("Descripcion", i).Value
+                Detalle(i).Cantidad = Convert.ToDecimal(dgvDetalle.Item("Cantidad", i).Value)
                 If _dtoEmpresa.MontosBrutos = -1 Then
-                    Detalle(i).PrecioUnitario = Convert.ToDecimal(mnuGDPOS.Item("PreUnit", i).Value)
+                    Detalle(i).PrecioUnitario = Convert.ToDecimal(dgvDetalle.Item("PreUnit", i).Value)
                 Else
-                    Detalle(i).PrecioUnitario = Convert.ToDecimal(mnuGDPOS.Item("PreUnitNet", i).Value)
+                    Detalle(i).PrecioUnitario = Convert.ToDecimal(dgvDetalle.Item("PreUnitNet", i).Value)
                 End If
 
-                Detalle(i).Descto = Convert.ToDecimal(mnuGDPOS.Item("Descto", i).Value)
+                Detalle(i).Descto = Convert.ToDecimal(dgvDetalle.Item("Descto", i).Value)
                 ' The check-box cell value is compared as text, so only a value that reads "true"
                 ' marks the line exempt.
-                Detalle(i).IndicadorExento = IIf(mnuGDPOS.Item("Exento", i).Value = "true", 1, 0)
-                Detalle(i).CodigoImpuesto = mnuGDPOS.Item("CodigoImpto", i).Value
-                Detalle(i).PctImpuestoFijo = Convert.ToDecimal(mnuGDPOS.Item("PctImptoFijo", i).Value)
-                Detalle(i).PctImpuestoVar = Convert.ToDecimal(mnuGDPOS.Item("PctImptoVar", i).Value)
+                Detalle(i).IndicadorExento = IIf(dgvDetalle.Item("Exento", i).Value = "true", 1, 0)
+                Detalle(i).CodigoImpuesto = dgvDetalle.Item("CodigoImpto", i).Value
+                Detalle(i).PctImpuestoFijo = Convert.ToDecimal(dgvDetalle.Item("PctImptoFijo", i).Value)
+                Detalle(i).PctImpuestoVar = Convert.ToDecimal(dgvDetalle.Item("PctImptoVar", i).Value)
                 Detalle(i).MontoTotal = 0
 
             Next
@@ -290,14 +290,14 @@ Partial Public Class frmPOS
 
             ' Results are read back by position, so DatosCalc.Detalle(i) must belong to grid row
             ' i. This loop and the one that builds Detalle must keep the same bound and row order.
-            For i As Integer = 0 To mnuGDPOS.RowCount - 2
+            For i As Integer = 0 To dgvDetalle.RowCount - 2
 
-                mnuGDPOS.Item("MontoDescto", i).Value = DatosCalc.Detalle(i).MontoDescto
-                mnuGDPOS.Item("ValorImptoFijo", i).Value = DatosCalc.Detalle(i).MontoImpuestoFijo
-                mnuGDPOS.Item("TotalImptoFijo", i).Value = DatosCalc.Detalle(i).TotalImpuestoFijo
-                mnuGDPOS.Item("ValorImptoVar", i).Value = DatosCalc.Detalle(i).MontoImpuestoVar
-                mnuGDPOS.Item("TotalImptoVar", i).Value = DatosCalc.Detalle(i).TotalImpuestoVar
-                mnuGDPOS.Item("Total", i).Value = DatosCalc.Detalle(i).MontoTotal
+                dgvDetalle.Item("MontoDescto", i).Value = DatosCalc.Detalle(i).MontoDescto
+                dgvDetalle.Item("ValorImptoFijo", i).Value = DatosCalc.Detalle(i).MontoImpuestoFijo
+                dgvDetalle.Item("TotalImptoFijo", i).Value = DatosCalc.Detalle(i).TotalImpuestoFijo
+                dgvDetalle.Item("ValorImptoVar", i).Value = DatosCalc.Detalle(i).MontoImpuestoVar
+                dgvDetalle.Item("TotalImptoVar", i).Value = DatosCalc.Detalle(i).TotalImpuestoVar
+                dgvDetalle.Item("Total", i).Value = DatosCalc.Detalle(i).MontoTotal
 
             Next
 

@@ -18,12 +18,12 @@ Partial Public Class frmPOS
     '-----------------------------------------------------------------------------------------------------------
 
     'pinta el botón para eliminar un item
-    Private Sub dgvDetalle_CellPainting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellPaintingEventArgs) Handles mnuGDPOS.CellPainting
+    Private Sub dgvDetalle_CellPainting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellPaintingEventArgs) Handles dgvDetalle.CellPainting
         ' Column 9 is the delete button column. The cell is painted first and the icon is drawn on
         ' top of it. Handled stops the grid from painting the cell again over the icon.
         If e.ColumnIndex = 9 AndAlso e.RowIndex >= 0 Then
             e.Paint(e.CellBounds, DataGridViewPaintParts.All)
-            Dim dc As DataGridViewButtonCell = TryCast(Me.mnuGDPOS.Rows(e.RowIndex).Cells("cllDelete"), DataGridViewButtonCell)
+            Dim dc As DataGridViewButtonCell = TryCast(Me.dgvDetalle.Rows(e.RowIndex).Cells("cllDelete"), DataGridViewButtonCell)
             Using ic As New Icon(grl_DirectorioAplicacion & "\img\Anular_16x16.ico")
                 e.Graphics.DrawIcon(ic, e.CellBounds.Left + 1, e.CellBounds.Top + 2)
             End Using
@@ -32,7 +32,7 @@ Partial Public Class frmPOS
     End Sub
 
     'deja en modo lectura el datagridview
-    Private Sub dgvDetalle_CellValidating(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellValidatingEventArgs) Handles mnuGDPOS.CellValidating
+    Private Sub dgvDetalle_CellValidating(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellValidatingEventArgs) Handles dgvDetalle.CellValidating
 
         Try
             If edicion = False Then
@@ -77,32 +77,32 @@ Partial Public Class frmPOS
             txtTotal.Text = 0
             txtExento.Text = 0
 
-            For i = 0 To Me.mnuGDPOS.Rows.Count - 1
+            For i = 0 To Me.dgvDetalle.Rows.Count - 1
                 precioTotal = 0 'inicializamos acumuladores
                 intDescLin = 0
 
                 'calculamos total bruto por linea
-                precioTotal = mnuGDPOS.Rows(i).Cells("Cantidad").Value * mnuGDPOS.Rows(i).Cells("PreUnit").Value
+                precioTotal = dgvDetalle.Rows(i).Cells("Cantidad").Value * dgvDetalle.Rows(i).Cells("PreUnit").Value
                 ' Math.Round defaults to banker's rounding, so adding 0.0001 makes exact halves
                 ' round up. For example, 2.5 becomes 3 instead of 2, and 3.5 stays 4.
                 precioTotal = precioTotal + 0.0001
                 precioTotal = Math.Round(precioTotal, 0)
 
                 'se calcula descuento por cada detalle
-                intDescLin = precioTotal * (mnuGDPOS.Rows(i).Cells("Descto").Value / 100)
+                intDescLin = precioTotal * (dgvDetalle.Rows(i).Cells("Descto").Value / 100)
                 intDescLin = intDescLin + 0.0001
                 intDescLin = Math.Round(intDescLin, 0)
                 ' The Total column holds the line amount after its own discount. The exempt sum
                 ' and the gross total below both use this net value.
-                mnuGDPOS.Rows(i).Cells("Total").Value = precioTotal - intDescLin
+                dgvDetalle.Rows(i).Cells("Total").Value = precioTotal - intDescLin
 
                 'calculamos mto exento
-                If mnuGDPOS.Rows(i).Cells("Exento").Value = True Then
-                    txtExento.Text += mnuGDPOS.Rows(i).Cells("Total").Value
+                If dgvDetalle.Rows(i).Cells("Exento").Value = True Then
+                    txtExento.Text += dgvDetalle.Rows(i).Cells("Total").Value
 
                 End If
 
-                txtTotal.Text += mnuGDPOS.Rows(i).Cells("Total").Value
+                txtTotal.Text += dgvDetalle.Rows(i).Cells("Total").Value
             Next
 
             ' This is formatted only after the loop, because the loop adds each line onto the raw

@@ -85,9 +85,9 @@ Partial Public Class frmPOS
             End If
 
             'Cargar formatos a grilla de detalle
-            mnuGDPOS.Columns("Cantidad").DefaultCellStyle.Format = "N" & _dtoEmpresa.DecimalCantidadBOL
-            mnuGDPOS.Columns("PreUnitNet").DefaultCellStyle.Format = "N" & _dtoEmpresa.DecimalPrecioBOL
-            mnuGDPOS.Columns("PreUnit").DefaultCellStyle.Format = "N" & _dtoEmpresa.DecimalPrecioBOL
+            dgvDetalle.Columns("Cantidad").DefaultCellStyle.Format = "N" & _dtoEmpresa.DecimalCantidadBOL
+            dgvDetalle.Columns("PreUnitNet").DefaultCellStyle.Format = "N" & _dtoEmpresa.DecimalPrecioBOL
+            dgvDetalle.Columns("PreUnit").DefaultCellStyle.Format = "N" & _dtoEmpresa.DecimalPrecioBOL
 
             'verifica apertura de caja (Si no se ha aperturado caja no permite vender)
             _clsCaja.Nombre = _dtoEmpresa.IDEquipo

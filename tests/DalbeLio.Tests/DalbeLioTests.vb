@@ -53,11 +53,11 @@ Public Class DalbeLioTests
         clt_RUT = 66666666 : clt_DV = "6" : clt_RazonSocial = "CLIENTE GENERICO"
 
         Using f As New frmPOS
-            f.mnuGDPOS.Rows.Add("P1", "PRODUCTO UNO", 2, "UN", 1190, 1000, 10, 0, False, "", 0, 0, 0, 0, 0, 0, 0, 0, "")
-            f.mnuGDPOS.Rows.Add("P2", "PRODUCTO DOS", 1, "UN", 595, 500, 0, 0, False, "", 0, 0, 0, 0, 0, 0, 0, 0, "")
+            f.dgvDetalle.Rows.Add("P1", "PRODUCTO UNO", 2, "UN", 1190, 1000, 10, 0, False, "", 0, 0, 0, 0, 0, 0, 0, 0, "")
+            f.dgvDetalle.Rows.Add("P2", "PRODUCTO DOS", 1, "UN", 595, 500, 0, 0, False, "", 0, 0, 0, 0, 0, 0, 0, 0, "")
             f.TotalLinea(0)
             f.TotalLinea(1)
-            Assert.Equal(2142D, CDec(f.mnuGDPOS.Rows(0).Cells("Total").Value))
+            Assert.Equal(2142D, CDec(f.dgvDetalle.Rows(0).Cells("Total").Value))
             f.Calcular_Totales()
             Assert.Equal(2737D, CDec(f.txtAPagar.Text))
             Assert.Equal(2300D, CDec(f.txtNeto.Text))
@@ -88,7 +88,7 @@ Public Class DalbeLioTests
         Try
             Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
             Using f As New frmPOS
-                f.mnuGDPOS.Rows.Add("P1", "PRODUCTO UNO", 1, "UN", 1190, 1000, 0, 0, False, "", 0, 0, 0, 0, 0, 0, 0, 0, "")
+                f.dgvDetalle.Rows.Add("P1", "PRODUCTO UNO", 1, "UN", 1190, 1000, 0, 0, False, "", 0, 0, 0, 0, 0, 0, 0, 0, "")
                 f.TotalLinea(0)
                 f.Calcular_Totales()
                 f.Boleta(39)
@@ -136,7 +136,7 @@ Public Class DalbeLioTests
         Cargar_Variables()
         clt_RUT = 11111111 : clt_DV = "1" : clt_RazonSocial = "CLIENTE SPA" : clt_Direccion = direccion
         Using f As New frmPOS
-            f.mnuGDPOS.Rows.Add("P1", "PRODUCTO UNO", 2, "UN", 1190, 1000, 10, 0, False, "", 0, 0, 0, 0, 0, 0, 0, 0, "")
+            f.dgvDetalle.Rows.Add("P1", "PRODUCTO UNO", 2, "UN", 1190, 1000, 10, 0, False, "", 0, 0, 0, 0, 0, 0, 0, 0, "")
             f.TotalLinea(0)
             Dim ex = Assert.Throws(Of Reflection.TargetInvocationException)(Sub() GetType(frmPOS).GetMethod("Factura", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {33}))
             Return ex.InnerException.Message

@@ -29,8 +29,7 @@ Public Class BCargoAbono
 
     Private Sub Seleccionar()
         If grdBuscar.CurrentRow IsNot Nothing Then
-            Dim fila As DataGridViewRow = grdBuscar.CurrentRow
-            str_retorno = fila.Cells("CABO_CODIGO").Value
+            str_retorno = grdBuscar.CurrentRow.Cells("CABO_CODIGO").Value
             Me.Close()
         End If
     End Sub

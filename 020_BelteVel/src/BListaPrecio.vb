@@ -29,8 +29,7 @@ Public Class BListaPrecio
 
     Private Sub Seleccionar()
         If grdBuscar.CurrentRow IsNot Nothing Then
-            Dim fila As DataGridViewRow = grdBuscar.CurrentRow
-            str_retorno = fila.Cells("LPCA_ID_LISTA").Value
+            str_retorno = grdBuscar.CurrentRow.Cells("LPCA_ID_LISTA").Value
             Me.Close()
         End If
     End Sub

@@ -28,8 +28,7 @@ Public Class BProductoWeb
 
     Private Sub Seleccionar()
         If grdBuscar.CurrentRow IsNot Nothing Then
-            Dim fila As DataGridViewRow = grdBuscar.CurrentRow
-            str_retorno = fila.Cells("PROD_ID_CODIGO").Value
+            str_retorno = grdBuscar.CurrentRow.Cells("PROD_ID_CODIGO").Value
             Me.Close()
         End If
     End Sub

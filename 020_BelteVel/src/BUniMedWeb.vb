@@ -29,8 +29,7 @@ Public Class BUniMedWeb
 
     Private Sub Seleccionar()
         If grdBuscar.CurrentRow IsNot Nothing Then
-            Dim fila As DataGridViewRow = grdBuscar.CurrentRow
-            str_retorno = fila.Cells("UNIM_ID_UNIDAD_MEDIDA").Value
+            str_retorno = grdBuscar.CurrentRow.Cells("UNIM_ID_UNIDAD_MEDIDA").Value
             Me.Close()
         End If
     End Sub

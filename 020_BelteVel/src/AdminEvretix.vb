@@ -118,10 +118,9 @@ Public Class AdminEvretix
     End Sub
 
     ''' <summary>
-    ''' This is wired to mnuVerCreditos ("Ver Créditos") and opens the credits query, not a cheque
-    ''' query.
+    ''' Opens the credits query ("Ver Créditos").
     ''' </summary>
-    Private Sub ConsultaChequesEnCarteraToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles mnuVerCreditos.Click
+    Private Sub mnuVerCreditos_Click(sender As Object, e As EventArgs) Handles mnuVerCreditos.Click
         Dim frm As New frmVerCreditos
         frm.StartPosition = FormStartPosition.CenterScreen
         frm.ShowDialog()

@@ -12,7 +12,7 @@ Public Class BClientesEvretix
     Dim _rut As New clsValviria.RUT
     Dim _dv As New DataView
 
-    Private Sub BClientes_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub BClientesEvretix_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         _clsCliente.strConexion = _dtoEmpresa.Conexionbd
         _clsCliente.BuscarMasivo()
         If _clsCliente.Existe Then

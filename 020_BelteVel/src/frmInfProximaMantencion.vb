@@ -10,7 +10,7 @@ Imports syroBex
 Public Class frmInfProximaMantencion
     Private _clsFicha As New FichaVehiculo
 
-    Private Sub frmInfFicha_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub frmInfProximaMantencion_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
             Eliminar.Visible = False
 

@@ -16,7 +16,7 @@ Public Class frmInfTrabajosTaller
     ''' starts it checked. limpiar_campos then resets both pickers to today. The 1900–2050 range set
     ''' afterwards is what leaves the first search without a date filter.
     ''' </summary>
-    Private Sub frmInfFicha_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmInfTrabajosTaller_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
         Try
             Me.Eliminar.Visible = False
             _clsFicha.strConexion = _dtoEmpresa.Conexionbd

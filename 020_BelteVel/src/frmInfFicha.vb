@@ -143,8 +143,8 @@ Public Class frmInfFicha
             Cargar_Informes(rptMovtos)
 
 
-            rptMovtos.SetParameterValue("@FechI", Format(Convert.ToDateTime(dtpDesde.Value), "dd/MM/yyyy") & "")
-            rptMovtos.SetParameterValue("@FechT", Format(Convert.ToDateTime(dtpHasta.Value), "dd/MM/yyyy") & "")
+            rptMovtos.SetParameterValue("@FechI", Format(dtpDesde.Value, "dd/MM/yyyy") & "")
+            rptMovtos.SetParameterValue("@FechT", Format(dtpHasta.Value, "dd/MM/yyyy") & "")
             rptMovtos.SetParameterValue("@Patente", txtPatente.Text & "")
 
             Dim visor As New VisorReporte

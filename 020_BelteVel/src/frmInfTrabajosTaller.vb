@@ -184,8 +184,8 @@ Public Class frmInfTrabajosTaller
 
             Call Cargar_Informes(InfRep)
 
-            InfRep.SetParameterValue("@FechI", Format(Convert.ToDateTime(Me.dtpDesde.Value), "dd/MM/yyyy") & ws)
-            InfRep.SetParameterValue("@FechT", Format(Convert.ToDateTime(Me.dtpHasta.Value), "dd/MM/yyyy") & ws)
+            InfRep.SetParameterValue("@FechI", Format(Me.dtpDesde.Value, "dd/MM/yyyy") & ws)
+            InfRep.SetParameterValue("@FechT", Format(Me.dtpHasta.Value, "dd/MM/yyyy") & ws)
             InfRep.SetParameterValue("@Rut", Me.txtRut.Text.Replace(".", "") & ws)
 
             Dim frm As New VisorReporte

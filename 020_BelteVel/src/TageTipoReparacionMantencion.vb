@@ -236,14 +236,10 @@ Public Class TageTipoReparacionMantencion
         Try
             Dim frmRpt As infReparacionMantencion
             Dim frmVisor As VisorReporte
-            Dim frmTempRpt As CrystalDecisions.CrystalReports.Engine.ReportDocument
 
             frmRpt = New infReparacionMantencion()
-            frmTempRpt = frmRpt
 
-            Cargar_Informes(frmTempRpt)
-
-            frmRpt = frmTempRpt
+            Cargar_Informes(frmRpt)
 
             frmVisor = New VisorReporte
             frmVisor.crvReportes.ReportSource = frmRpt

@@ -108,7 +108,6 @@ Public Class frmInfProximaMantencion
     Private Sub cmdImprimir_Click(sender As Object, e As EventArgs) Handles cmdImprimir.Click
         Try
             Using repForm As New InfProximaMantencion
-            Dim cad = ""
             Cargar_Informes(repForm)
             repForm.SetParameterValue("@Patente", txtPatente.Text & "")
 

@@ -509,7 +509,7 @@ Public Class Botones
     ''' </summary>
     Private Sub Etiqueta_MouseDown(sender As Object, e As MouseEventArgs)
         If sender.Cursor = Cursors.SizeNWSE Then
-            If e.X >= sender.Width - 10 AndAlso e.Y >= sender.Height - 10 Then
+            If e.X >= sender.Width - l_resizeArea AndAlso e.Y >= sender.Height - l_resizeArea Then
                 l_isResizing = True
                 _cursorStartPoint = e.Location
             End If
@@ -532,7 +532,7 @@ Public Class Botones
 
             sender.Location = New Point(newX, newY)
         Else
-            If e.X >= sender.Width - 10 AndAlso e.Y >= sender.Height - 10 Then
+            If e.X >= sender.Width - l_resizeArea AndAlso e.Y >= sender.Height - l_resizeArea Then
                 sender.Cursor = Cursors.SizeNWSE
             Else
                 sender.Cursor = Cursors.Hand

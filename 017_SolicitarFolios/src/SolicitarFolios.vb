@@ -248,12 +248,12 @@ Public Class SolicitarFolios
     End Sub
     Public Sub GuardarLog(ByVal Fecha As Date, ByVal Mensaje As String)
         Try
-            Dim ReSulT As String = Format(Now, "dd/MM/yyyy HH:mm:ss") & vbTab & Mensaje
+            Dim Txt As String = Format(Now, "dd/MM/yyyy HH:mm:ss") & vbTab & Mensaje
             Dim dir As String = DirLogs & Format(Fecha, "yyyyMMdd")
             VerificarDirectorios(dir)
-            Dim ARch As String = dir & "\" & Metodo & ".LOG"
-            Dim Registrar As New IO.StreamWriter(ARch, True)
-            Registrar.WriteLine(ReSulT)
+            Dim Archivo As String = dir & "\" & Metodo & ".LOG"
+            Dim Registrar As New IO.StreamWriter(Archivo, True)
+            Registrar.WriteLine(Txt)
             Registrar.Close()
         Catch ex As Exception
 

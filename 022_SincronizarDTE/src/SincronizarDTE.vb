@@ -156,7 +156,7 @@ Public Class SincronizarDTE
     Dim FlagActiv As Boolean
     Private ReadOnly LockActiv As New Object
     Private Sub Tim_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles Tim.Elapsed
-        Dim die As String
+        Dim Msj As String
         EventLog1.WriteEntry("ACTIVADO", EventLogEntryType.Information)
 
         ' The timer raises Elapsed on a thread-pool thread. A run that lasts longer than the
@@ -171,12 +171,12 @@ Public Class SincronizarDTE
 
         FechProc = Now
         Servicio = "Sincronizar_DTE"
-        die = ""
+        Msj = ""
         Try
             FlagActiv = True
             Dim bc As Boolean = False
 
-            die = "Iniciando Proceso Sincronizar_DTE (" & Format(Now, "dd/MM/yyyy HH:mm:ss:ffff") & ")"
+            Msj = "Iniciando Proceso Sincronizar_DTE (" & Format(Now, "dd/MM/yyyy HH:mm:ss:ffff") & ")"
             GuardarLog(FechProc, Servicio, "Iniciando Proceso Sincronizar_DTE (" & Format(Now, "dd/MM/yyyy HH:mm:ss:ffff") & ")")
 
             Try
@@ -202,12 +202,12 @@ Public Class SincronizarDTE
             End Try
 
             GuardarLog(FechProc, Servicio, "Finalizado (" & Format(Now, "dd/MM/yyyy HH:mm:ss:ffff") & ")")
-            die += vbCrLf & "Finalizado (" & Format(Now, "dd/MM/yyyy HH:mm:ss:ffff") & ")"
-            EventLog1.WriteEntry(die, EventLogEntryType.Information)
+            Msj += vbCrLf & "Finalizado (" & Format(Now, "dd/MM/yyyy HH:mm:ss:ffff") & ")"
+            EventLog1.WriteEntry(Msj, EventLogEntryType.Information)
         Catch ex As Exception
             GuardarLog(FechProc, Servicio, "Finalizado con ERROR (" & Format(Now, "dd/MM/yyyy HH:mm:ss:ffff") & ")" & vbCrLf & ex.Message)
-            die += vbCrLf & "Finalizado con ERROR (" & Format(Now, "dd/MM/yyyy HH:mm:ss:ffff") & ")" & vbCrLf & ex.Message
-            EventLog1.WriteEntry(die, EventLogEntryType.Error)
+            Msj += vbCrLf & "Finalizado con ERROR (" & Format(Now, "dd/MM/yyyy HH:mm:ss:ffff") & ")" & vbCrLf & ex.Message
+            EventLog1.WriteEntry(Msj, EventLogEntryType.Error)
         End Try
 
         SyncLock LockActiv

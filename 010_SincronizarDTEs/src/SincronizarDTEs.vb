@@ -303,7 +303,7 @@ Public Class SincronizarDTEs
 
                         ' Success in this branch means Estatus = 0. Only then is the row marked
                         ' synchronized; failures stay unmarked for a later run.
-                        If _ServSincr.Estatus = 0 Then
+                        If _ServSincr.Estatus = wsSincronizar.General16Enum.Aceptado Then
                             GuardarLog(FechProc, "Status -- > " & _ServSincr.MsgEstatus)
                             _clseVerDocto.TipoDocto = fila("DTET_Tipo_Documento")
                             _clseVerDocto.NroDocto = fila("DTEE_Folio")

@@ -190,7 +190,7 @@ Public Class SincronizarDTE
 
                     ' A non-zero status keeps the row so it is sent again on the next run.
                     ' Only accepted rows are deleted.
-                    If _Envio.Estatus <> 0 Then
+                    If _Envio.Estatus <> wsSincronizacion.General16Enum.Aceptado Then
                         GuardarLog(FechProc, Servicio, "Existen problemas al sincronizar, favor llamar a soporte." & vbCrLf & vbCrLf & _Envio.MsgEstatus)
                     Else
                         clsSincronizar.EliminarDTESinc(DtDatos("SINC_ID").ToString)

@@ -1,7 +1,7 @@
 Imports CrystalDecisions.CrystalReports.Engine
 
 ''' <summary>
-''' The globals 020 reads beside 021's modGeneral: the signed-in user, the common report set-up and
+''' The globals BelteVel reads beside DalbeLio's modGeneral: the signed-in user, the common report set-up and
 ''' the search boxes' filter text.
 ''' </summary>
 Module modInformes

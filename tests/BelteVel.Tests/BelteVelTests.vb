@@ -1,7 +1,7 @@
 Imports BelteVel
 
 ''' <summary>
-''' The jobs of 020 that run without a screen: the start (Empresa.xml), a master's
+''' The jobs of BelteVel that run without a screen: the start (Empresa.xml), a master's
 ''' save check, and a report's set-up before VisorReporte shows it.
 ''' </summary>
 Public Class BelteVelTests

@@ -5,7 +5,7 @@ Public Class SincronizarDTEsTests
 
     ''' <summary>
     ''' The job behind the licence checks (Validar_Key and the SNE tie stay in force and refuse), XML
-    ''' mode, on files named and written as 001 writes them (DTE_type_folio.XML, ISO-8859-1): a factura
+    ''' mode, on files named and written as CargaTXTClienteXML writes them (DTE_type_folio.XML, ISO-8859-1): a factura
     ''' and a boleta go to the central service with SincronizaPOS and then to the synchronised folder,
     ''' a file that does not parse to the failed folder, and a folder older than DiasHistorico is deleted.
     ''' </summary>

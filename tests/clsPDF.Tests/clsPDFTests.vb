@@ -77,7 +77,7 @@ Public Class clsPDFTests
     <Fact>
     Public Sub BolPDF_ReturnsThePdfWithoutTrailingBytes()
         Dim pdf As Byte() = Nothing
-        ' The boleta's PDF (BolPDF_Termica) as 021 writes it to its .pdf file: the document ends at %%EOF.
+        ' The boleta's PDF (BolPDF_Termica) as DalbeLio writes it to its .pdf file: the document ends at %%EOF.
         Call New clsPDF.BolPDF().GeneraPDF(Boleta(), pdf, "", False, 0, 1)
         Assert.EndsWith("%%EOF", Encoding.ASCII.GetString(pdf).TrimEnd())
     End Sub

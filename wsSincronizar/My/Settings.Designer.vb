@@ -4,7 +4,7 @@ Option Explicit On
 Namespace My
 
     ''' <summary>
-    ''' The setting the proxy's constructor reads (its copy is 020's). Callers set Url from their own
+    ''' The setting the proxy's constructor reads (its copy is BelteVel's). Callers set Url from their own
     ''' settings after construction; an exe's App.config may set it under applicationSettings/My.MySettings.
     ''' </summary>
     Partial Friend NotInheritable Class MySettings

@@ -272,9 +272,9 @@ Public Class MantIndicador
                 If appConn.Conexion_Exitosa = True Then
 
                     Cmd.CommandType = CommandType.StoredProcedure
-                    Cmd.CommandText = "admi_Elimina_Perfil"
+                    Cmd.CommandText = "admi_Elimina_Indicador"
 
-                    Cmd.Parameters.Add("@CODIGO", OleDbType.Integer, 4).Value = _Fecha
+                    Cmd.Parameters.Add("@fecha", OleDbType.VarChar, 10).Value = _Fecha
                     Cmd.Parameters.Add("@STR_ERROR", OleDbType.VarChar, 255).Direction = ParameterDirection.Output
 
                     Cmd.ExecuteNonQuery()

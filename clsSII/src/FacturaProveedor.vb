@@ -636,8 +636,8 @@ Public Class FacturaProveedor
                 Armar_XML_GrabacionFacturador()
 
                 Dim cmd As String = ""
-                ' Only types 30, 32, 33 and 34 build the save command.
-                resultado = (_TipoDocto = 33 Or _TipoDocto = 30 Or _TipoDocto = 34 Or _TipoDocto = 32)
+                ' Every type Validar_Datos accepts builds the save command.
+                resultado = (_TipoDocto = 33 Or _TipoDocto = 30 Or _TipoDocto = 34 Or _TipoDocto = 32 Or _TipoDocto = 45 Or _TipoDocto = 46 Or _TipoDocto = 50 Or _TipoDocto = 52 Or _TipoDocto = 55 Or _TipoDocto = 56 Or _TipoDocto = 60 Or _TipoDocto = 61)
                 If resultado = True Then
                     ' The whole XML goes as one T-SQL string literal, so its single quotes are
                     ' doubled.

@@ -672,9 +672,9 @@ Public Class FacturaProveedorCorreos
             Armar_XML_GrabacionFacturador()
 
             sbsql = ""
-            ' Only document types 33, 30, 34 and 32 get a command. For any other type sbsql stays
-            ' empty.
-            If _TipoDocto = 33 Or _TipoDocto = 30 Or _TipoDocto = 34 Or _TipoDocto = 32 Then
+            ' Document types 30, 32, 33, 34, 45, 46, 50, 52, 55, 56, 60 and 61 get a command. For any
+            ' other type sbsql stays empty.
+            If _TipoDocto = 33 Or _TipoDocto = 30 Or _TipoDocto = 34 Or _TipoDocto = 32 Or _TipoDocto = 45 Or _TipoDocto = 46 Or _TipoDocto = 50 Or _TipoDocto = 52 Or _TipoDocto = 55 Or _TipoDocto = 56 Or _TipoDocto = 60 Or _TipoDocto = 61 Then
                 ' The XML is passed inside a single-quoted SQL literal, so each single quote in it
                 ' is doubled to keep the literal intact.
                 sbsql = "Fact_Actualiza_Facturador_Proveedor_Correo '" & Replace(_docxml.InnerXml, "'", "''") & "'"

@@ -176,7 +176,7 @@ Public Class Config
             _CnfgServ.Estados.DTE.Aceptado_Reparos_SII = CInt(32)
             _CnfgServ.Estados.DTE.Rechazado_SII = CInt(64)
             _CnfgServ.Estados.DTE.Enviado_Cliente = CInt(128)
-            _CnfgServ.Estados.DTE.Aceptado_Reparos_SII = CInt(256)
+            _CnfgServ.Estados.DTE.Aceptado_Cliente = CInt(256)
             _CnfgServ.Estados.Libro = New ConfigServicesEstadosLibro
             ' Generado is 0 and holds no bit, so a bitwise test never detects it; test it by
             ' equality.

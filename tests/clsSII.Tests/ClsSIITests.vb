@@ -117,6 +117,13 @@ Public Class ClsSIITests
     End Sub
 
     <Fact>
+    Public Sub Config_sin_archivo_da_a_cada_estado_DTE_su_bit()
+        Dim dte = New clsSII.Config().ConfigServices.Estados.DTE
+        Assert.Equal("32", dte.Aceptado_Reparos_SII)
+        Assert.Equal(CUShort(256), dte.Aceptado_Cliente)
+    End Sub
+
+    <Fact>
     Public Sub LibrosCVTXT_rechaza_un_libro_cuya_caratula_no_tiene_sus_campos()
         Dim libro As New clsSII.LibrosCVTXT With {.ClaveCertificado = Material.ClaveEncriptada(), .Certificado = M.Pfx}
         Dim ex = Assert.Throws(Of Exception)(Sub() libro.ProcesarLibros("CAR|" & Material.RutEmisor & "||2026-11||VENTA|MENSUAL|TOTAL" & vbLf, "TXT"))

@@ -681,9 +681,8 @@ Public Class FacturaProveedor
                 Armar_XML_GrabacionFacturador()
 
                 sSql = ""
-                ' Only types 33, 30, 34 and 32 build a command text. For other types sSql
-                ' stays empty, and the failure of Fill ends up in the catch below.
-                If _TipoDocto = 33 Or _TipoDocto = 30 Or _TipoDocto = 34 Or _TipoDocto = 32 Then
+                ' Every type Validar_Datos accepts builds the command text.
+                If _TipoDocto = 33 Or _TipoDocto = 30 Or _TipoDocto = 34 Or _TipoDocto = 32 Or _TipoDocto = 45 Or _TipoDocto = 46 Or _TipoDocto = 50 Or _TipoDocto = 52 Or _TipoDocto = 55 Or _TipoDocto = 56 Or _TipoDocto = 60 Or _TipoDocto = 61 Then
                     ' The whole XML is passed as a single SQL string literal. Single quotes
                     ' inside it are doubled so they do not end that literal.
                     sSql = "Fact_Actualiza_Facturador_Proveedor '" & Replace(_docxml.InnerXml, "'", "''") & "'"

@@ -122,10 +122,10 @@ Partial Public Class frmPOS
                                             Throw New Exception("Se no se encontraron los valores de UTM  para el periodo en curso.")
                                         End If
                                     Catch ex As Exception
-                                        ' The Catch removes the current row and replaces any inner
-                                        ' message with one combined message. The two specific
-                                        ' messages above are never shown.
-                                        dgvDetalle.Rows.Remove(dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y))
+                                        ' The Catch removes the current row, unless it is the last
+                                        ' one, and replaces any inner message with one combined
+                                        ' message. The two specific messages above are never shown.
+                                        If dgvDetalle.CurrentCellAddress.Y < dgvDetalle.Rows.Count - 1 Then dgvDetalle.Rows.Remove(dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y))
                                         Throw New Exception("Se no se encontraron los valores de UTM o Factor de Combustible para el periodo en curso.")
                                     End Try
 
@@ -145,7 +145,7 @@ Partial Public Class frmPOS
                                             Throw New Exception("Se no se encontraron los valores de UTM  para el periodo en curso.")
                                         End If
                                     Catch ex As Exception
-                                        dgvDetalle.Rows.Remove(dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y))
+                                        If dgvDetalle.CurrentCellAddress.Y < dgvDetalle.Rows.Count - 1 Then dgvDetalle.Rows.Remove(dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y))
                                         Throw New Exception("Se no se encontraron los valores de UTM o Factor de Combustible para el periodo en curso.")
                                     End Try
 
@@ -163,7 +163,7 @@ Partial Public Class frmPOS
                                             Throw New Exception("Se no se encontraron los valores de UTM  para el periodo en curso.")
                                         End If
                                     Catch ex As Exception
-                                        dgvDetalle.Rows.Remove(dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y))
+                                        If dgvDetalle.CurrentCellAddress.Y < dgvDetalle.Rows.Count - 1 Then dgvDetalle.Rows.Remove(dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y))
                                         Throw New Exception("Se no se encontraron los valores de UTM o Factor de Combustible para el periodo en curso.")
                                     End Try
 
@@ -181,7 +181,7 @@ Partial Public Class frmPOS
                                             Throw New Exception("Se no se encontraron los valores de UTM  para el periodo en curso.")
                                         End If
                                     Catch ex As Exception
-                                        dgvDetalle.Rows.Remove(dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y))
+                                        If dgvDetalle.CurrentCellAddress.Y < dgvDetalle.Rows.Count - 1 Then dgvDetalle.Rows.Remove(dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y))
                                         Throw New Exception("Se no se encontraron los valores de UTM o Factor de Combustible para el periodo en curso.")
                                     End Try
 
@@ -199,7 +199,7 @@ Partial Public Class frmPOS
                                             Throw New Exception("Se no se encontraron los valores de UTM  para el periodo en curso.")
                                         End If
                                     Catch ex As Exception
-                                        dgvDetalle.Rows.Remove(dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y))
+                                        If dgvDetalle.CurrentCellAddress.Y < dgvDetalle.Rows.Count - 1 Then dgvDetalle.Rows.Remove(dgvDetalle.Rows(dgvDetalle.CurrentCellAddress.Y))
                                         Throw New Exception("Se no se encontraron los valores de UTM o Factor de Combustible para el periodo en curso.")
                                     End Try
 
@@ -287,7 +287,7 @@ Partial Public Class frmPOS
                 If e.ColumnIndex = 2 Or e.ColumnIndex = 4 Or e.ColumnIndex = 5 Or e.ColumnIndex = 6 Then
                     ' A non-numeric entry is reset to 0 before the error is raised. The reset
                     ' value is then totalled in the Catch.
-                    If Not IsNumeric(dgvDetalle.Rows(e.RowIndex).Cells(e.ColumnIndex).Value.Replace(".", _SepDecimal).Replace(",", _SepDecimal)) Then
+                    If Not IsNumeric(Convert.ToString(dgvDetalle.Rows(e.RowIndex).Cells(e.ColumnIndex).Value).Replace(".", _SepDecimal).Replace(",", _SepDecimal)) Then
                         dgvDetalle.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = 0
                         Throw New Exception("Debe ingresar un dato numerico")
                     End If
@@ -314,8 +314,8 @@ Partial Public Class frmPOS
             End If
             MsgBox(ex.Message)
             ' Focus returns to the first cell of the last row so the cashier can type the next
-            ' code.
-            dgvDetalle.CurrentCell = dgvDetalle.Rows(dgvDetalle.Rows.Count - 1).Cells(0)
+            ' code, once the grid has finished the cell change that raised this event.
+            Me.BeginInvoke(New Action(Sub() dgvDetalle.CurrentCell = dgvDetalle.Rows(dgvDetalle.Rows.Count - 1).Cells(0)))
         End Try
     End Sub
 

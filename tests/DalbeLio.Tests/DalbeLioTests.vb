@@ -143,6 +143,50 @@ Public Class DalbeLioTests
         End Using
     End Function
 
+    ''' <summary>Runs accion, closing each modal window it opens (a message box, a dialog); gives the message boxes' texts.</summary>
+    Private Shared Function Mensajes(ByVal accion As Action) As List(Of String)
+        Dim textos As New List(Of String)
+        Dim reloj As New Windows.Forms.Timer With {.Interval = 100}
+        AddHandler reloj.Tick, Sub()
+                                   For Each v As Windows.Forms.Form In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).Where(Function(x) x.Modal).ToList()
+                                       Dim texto = v.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                                       If texto IsNot Nothing Then textos.Add(CStr(texto.GetValue(v)))
+                                       v.Close()
+                                   Next
+                               End Sub
+        reloj.Start()
+        Try
+            accion()
+        Finally
+            reloj.Dispose()
+        End Try
+        Return textos
+    End Function
+
+    ''' <summary>A line's quantity edited as a number, or cleared, is checked; after a refused entry the cashier is taken back to the entry row.</summary>
+    <FactConPantalla>
+    Public Sub dgvDetalle_CantidadEditadaSeValidaYVuelveALaFilaDeIngreso()
+        grl_DirectorioAplicacion = New Material().Carpeta
+        Cargar_Variables()
+        Using f As New frmPOS
+            Dim h = f.Handle
+            f.dgvDetalle.Rows.Add("P1", "PRODUCTO UNO", 2, "UN", 1190, 1000, 10, 0, False, "", 0, 0, 0, 0, 0, 0, 0, 0, "")
+            Dim finEdicion As Action = Sub() GetType(frmPOS).GetMethod("dgvDetalle_CellEndEdit", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {f.dgvDetalle, New Windows.Forms.DataGridViewCellEventArgs(2, 0)})
+            Assert.Empty(Mensajes(finEdicion))
+            Assert.Equal(2D, f.dgvDetalle.Rows(0).Cells(2).Value)
+            f.dgvDetalle.Rows(0).Cells(2).Value = Nothing
+            Assert.Equal({"Debe ingresar un dato numerico"}, Mensajes(finEdicion))
+            Assert.Equal(0, f.dgvDetalle.Rows(0).Cells(2).Value)
+
+            f.dgvDetalle.CurrentCell = f.dgvDetalle.Rows(0).Cells(2)
+            f.dgvDetalle.BeginEdit(True)
+            f.dgvDetalle.EditingControl.Text = "dos"
+            Assert.Equal({"Debe ingresar un dato numerico"}, Mensajes(Sub() f.dgvDetalle.CurrentCell = f.dgvDetalle.Rows(0).Cells(4)))
+            Windows.Forms.Application.DoEvents()
+            Assert.Equal(New Drawing.Point(0, f.dgvDetalle.Rows.Count - 1), f.dgvDetalle.CurrentCellAddress)
+        End Using
+    End Sub
+
     <FactConPantalla>
     Public Sub IDPAGOCAJA_NumeraLosPagosDesdeIDPagos()
         Dim m As New Material

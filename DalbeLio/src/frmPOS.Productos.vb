@@ -163,9 +163,10 @@ Partial Public Class frmPOS
                     Dim Total As Decimal = PrecioVenta * Cantidad
 
                     ' Values are positional and must follow the grid's column order. For fuel
-                    ' codes PorcImpuesto stays 0 and the variable factor fills the next column.
-                    ' For other codes the variable column is 0.
-                    dgvDetalle.Rows.Add(Codigo, Descripcion, Cantidad, Unidad, PrecioVenta, PrecioNeto, Descuento, Total, Exento, "", Impuesto, PorcImpuesto, AFCombustibleVar, 0, 0, 0, 0, 0, DescripcionLarga)
+                    ' codes PorcImpuesto stays 0, the base factor fills the fixed-tax column and
+                    ' the variable factor the next one. For other codes AFCombustible stays 0 and
+                    ' the variable column is 0.
+                    dgvDetalle.Rows.Add(Codigo, Descripcion, Cantidad, Unidad, PrecioVenta, PrecioNeto, Descuento, Total, Exento, "", Impuesto, PorcImpuesto + AFCombustible, AFCombustibleVar, 0, 0, 0, 0, 0, DescripcionLarga)
                     TotalLinea(dgvDetalle.RowCount - 2)
 
                     ' The document type is recognised only by this phrase in the label text. Every

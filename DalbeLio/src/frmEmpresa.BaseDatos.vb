@@ -34,8 +34,9 @@ Partial Public Class frmEmpresa
 
     Private Sub btnDocEntrada_Click(sender As Object, e As EventArgs) Handles btnDocEntrada.Click
         Try
-            ' A cancelled picker returns "", so the box then holds just "\".
-            Me.txtDirectorioDatos.Text = Me.SeleccionarCarpeta("Directorio archivos de esquemas") + "\"
+            ' A cancelled picker returns "", which leaves the box as it was.
+            Dim carpeta As String = Me.SeleccionarCarpeta("Directorio archivos de esquemas")
+            If carpeta <> "" Then Me.txtDirectorioDatos.Text = carpeta + "\"
 
         Catch ex As Exception
             MsgBox(ex.Message)

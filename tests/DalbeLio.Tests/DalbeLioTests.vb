@@ -117,6 +117,20 @@ Public Class DalbeLioTests
         End Try
     End Sub
 
+    ''' <summary>Cancelling the folder picker leaves the data folder as it was.</summary>
+    <FactConPantalla>
+    Public Sub frmEmpresa_CarpetaDeDatosQuedaSiSeCancelaLaSeleccion()
+        grl_DirectorioAplicacion = New Material().Carpeta
+        Cargar_Variables()
+        _dtoEmpresa.DirectorioDatos = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data")
+        Using f As New frmEmpresa
+            f.Show()
+            f.txtDirectorioDatos.Text = "C:\Datos\"
+            Mensajes(Sub() GetType(frmEmpresa).GetMethod("btnDocEntrada_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {Nothing, EventArgs.Empty}))
+            Assert.Equal("C:\Datos\", f.txtDirectorioDatos.Text)
+        End Using
+    End Sub
+
     ''' <summary>A factura (33) passes clsFactura.DTE's checks and reaches its save, which fails into its own database message here.</summary>
     <FactConPantalla>
     Public Sub Factura33_LlegaALaBaseDeDatos()

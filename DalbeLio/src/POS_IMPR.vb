@@ -182,6 +182,11 @@ Public Class POS_IMPR
 
             Dim PicBox As PictureBox
             PicBox = New PictureBox
+            ' The TED goes to the printer as a PDF417 symbol (GS ( k): function 080 stores the
+            ' text, its length field being Cant_Letras (the text and the command's three bytes),
+            ' and function 081 prints it.
+            LKPrint.PrintNormal(Chr(29) & "(k" & Chr(Cant_Letras Mod 256) & Chr(Cant_Letras \ 256) & Chr(48) & Chr(80) & Chr(48) & _XML)
+            LKPrint.PrintNormal(Chr(29) & "(k" & Chr(3) & Chr(0) & Chr(48) & Chr(81) & Chr(48))
             ' ---------------------------------------------------------------------------
             ' * Cut order slip.
             ' * Note: Most user print operations are limited to the current order slip.

@@ -44,7 +44,7 @@ Public Class SolicitarFolios
                 Dim rut As New clsValviria.RUT                                                     'Pasa rut para buscar digito verificador
                 rut.Rut_Con_Formato = _dtoEmpresa.RUT
                 ' Val turns non-numeric service text into 0 instead of throwing.
-                _clsCAF.Grabar(CInt(rut.RUT), CInt(Val(wsObjeto.TipoDocto)), CInt(Val(wsObjeto.FolioInicio)), CInt(Val(wsObjeto.FolioTermino)), wsObjeto.CAFXML, wsObjeto.PrivateKey, "", "")
+                _clsCAF.Grabar(CInt(rut.RUT), CInt(Val(wsObjeto.TipoDocto)), CInt(Val(wsObjeto.FolioInicio)), CInt(Val(wsObjeto.FolioTermino)), wsObjeto.CAFXML, wsObjeto.PrivateKey, wsObjeto.CAF_Fecha_Autorizacion, wsObjeto.CAF_Fecha_Vencimiento)
                 ' Muestra datos de las caf del sistema
                 Mostrar_Datos()
                 Dim linea As String = "Se solicito folio en forma exitosa" & Chr(13) & Chr(10) & "Folio Inicio: " & wsObjeto.FolioInicio & Chr(13) & Chr(10) & "Folio Termino: " & wsObjeto.FolioTermino

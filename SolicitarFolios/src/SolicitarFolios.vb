@@ -216,7 +216,7 @@ Public Class SolicitarFolios
                         Proceso = ws.SolicitarFolios(Me.Config.ConfigServices.General.RUTEmpresa, Folio.TipoDocto, Folio.CantidadFolios)
                         If Proceso.Estatus = 0 Then
                             _RUT.Rut_Con_Formato = Me.Config.ConfigServices.General.RUTEmpresa
-                            _clsCaf.Grabar(_RUT.RUT, Proceso.TipoDocto, Proceso.FolioInicio, Proceso.FolioTermino, Proceso.CAFXML, Proceso.PrivateKey, "", "")
+                            _clsCaf.Grabar(_RUT.RUT, Proceso.TipoDocto, Proceso.FolioInicio, Proceso.FolioTermino, Proceso.CAFXML, Proceso.PrivateKey, Proceso.CAF_Fecha_Autorizacion, Proceso.CAF_Fecha_Vencimiento)
                             GuardarLog(FechProc, "Se solicito folio en forma exitosa" & vbCrLf & New String(vbTab, 10) & "Folio Inicio: " & Proceso.FolioInicio & vbCrLf & New String(vbTab, 10) & "Folio Termino: " & Proceso.FolioTermino & vbCrLf)
                         Else
                             GuardarLog(FechProc, "Problema al solicitar Folio. " & vbCrLf & vbTab & vbTab & "Tipo Documento: " & Folio.TipoDocto & vbCrLf & Proceso.Estatus & " - " & Proceso.MsgEstatus & vbCrLf)

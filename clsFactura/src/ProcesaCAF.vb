@@ -180,6 +180,8 @@ Public Class ProcesaCAF
             CadenaEjecutar &= "@Folio_Termino=" & FolioHasta & ", "
             CadenaEjecutar &= "@XML='" & Replace(CAF_XML, "'", "''") & "', "
             CadenaEjecutar &= "@PrivateKey='" & Replace(PrivateKay, "'", "''") & "', "
+            CadenaEjecutar &= "@Fecha_Autorizacion='" & Replace(FAut, "'", "''") & "', "
+            CadenaEjecutar &= "@Fecha_Vencimiento='" & Replace(FVcto, "'", "''") & "', "
             CadenaEjecutar &= "@Estado=1"
 
             ' Execute receives the connection string directly, so no connection is opened

@@ -665,7 +665,7 @@ Public Class NotaCreditoProveedor
             _Neto = _SubTotal - _MtoDesctoAfecto - _Exento
             _MontoIVA = Math.Round(_Neto * _PorIva / 100 + 0.0001, 0)
             ' _MontoImpto is not computed here. It is added as last set through its property or
-            ' loaded by Buscar.
+            ' the overload below, or loaded by Buscar.
             _TotalDocto = _Neto + _Exento - _MtoDesctoExento + _MontoIVA + _MontoImpto
         End If
 
@@ -699,11 +699,13 @@ Public Class NotaCreditoProveedor
             _Exento = MontoExento
             _PorDescto = PorcentajeDescto
             _PorIva = PorcentajeIVA
+            _PorImpto = PorImpto
             _MtoDesctoAfecto = Math.Round(_Afecto * _PorDescto / 100 + 0.0001, 0)
             _MtoDesctoExento = Math.Round(_Exento * _PorDescto / 100 + 0.0001, 0)
             _TotalDescto = _MtoDesctoAfecto + _MtoDesctoExento
             _Neto = _SubTotal - _MtoDesctoAfecto - MontoExento
             _MontoIVA = Math.Round(_Neto * _PorIva / 100 + 0.0001, 0)
+            _MontoImpto = TotImpto
             _TotalDocto = _Neto + _Exento - _MtoDesctoExento + _MontoIVA + _MontoImpto
         End If
 

@@ -166,4 +166,18 @@ Public Class ClsFacturaTests
         trans.Grabar()
         Assert.StartsWith("- Debe ingresar el Rut del Transportista.", trans.msgError)
     End Sub
+
+    ''' <summary>
+    ''' The other tax passed to Calcular_DTE enters the total and is kept with its rate: 1000
+    ''' afecto at 19% IVA plus 50 of other tax at 10%.
+    ''' </summary>
+    <Fact>
+    Public Sub NotaCreditoProveedor_Calcular_DTE_AddsTheGivenOtherTax()
+        Dim nc As New clsFactura.NotaCreditoProveedor
+        nc.TipoDocto = 61
+        nc.Calcular_DTE(1000, 0, 0, 19, 50, 10)
+        Assert.Equal(1240.0, nc.TotalDocto)
+        Assert.Equal(10.0, nc.PorImpto)
+    End Sub
+
 End Class

@@ -649,6 +649,7 @@ Public Class FacturaProveedor
             _Exento = MontoExento
             _PorDescto = PorcentajeDescto
             _PorIva = PorcentajeIVA
+            _PorImpto = PorImpto
             _MtoDesctoAfecto = Round(_Afecto * _PorDescto / 100 + 0.0001, 0)
             _MtoDesctoExento = Round(_Exento * _PorDescto / 100 + 0.0001, 0)
             _TotalDescto = _MtoDesctoAfecto + _MtoDesctoExento

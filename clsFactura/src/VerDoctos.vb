@@ -185,6 +185,7 @@ Public Class VerDoctos
         _Error = ""
         Dim oRut As New ClsValviria.RUT
         Dim RutError As String = ""
+        _RUT = 0
         If _RutCliente <> "" Then
             'Valida Rut Cliente
             oRut.RutValidar(_RutCliente)
@@ -584,6 +585,7 @@ Public Class VerDoctos
         _Error = ""
         Dim oRut As New ClsValviria.RUT
         Dim RutError As String = ""
+        _RUT = 0
         If RutClie <> "" Then
             'Valida Rut Cliente
             oRut.RutValidar(RutClie)

@@ -179,6 +179,7 @@ Public Class VerDoctosProv
         Dim Nombre As String = ""
         Dim Rut As New clsValviria.RUT
 
+        _RUT = 0
         If _RutReceptor <> "" Then
             Rut.RutValidar(_RutReceptor)
             _RutReceptor = Rut.Rut_Con_Formato
@@ -268,6 +269,7 @@ Public Class VerDoctosProv
         Dim Rut As New clsValviria.RUT
         Dim Error_Rut As String = ""
 
+        _RUT = 0
         If _RutReceptor <> "" Then
             Rut.RutValidar(_RutReceptor)
             _RutReceptor = Rut.Rut_Con_Formato

@@ -173,8 +173,8 @@ Public Class VerDoctosProvSII
 
         'RUT Receptor
         Dim objRut As New clsValviria.RUT '---> Crea la clase
-        ' With no receptor RUT, _RUT keeps its last value, 0 on a new instance, and that value is
-        ' sent as @RutReceptor.
+        ' With no receptor RUT, 0 is sent as @RutReceptor.
+        _RUT = 0
         If _RutReceptor <> "" Then
             'Ahora se separa la parte numerica de la verificadora y verifica el rut
             objRut.RutValidar(_RutReceptor)

@@ -190,18 +190,18 @@ Public Class Repartidor
 
             If dsRepartidor.Tables(0).Rows.Count > 0 Then
                 _Existe = True
-                ' Existe is set before the fields are copied. A DBNull in any column leaves Existe
-                ' True, msgError set and the fields partly filled.
+                ' Concatenating with "" turns a null text column into "", so every field is
+                ' filled.
                 _ID = dsRepartidor.Tables(0).Rows(0).Item("REPA_ID")
                 _RUT.Rut_Sin_Formato = dsRepartidor.Tables(0).Rows(0).Item("REPA_RUT")
-                _Nombre = dsRepartidor.Tables(0).Rows(0).Item("REPA_NOMBRE")
-                _AliasRepartidor = dsRepartidor.Tables(0).Rows(0).Item("REPA_ALIAS")
-                _Telefono = dsRepartidor.Tables(0).Rows(0).Item("REPA_TELEFONO")
-                _Email = dsRepartidor.Tables(0).Rows(0).Item("REPA_EMAIL")
-                _Patente = dsRepartidor.Tables(0).Rows(0).Item("REPA_PATENTE")
+                _Nombre = dsRepartidor.Tables(0).Rows(0).Item("REPA_NOMBRE") & ""
+                _AliasRepartidor = dsRepartidor.Tables(0).Rows(0).Item("REPA_ALIAS") & ""
+                _Telefono = dsRepartidor.Tables(0).Rows(0).Item("REPA_TELEFONO") & ""
+                _Email = dsRepartidor.Tables(0).Rows(0).Item("REPA_EMAIL") & ""
+                _Patente = dsRepartidor.Tables(0).Rows(0).Item("REPA_PATENTE") & ""
                 ' Only "S" counts as active, and Option Compare Text makes "s" match too. Any
                 ' other value gives False.
-                _Vigencia = IIf(dsRepartidor.Tables(0).Rows(0).Item("REPA_VIGENCIA") = "S", True, False)
+                _Vigencia = IIf(dsRepartidor.Tables(0).Rows(0).Item("REPA_VIGENCIA") & "" = "S", True, False)
             Else
                 _Existe = False
             End If

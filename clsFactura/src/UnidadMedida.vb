@@ -536,8 +536,14 @@ Public Class UnidadMedida
                 cbo.ValueMember = "UNIM_ID_UNIDAD_MEDIDA"
             End If
             If AgregaVacio Then
-                cbo.Items.Insert(0, " ")
-                cbo.Items(0).Value = ""
+                If cbo.DataSource Is Nothing Then
+                    cbo.Items.Insert(0, " ")
+                Else
+                    Dim fila As DataRow = Me.dsUnidMedida.Tables(0).NewRow()
+                    fila("UNIM_DESCRIPCION") = " "
+                    fila("UNIM_ID_UNIDAD_MEDIDA") = ""
+                    Me.dsUnidMedida.Tables(0).Rows.InsertAt(fila, 0)
+                End If
             End If
         Catch ex As Exception
             _Error = "Error al llenar ComboBox." & vbCrLf & ex.Message

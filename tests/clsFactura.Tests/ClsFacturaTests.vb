@@ -180,4 +180,16 @@ Public Class ClsFacturaTests
         Assert.Equal(10.0, nc.PorImpto)
     End Sub
 
+    ''' <summary>
+    ''' With no units to bind, the blank first item is still added, and no fill error is kept.
+    ''' </summary>
+    <Fact>
+    Public Sub UnidadMedida_AddsTheBlankItemToTheCombo()
+        Dim um As New clsFactura.UnidadMedida
+        um.dsUnidMedida.Tables.Add()
+        Dim cbo As New System.Windows.Forms.ComboBox
+        um.Llenar_cboUnidMedidaWForms(cbo, True)
+        Assert.Equal(1, cbo.Items.Count)
+        Assert.DoesNotContain("ComboBox", um.msgError)
+    End Sub
 End Class

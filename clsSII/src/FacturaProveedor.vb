@@ -607,6 +607,7 @@ Public Class FacturaProveedor
             _SubTotal = MontoAfecto + MontoExento
             _Afecto = MontoAfecto : _Exento = MontoExento
             _PorDescto = PorcentajeDescto : _PorIva = PorcentajeIVA
+            _PorImpto = PorImpto
             _MtoDesctoAfecto = Math.Round(((_Afecto * _PorDescto) / 100) + 0.0001)
             _MtoDesctoExento = Math.Round(((_Exento * _PorDescto) / 100) + 0.0001)
             _TotalDescto = _MtoDesctoAfecto + _MtoDesctoExento

@@ -829,7 +829,7 @@ Public Class Doc_Termica
 
             Patente = _clsDocumentoDTE.Item.Encabezado.Transporte.Patente
             ' A single space stands for no plate, so that line is skipped.
-            If Not Patente.Equals(" ") Then
+            If Not IsNothing(Patente) AndAlso Not Patente.Equals(" ") Then
                 e.Graphics.DrawString("PATENTE : " & Patente, rfFuente, Brushes.Black, New Rectangle(0, YPag, 280, 12), F)
                 YPag = YPag + 12
             End If

@@ -83,6 +83,21 @@ Public Class clsPDFTests
     End Sub
 
     <Fact>
+    Public Sub Doc_Termica_DibujaUnaGuiaConDestinoYSinPatente()
+        ' The printer ticket's page handler, drawn on a bitmap: Mono has no printer to run Comprobante.
+        Dim xml = Factura(52).Replace("<DTE ", "<DTE xmlns=""http://www.sii.cl/SiiDte"" ").Replace("<Totales>", "<Transporte><DirDest>Calle 3</DirDest><CmnaDest>Maipu</CmnaDest><CiudadDest>Santiago</CiudadDest></Transporte><Totales>")
+        Dim d As New clsPDF.Doc_Termica
+        Dim campo = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        GetType(clsPDF.Doc_Termica).GetField("xmlDoc", campo).SetValue(d, xml)
+        Using bmp As New Drawing.Bitmap(285, 2000), g = Drawing.Graphics.FromImage(bmp)
+            Dim r As New Drawing.Rectangle(0, 0, 285, 2000)
+            Dim e As New Drawing.Printing.PrintPageEventArgs(g, r, r, Nothing)
+            GetType(clsPDF.Doc_Termica).GetMethod("print_PrintPage", campo).Invoke(d, {Nothing, e})
+            Assert.False(e.HasMorePages)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Genara_QR_MakesAPdfWhoseQrCodeReadsBack()
         Dim qr As New clsPDF.Genara_QR
         qr.Text_CodigoQR = "FOLIO 1234 TOTAL 11900"

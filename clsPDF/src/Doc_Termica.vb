@@ -589,7 +589,7 @@ Public Class Doc_Termica
                     F.LineAlignment = StringAlignment.Far
 
                     Dim Valor As Decimal
-                    Dim Exento As Decimal
+                    Dim Exento As Decimal = 0
 
                     If DscRcgGlobal.TpoValor.ToString = "Item" Then
                         ' A percentage applies to the running affected and exempt sums and is

@@ -130,20 +130,21 @@ Public Class LibroBoleta
         Try
 
             Dim xdb As New Conection.Conexion
+            Dim strPeriodo As String
             If _Periodo <> "" Then
                 ' Turns "MM?YYYY" into "YYYY-MM", whatever the third character is. The field
-                ' itself is rewritten, so Periodo reads back in the new form after the call.
-                _Periodo = Mid(_Periodo, 4, 4) & "-" & Mid(_Periodo, 1, 2)
+                ' keeps the caller's form, so a repeated search converts the same period.
+                strPeriodo = Mid(_Periodo, 4, 4) & "-" & Mid(_Periodo, 1, 2)
             Else
                 ' This marker becomes a SQL null through the Replace below.
-                _Periodo = "NULL"
+                strPeriodo = "NULL"
             End If
             xdb.Str_Conexion = _strConexion
             _Conn = xdb.AbrirConexion()
 
             ' The final Replace turns any parameter equal to 'NULL' into SQL null, not only the
             ' period.
-            Dim ds As New OleDb.OleDbDataAdapter(("Fact_Buscar_LibroBoleta @Correlativo=" & _Correlativo & ", @Periodo='" & Replace(_Periodo, "'", "''") & "', @TipoLibro='" & Replace(_TipoLibro, "'", "''") & "', @Orden='" & Replace(_BOrden, "'", "''") & "', @Forma='" & Replace(_BForma, "'", "''") & "'").Replace("'NULL'", "null"), _Conn)
+            Dim ds As New OleDb.OleDbDataAdapter(("Fact_Buscar_LibroBoleta @Correlativo=" & _Correlativo & ", @Periodo='" & Replace(strPeriodo, "'", "''") & "', @TipoLibro='" & Replace(_TipoLibro, "'", "''") & "', @Orden='" & Replace(_BOrden, "'", "''") & "', @Forma='" & Replace(_BForma, "'", "''") & "'").Replace("'NULL'", "null"), _Conn)
 
             dsLibroBoleta.Clear()
             ds.Fill(dsLibroBoleta)

@@ -12,16 +12,15 @@ Public Class FactConPantallaAttribute
 End Class
 
 Public Module Pantalla
-    ''' <summary>Runs accion, closing each message box it shows; returns their texts.</summary>
+    ''' <summary>Runs accion, closing each modal window it opens (a message box, a dialog); returns the message boxes' texts.</summary>
     Public Function Mensajes(ByVal accion As Action) As List(Of String)
         Dim textos As New List(Of String)
         Dim reloj As New Timer With {.Interval = 100}
         AddHandler reloj.Tick, Sub()
-                                   For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                       If f.GetType().Name = "MessageBoxForm" Then
-                                           textos.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
-                                           f.Close()
-                                       End If
+                                   For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList()
+                                       Dim texto = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                                       If texto IsNot Nothing Then textos.Add(CStr(texto.GetValue(f)))
+                                       f.Close()
                                    Next
                                End Sub
         reloj.Start()

@@ -1,13 +1,5 @@
 Imports System.Xml.Serialization
 
-''' <summary>WinForms under Mono needs an X display: these tests run under xvfb-run and are skipped without DISPLAY.</summary>
-Public Class FactConPantallaAttribute
-    Inherits FactAttribute
-    Public Sub New()
-        If String.IsNullOrEmpty(Environment.GetEnvironmentVariable("DISPLAY")) Then Skip = "WinForms needs a display: run under xvfb-run"
-    End Sub
-End Class
-
 ''' <summary>The point of sale's jobs, each through the program's own code: frmPOS, modGeneral, Procesadte.</summary>
 <Collection("DalbeLio")>
 Public Class DalbeLioTests
@@ -155,26 +147,6 @@ Public Class DalbeLioTests
             Dim ex = Assert.Throws(Of Reflection.TargetInvocationException)(Sub() GetType(frmPOS).GetMethod("Factura", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {33}))
             Return ex.InnerException.Message
         End Using
-    End Function
-
-    ''' <summary>Runs accion, closing each modal window it opens (a message box, a dialog); gives the message boxes' texts.</summary>
-    Private Shared Function Mensajes(ByVal accion As Action) As List(Of String)
-        Dim textos As New List(Of String)
-        Dim reloj As New Windows.Forms.Timer With {.Interval = 100}
-        AddHandler reloj.Tick, Sub()
-                                   For Each v As Windows.Forms.Form In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).Where(Function(x) x.Modal).ToList()
-                                       Dim texto = v.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                                       If texto IsNot Nothing Then textos.Add(CStr(texto.GetValue(v)))
-                                       v.Close()
-                                   Next
-                               End Sub
-        reloj.Start()
-        Try
-            accion()
-        Finally
-            reloj.Dispose()
-        End Try
-        Return textos
     End Function
 
     ''' <summary>A line's quantity edited as a number, or cleared, is checked; after a refused entry the cashier is taken back to the entry row.</summary>

@@ -85,8 +85,8 @@ Public Class GenPDF_Proveedores_Obdelio
     End Sub
 
     ''' <summary>
-    ''' Renders one document over page 1 of the template and returns the PDF bytes in PDFArray. All
-    ''' content is placed on a single page.
+    ''' Renders one document over page 1 of the template and returns the PDF bytes in PDFArray. Detail
+    ''' lines that do not fit go on further pages over the same template; the totals go on the last.
     ''' </summary>
     Public Sub GeneraPDF(ByVal _clsDocumentoDTE As xsdDTE_V10.DTEDefType, ByRef PDFArray() As Byte, Optional NroResolucion As Integer = 0, Optional FechaResolucion As String = "")
         Dim strDTE As String = Serializar.SerializeObjeto(Of xsdDTE_V10.DTEDefType)(_clsDocumentoDTE)
@@ -556,6 +556,10 @@ Public Class GenPDF_Proveedores_Obdelio
             ' The detail column spans x 10 to 380 with 20-point leading.
             objColText.SetSimpleColumn(10, 80, 380, copyDocument.PageSize.Height, 20.0F, Element.ALIGN_LEFT)
             k = objColText.Go()
+            If ColumnText.HasMoreText(k) Then
+                copyDocument.NewPage()
+                cb11.AddTemplate(page1, 0, 0)
+            End If
         End While
         'Fin detalle
 
